@@ -1,0 +1,49 @@
+Partial Class Form_Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Allg_OZP2 As Panel
+    Friend WithEvents Allg_UnitType2 As TextBox
+    Friend WithEvents xOZ2 As Button
+    Friend WithEvents Allg_OZ2 As TextBox
+    Friend WithEvents Allg_OZP1 As Panel
+    Friend WithEvents Allg_UnitType1 As TextBox
+    Friend WithEvents xOZ1 As Button
+    Friend WithEvents Allg_OZ1 As TextBox
+    Friend WithEvents Allg_FormelP1 As Panel
+    Friend WithEvents xFunction1 As Button
+    Friend WithEvents xSpalten1 As Button
+    Friend WithEvents Allg_Formel1 As TextBox
+    Friend WithEvents Allg_FilterP As Panel
+    Friend WithEvents xAllg_Filter As Button
+    Friend WithEvents Allg_Filter As TextBox
+    Friend WithEvents Allg_FilterLabel As Label
+    Friend WithEvents Allg_FormelP8 As Panel
+    Friend WithEvents xFunction8 As Button
+    Friend WithEvents xSpalten8 As Button
+    Friend WithEvents Allg_Formel8 As TextBox
+    Friend WithEvents Allg_FormelP7 As Panel
+    Friend WithEvents xFunction7 As Button
+    Friend WithEvents xSpalten7 As Button
+    Friend WithEvents Allg_Formel7 As TextBox
+    Friend WithEvents Allg_FormelP6 As Panel
+    Friend WithEvents xFunction6 As Button
+    Friend WithEvents xSpalten6 As Button
+    Friend WithEvents Allg_Formel6 As TextBox
+    Friend WithEvents Allg_OZP8 As Panel
+    Friend WithEvents Allg_UnitType8 As TextBox
+    Friend WithEvents xOZ8 As Button
+    Friend WithEvents Allg_OZ8 As TextBox
+    Friend WithEvents Allg_OZP7 As Panel
+    Friend WithEvents Allg_UnitType7 As TextBox
+    Friend WithEvents xOZ7 As Button
+    Friend WithEvents Allg_OZ7 As TextBox
+    Friend WithEvents Allg_OZP6 As Panel
+    Friend WithEvents Allg_UnitType6 As TextBox
+    Friend WithEvents xOZ6 As Button
+    Friend WithEvents Allg_OZ6 As TextBox
+    Friend WithEvents OZgridP As Panel
+    Friend WithEvents H04b As Button
+    Friend WithEvents H04a As Button
+    Friend WithEvents H19 As Button
+    Friend WithEvents H18 As Button
+End Class
