@@ -31,7 +31,7 @@ Partial Public Class Form_Main
                     ' Any type starting with "Text" counts as a text row. Item, MarkupItem,
                     ' BasicItem and EmptyItem rows with an empty Info cell count as having no
                     ' quantities.
-                    If Left(.Cells(i, "Type").Text.ToLower, Len("Text")) = "Text".ToLower And AVAshowText = False Then
+                    If Strings.Left(.Cells(i, "Type").Text.ToLower, Len("Text")) = "Text".ToLower And AVAshowText = False Then
                         auswertung = False
                     ElseIf .Cells(i, "Type").Text.ToLower = "Item".ToLower AndAlso .Cells(i, "Info").Text = "" AndAlso AVAshowNoQuantities = False Then
                         auswertung = False
@@ -199,7 +199,7 @@ Fehler:
                                 ' Quantity and unit price cells stay blank for Root, Title, text
                                 ' rows, BasicItem and EmptyItem rows.
                                 If Not (iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "Root".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "Title".ToLower _
-                                AndAlso Left(iGridX1.Cells(ZeileAnz, "Type").Text, Len("Text")).ToLower <> "Text".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "BasicItem".ToLower) OrElse iGridX1.Cells(ZeileAnz, "Type").Text.ToLower = "EmptyItem".ToLower Then
+                                AndAlso Strings.Left(iGridX1.Cells(ZeileAnz, "Type").Text, Len("Text")).ToLower <> "Text".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "BasicItem".ToLower) OrElse iGridX1.Cells(ZeileAnz, "Type").Text.ToLower = "EmptyItem".ToLower Then
                                     ExcelxmlZEILE(ExcelZellenTyp.excelDOUB, vbEmpty)
                                 Else
                                     ExcelxmlZEILE(ExcelZellenTyp.excelDOUB, iGridX1.Cells(ZeileAnz, Spalte).Value)
@@ -207,7 +207,7 @@ Fehler:
 
                             ElseIf InStr(",UnitPrice,", "," & iGridX1.Cols(Spalte).Key & ",", vbTextCompare) > 0 Then
                                 If Not (iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "Root".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "Title".ToLower _
-                                AndAlso Left(iGridX1.Cells(ZeileAnz, "Type").Text, Len("Text")).ToLower <> "Text".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "BasicItem".ToLower) OrElse iGridX1.Cells(ZeileAnz, "Type").Text.ToLower = "EmptyItem".ToLower Then
+                                AndAlso Strings.Left(iGridX1.Cells(ZeileAnz, "Type").Text, Len("Text")).ToLower <> "Text".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "BasicItem".ToLower) OrElse iGridX1.Cells(ZeileAnz, "Type").Text.ToLower = "EmptyItem".ToLower Then
                                     ExcelxmlZEILE(ExcelZellenTyp.excelDECI, vbEmpty)
                                 Else
                                     ExcelxmlZEILE(ExcelZellenTyp.excelDECI, iGridX1.Cells(ZeileAnz, Spalte).Value)
@@ -216,7 +216,7 @@ Fehler:
                             ElseIf InStr(",PriceRevit,PriceLV,", "," & iGridX1.Cols(Spalte).Key & ",", vbTextCompare) > 0 Then
                                 ' Price cells stay blank only for text rows, BasicItem and
                                 ' EmptyItem rows, so Root and Title rows keep their values.
-                                If Not (Left(iGridX1.Cells(ZeileAnz, "Type").Text, Len("Text")).ToLower <> "Text".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "BasicItem".ToLower) OrElse iGridX1.Cells(ZeileAnz, "Type").Text.ToLower = "EmptyItem".ToLower Then
+                                If Not (Strings.Left(iGridX1.Cells(ZeileAnz, "Type").Text, Len("Text")).ToLower <> "Text".ToLower AndAlso iGridX1.Cells(ZeileAnz, "Type").Text.ToLower <> "BasicItem".ToLower) OrElse iGridX1.Cells(ZeileAnz, "Type").Text.ToLower = "EmptyItem".ToLower Then
                                     ExcelxmlZEILE(ExcelZellenTyp.excelDECI, vbEmpty)
                                 Else
                                     ExcelxmlZEILE(ExcelZellenTyp.excelDECI, iGridX1.Cells(ZeileAnz, Spalte).Value)

@@ -297,7 +297,7 @@ Partial Public Class Form_Main
         Dim MappingInhalt As String = File.ReadAllText(nPath & "\MAPPING.ini", System.Text.Encoding.Unicode)
         ' InStr compare mode 1 is a text comparison, so the check ignores case, as the Replace
         ' below does; a file already migrated is neither rewritten nor backed up again.
-        If InStr(MappingInhalt, ".GAEB=", 1) > 0 Then
+        If InStr(MappingInhalt, ".GAEB=", CompareMethod.Text) > 0 Then
             For x0 As Integer = 1 To MaxMappingZeilen
                 ' Only slot numbers 1 to MaxMappingZeilen are renamed. The leading dot keeps n = 1
                 ' from matching ".11.GAEB=", which is handled when n = 11.

@@ -331,7 +331,7 @@ Public Class Form_MultiEdit
             xExlSprache = ExlSprache()
             ' An empty language means Excel gave none. The separator label then shows the fallback
             ' ",", "." and "English".
-            ExcelFormelSprache = Trim(ExlFunction(xExlSprache, 0))
+            ExcelFormelSprache = Trim(ExlFunction(xExlSprache, 0, ""))
 
             ' The leading blank item is the reset target of Allg_Funktion_TextChanged. The blank
             ' items between groups insert nothing, because that handler returns early on "".

@@ -1,0 +1,729 @@
+Imports System.IO
+Imports EvteRio.Windows.iGridLib
+
+' The AVA part of the main window that its files call: the steps after opening a bill of
+' quantities (AVAtoDoAktion), the import of GAEB and ÖNORM files into AVAdb, the numbering helpers
+' of both formats, totals, tool tips and long texts of the AVA tree, and the export menus.
+Partial Public Class Form_Main
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Whether the AVA tree shows quantities for every row (MAPPING.ini TreeQuantities).
+    ''' </summary>
+    Private AVAgrid2QTOall As Boolean = True
+
+    ''' <summary>
+    ''' The quantity details behind the quantity grids (one row per element and position, the
+    ''' position in b6), in the column order of MengeRevit.
+    ''' </summary>
+    Private ReadOnly Property DatatableDetails As DataTable
+        Get
+            Return tabMenge
+        End Get
+    End Property
+
+#Region "Ablauf"
+
+    ''' <summary>
+    ''' Runs the steps flagged in AVAtoDo, in order, and clears the flags: 0 lays out the AVA tabs
+    ''' (InitBasic), 1 imports AVAimport_File into the bill of quantities, 2 loads the bill of
+    ''' quantities into the tree (LVload), 3 loads the mapping (FilterLoad), 4 calculates the
+    ''' quantities (FilterCalc). An import is followed by steps 2 to 4.
+    ''' </summary>
+    Private Sub AVAtoDoAktion()
+        If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."
+        If AVAtrennerIndex Is Nothing Then AVAtrennerIndex = ""
+        Dim Schritte() As Boolean = CType(AVAtoDo.Clone, Boolean())
+        For i As Integer = 0 To AVAtoDo.Length - 1
+            AVAtoDo(i) = False
+        Next
+        If Schritte(1) Then
+            If AVAimportieren(AVAimport_File) Then
+                Schritte(2) = True : Schritte(3) = True : Schritte(4) = True
+            Else
+                MsgBox(SprachInfo(157) & vbNewLine & AVAimport_File, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                Schritte(2) = False : Schritte(3) = False : Schritte(4) = False
+            End If
+        End If
+        If Schritte(0) Then InitBasic()
+        If Schritte(2) Then LVload()
+        If Schritte(3) Then FilterLoad(AVAaktordner, AVAimportUpdate)
+        If Schritte(4) Then FilterCalc()
+    End Sub
+
+    ''' <summary>
+    ''' Imports a GAEB XML, an ÖNORM XML or an Excel bill of quantities (by AVAbereich) into AVAdb
+    ''' and writes it as AVAbereich.xml into the project's folder, with the file's details in the
+    ''' bill of quantities' INI. False when the file cannot be read.
+    ''' </summary>
+    Private Function AVAimportieren(nFile As String) As Boolean
+        If nFile = "" OrElse Not File.Exists(nFile) Then Return False
+        If AVAbereich.ToUpper = "EXCEL" Then Return EXCEL_Attribute(nFile) = 1
+        Try
+            Dim Doc As New XmlDocument
+            Doc.Load(nFile)
+            Doc = New NamespaceStripper("http://www.w3.org/2000/xmlns/", "xmlns|xsi|schemaLocation").StripNamespace(Doc)
+            InitAVAdb()
+            KnotenAkt = 0
+            Info.Tag = SprachInfo(295, "", AVAbereich)
+            Dim Ok As Boolean
+            If AVAbereich.ToUpper = "GAEB" Then
+                Dim Koerper As XmlNode = Doc.SelectSingleNode("//BoQ/BoQBody")
+                If Koerper Is Nothing Then Return False
+                KnotenAnz = Math.Max(1, Doc.SelectNodes("//BoQCtgy|//Item|//Remark|//PerfDescr|//MarkupItem|//AddText").Count)
+                AVAattribute(2) = "GAEB " & _XML.XML_getValueString(Doc.DocumentElement, "GAEBInfo\Version", _XML.XML_Attribut.InnerText, "")
+                AVAattribute(1) = _XML.XML_getValueString(Doc.SelectSingleNode("//BoQ/BoQInfo"), "Name", _XML.XML_Attribut.InnerText, Path.GetFileNameWithoutExtension(nFile))
+                AVAattribute(29) = GAEB_OZMaske(Doc)
+                Ok = GAEBimp(Koerper)
+                GAEBnachlauf(Koerper)
+            Else
+                Dim Wurzel As XmlNode = Doc.DocumentElement
+                Dim Lv As XmlNode = Doc.SelectSingleNode("//ausschreibungs-lv") : If Lv Is Nothing Then Lv = Wurzel
+                Dim Anzahl As Integer = 0
+                KnotenAnz = 0
+                KnotenZaehlenONORM(Lv, False, Anzahl)
+                KnotenAnz = Math.Max(1, Anzahl)
+                AVAattribute(2) = "ONORM " & Wurzel.Name
+                AVAattribute(1) = _XML.XML_getAttributString(Wurzel, "version", "")
+                Ok = ONORMimp(Wurzel, Lv)
+            End If
+            If Not Ok Then Return False
+            With AVAdb
+                .TableName = AVAbereich
+                .Columns("ID").ColumnName = "ID" & AVAversion
+                .WriteXml(AVAaktordner & "\" & AVAbereich & ".xml", XmlWriteMode.WriteSchema, True)
+                .Columns("ID" & AVAversion).ColumnName = "ID"
+            End With
+            For n As Integer = 0 To UBound(AVAattribute)
+                AVAiniLV.WertSchreiben("FileSetting", n.ToString, "" & AVAattribute(n))
+            Next
+            AVAiniLV.WertSchreiben("FileInfo", "FullPath", nFile)
+            AVAiniLV.WertSchreiben("FileInfo", "Name", Path.GetFileNameWithoutExtension(nFile))
+            AVAiniLV.WertSchreiben("FileInfo", "Date", File.GetLastWriteTime(nFile).ToString)
+            AVAiniLV.WertSchreiben("FileInfo", "ExportDate", Format(File.GetLastWriteTime(nFile), "yyyy-MM-dd"))
+            AVAiniLV.WertSchreiben("FileInfo", "ExportTime", Format(File.GetLastWriteTime(nFile), "HH:mm:ss"))
+            Return True
+        Catch ex As Exception
+            Debug.Print("AVAimportieren: " & ex.Message)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Creates the empty AVAdb with the columns the imports write: the row's number, key, type,
+    ''' structure, the numbering in its three forms (as written, without and with leading zeros,
+    ''' each also as full path), texts, unit, quantities and prices.
+    ''' </summary>
+    Private Sub InitAVAdb()
+        If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."
+        If AVAtrennerIndex Is Nothing Then AVAtrennerIndex = ""
+        AVAdb = New DataTable(AVAbereich)
+        AVAdb.Columns.Add("ID", GetType(Integer))
+        For Each Name As String In {"KEY", "Type", "SubType", "Structure", "WBS", "FullWBS", "WBSzeroFalse", "FullWBSzeroFalse", "WBSzeroTrue", "FullWBSzeroTrue",
+                                    "TextShortTXT", "TextShortXML", "TextLongTXT", "TextLongXML", "UnitType", "ItemGroupNo", "ItemALNSerNo", "ItemProvis"}
+            AVAdb.Columns.Add(Name, GetType(String)).DefaultValue = ""
+        Next
+        For Each Name As String In {"UnitPrice", "UnitQuantityLV", "UnitQuantityRevit", "PriceRevit", "PriceLV", "LblTime", "LblUPComp1", "LblUPComp2", "LblUPComp3", "LblUPComp4", "LblUPComp5", "LblUPComp6"}
+            AVAdb.Columns.Add(Name, GetType(Double)).DefaultValue = 0
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Counts the elements below nNode (with nOnlyChildren only the direct children) into
+    ''' nCount and the ÖNORM counters: chapters (gliederung), positions, quantities and texts.
+    ''' </summary>
+    Private Sub KnotenZaehlenONORM(nNode As XmlNode, nOnlyChildren As Boolean, ByRef nCount As Integer)
+        If nNode Is Nothing Then Exit Sub
+        For Each Kind As XmlNode In nNode.ChildNodes
+            If Kind.NodeType <> XmlNodeType.Element Then Continue For
+            nCount += 1
+            KnotenAnz += 1
+            Select Case Kind.Name.ToLower
+                Case "gliederung", "ulg", "lg", "hg" : KnotenAnzTitel += 1
+                Case "position", "grundtextnr", "folgeposition" : KnotenAnzPos += 1
+                Case "lvmenge", "menge" : KnotenAnzMenge += 1
+                Case "langtext", "kurztext", "vorbemerkung", "text" : KnotenAnzText += 1
+            End Select
+            If Not nOnlyChildren AndAlso Kind.HasChildNodes Then KnotenZaehlenONORM(Kind, False, nCount)
+        Next
+    End Sub
+
+#End Region
+
+#Region "Nummerierung"
+
+    ''' <summary>
+    ''' The numbering of a GAEB element's parents (the RNoPart of each BoQCtgy above it, outermost
+    ''' first) in the form nMode, joined by AVAtrennerNormal, followed by nOwn when it is given.
+    ''' </summary>
+    Private Function GAEB_ParentNode(nNode As XmlNode, nMode As NodeAnz, nOwn As String) As String
+        Dim Teile As New List(Of String)
+        Dim Knoten As XmlNode = nNode.ParentNode
+        Do While Knoten IsNot Nothing
+            If Knoten.LocalName = "BoQCtgy" AndAlso Knoten.Attributes("RNoPart") IsNot Nothing Then
+                Dim Nr As String = Knoten.Attributes("RNoPart").InnerText
+                If nMode = NodeAnz.TrimLeft Then Nr = GAEB_TrimLeft(Nr)
+                If nMode = NodeAnz.FillLeft Then Nr = GAEB_FillLeft(Knoten)
+                Teile.Insert(0, Nr)
+            End If
+            Knoten = Knoten.ParentNode
+        Loop
+        If nOwn <> "" Then Teile.Add(nOwn)
+        Return String.Join(AVAtrennerNormal, Teile)
+    End Function
+
+    ''' <summary>
+    ''' A GAEB number without its leading zeros ("0010" gives "10"; "000" gives "0").
+    ''' </summary>
+    Private Function GAEB_TrimLeft(nNr As String) As String
+        Dim Nr As String = nNr.Trim.TrimStart("0"c)
+        If Nr = "" AndAlso nNr.Trim <> "" Then Nr = "0"
+        Return Nr
+    End Function
+
+    ''' <summary>
+    ''' A GAEB element's RNoPart filled with leading zeros to the length its level has in the bill
+    ''' of quantities' breakdown (BoQInfo/BoQBkdn: one BoQLevel entry per chapter level, then
+    ''' Item); unchanged when the breakdown gives no length.
+    ''' </summary>
+    Private Function GAEB_FillLeft(nNode As XmlNode) As String
+        If nNode.Attributes("RNoPart") Is Nothing Then Return ""
+        Dim Nr As String = nNode.Attributes("RNoPart").InnerText.Trim
+        Dim Ebene As Integer = 0
+        Dim Knoten As XmlNode = nNode.ParentNode
+        Do While Knoten IsNot Nothing
+            If Knoten.LocalName = "BoQCtgy" Then Ebene += 1
+            Knoten = Knoten.ParentNode
+        Loop
+        Dim Laengen As New List(Of Integer)
+        Dim Positionslaenge As Integer = 0
+        If nNode.OwnerDocument IsNot Nothing Then
+            For Each Teil As XmlNode In nNode.OwnerDocument.SelectNodes("//BoQInfo/BoQBkdn")
+                Dim Art As String = _XML.XML_getValueString(Teil, "Type", _XML.XML_Attribut.InnerText, "")
+                Dim Laenge As Integer = CInt(Val(_XML.XML_getValueString(Teil, "Length", _XML.XML_Attribut.InnerText, "0")))
+                If Art = "BoQLevel" OrElse Art = "Lot" Then Laengen.Add(Laenge)
+                If Art = "Item" Then Positionslaenge = Laenge
+            Next
+        End If
+        Dim Soll As Integer = If(nNode.LocalName = "BoQCtgy", If(Ebene < Laengen.Count, Laengen(Ebene), 0), Positionslaenge)
+        If Soll > Nr.Length Then Nr = New String("0"c, Soll - Nr.Length) & Nr
+        Return Nr
+    End Function
+
+    ''' <summary>
+    ''' The numbering mask of a GAEB bill of quantities from its breakdown, e.g. "2.2.4" for two
+    ''' chapter levels of 2 and positions of 4 digits.
+    ''' </summary>
+    Private Function GAEB_OZMaske(nDoc As XmlDocument) As String
+        Dim Teile As New List(Of String)
+        For Each Teil As XmlNode In nDoc.SelectNodes("//BoQInfo/BoQBkdn")
+            Dim Art As String = _XML.XML_getValueString(Teil, "Type", _XML.XML_Attribut.InnerText, "")
+            If Art = "BoQLevel" OrElse Art = "Lot" OrElse Art = "Item" Then Teile.Add(_XML.XML_getValueString(Teil, "Length", _XML.XML_Attribut.InnerText, ""))
+        Next
+        Return String.Join(AVAtrennerNormal, Teile)
+    End Function
+
+    ''' <summary>
+    ''' The numbering of an ÖNORM element's parents (the nr attribute of each element above it
+    ''' that has one, outermost first), joined by AVAtrennerNormal, followed by nOwn when given.
+    ''' </summary>
+    Private Function ONORM_ParentNode(nNode As XmlNode, nOwn As String) As String
+        Dim Teile As New List(Of String)
+        Dim Knoten As XmlNode = nNode.ParentNode
+        Do While Knoten IsNot Nothing AndAlso Knoten.NodeType = XmlNodeType.Element
+            Dim Nr As String = _XML.XML_getAttributString(Knoten, "nr", "")
+            If Nr <> "" Then Teile.Insert(0, Nr)
+            Knoten = Knoten.ParentNode
+        Loop
+        If nOwn <> "" Then Teile.Add(nOwn)
+        Return String.Join(AVAtrennerNormal, Teile)
+    End Function
+
+    ''' <summary>
+    ''' The short text of an ÖNORM position from its long text: the first line, at most 60
+    ''' characters.
+    ''' </summary>
+    Private Function ONORM_LongText2ShortText(nText As String) As String
+        Dim Text As String = If(nText, "").Replace(vbCr, vbLf)
+        Dim Zeilen() As String = Text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        If Zeilen.Length = 0 Then Return ""
+        Dim Erste As String = Zeilen(0).Trim
+        Return If(Erste.Length > 60, Erste.Substring(0, 60).TrimEnd, Erste)
+    End Function
+
+    ''' <summary>
+    ''' The pictures an ÖNORM text refers to (grafikref elements naming a grafik of the file by
+    ''' its id), as HTML img elements with the picture data, to show after the long text.
+    ''' </summary>
+    Private Function ONORM_GetImage(rNode As XmlNode, nNode As XmlNode) As String
+        If rNode Is Nothing OrElse nNode Is Nothing Then Return ""
+        Dim Html As String = ""
+        For Each Verweis As XmlNode In nNode.SelectNodes(".//grafikref")
+            Dim Id As String = _XML.XML_getAttributString(Verweis, "ref", _XML.XML_getAttributString(Verweis, "id", ""))
+            If Id = "" Then Continue For
+            For Each Bild As XmlNode In rNode.SelectNodes("//grafik")
+                If _XML.XML_getAttributString(Bild, "id", "") <> Id Then Continue For
+                Dim Typ As String = _XML.XML_getAttributString(Bild, "mimetype", "image/png")
+                Html &= "<br/><img src=""data:" & Typ & ";base64," & Bild.InnerText.Trim & """/>"
+            Next
+        Next
+        Return Html
+    End Function
+
+    ''' <summary>
+    ''' A number part of an Excel bill of quantities filled with leading zeros to the length its
+    ''' column gives (the column's code from CheckOZstructure, e.g. "1:2" or "P:4").
+    ''' </summary>
+    Private Function WBSNullenAdd(nText As String, nCode As String) As String
+        Dim Text As String = If(nText, "").Trim
+        Dim Laenge As Integer = CodeLaenge(nCode)
+        If Laenge > Text.Length AndAlso (Text = "" OrElse IsNumeric(Text)) Then Text = New String("0"c, Laenge - Text.Length) & Text
+        Return Text
+    End Function
+
+    ''' <summary>
+    ''' A number part without its leading zeros ("007" gives "7"); text that is not a number stays.
+    ''' </summary>
+    Private Function WBSNullenDel(nText As String, nCode As String) As String
+        Dim Text As String = If(nText, "").Trim
+        If Text = "" OrElse Not IsNumeric(Text) Then Return Text
+        Dim Ohne As String = Text.TrimStart("0"c)
+        Return If(Ohne = "", "0", Ohne)
+    End Function
+
+    Private Function CodeLaenge(nCode As String) As Integer
+        Dim Teile() As String = Split(If(nCode, ""), ":")
+        If Teile.Length < 2 OrElse Not IsNumeric(Teile(1)) Then Return 0
+        Return CInt(Teile(1))
+    End Function
+
+    ''' <summary>
+    ''' Reads what a header of an Excel bill of quantities says about its column: "1" to "9" a
+    ''' chapter level ("Ebene 1", "Level 1", "1" ...), "P" the position ("Position", "Pos", "OZ"),
+    ''' "I" the index; followed by ":" and the number of digits when the header gives it after a
+    ''' "|" (e.g. "Ebene 1|2" gives "1:2"). "" for other headers.
+    ''' </summary>
+    Private Function CheckOZstructure(nHeader As String) As String
+        Dim Kopf As String = If(nHeader, "").Trim
+        Dim Laenge As String = ""
+        If Kopf.Contains("|") Then
+            Laenge = Kopf.Substring(Kopf.IndexOf("|"c) + 1).Trim
+            Kopf = Kopf.Substring(0, Kopf.IndexOf("|"c)).Trim
+        End If
+        Dim Klein As String = Kopf.ToLower
+        Dim Code As String = ""
+        Dim Ziffer As String = System.Text.RegularExpressions.Regex.Match(Klein, "[1-9]").Value
+        If (Klein.StartsWith("ebene") OrElse Klein.StartsWith("level") OrElse Klein.StartsWith("lv") OrElse Klein.StartsWith("stufe") OrElse Klein Like "#") AndAlso Ziffer <> "" Then
+            Code = Ziffer
+        ElseIf Klein = "position" OrElse Klein = "pos" OrElse Klein = "oz" OrElse Klein = "item" Then
+            Code = "P"
+        ElseIf Klein = "index" OrElse Klein = "idx" Then
+            Code = "I"
+        End If
+        If Code = "" Then Return ""
+        If IsNumeric(Laenge) Then Code &= ":" & CInt(Laenge)
+        Return Code
+    End Function
+
+#End Region
+
+#Region "Excel-Tabellen"
+
+    ''' <summary>
+    ''' A cell of a sheet read as text ("" when empty, nDefault when it cannot be read).
+    ''' </summary>
+    Private Function DataRange2String(nValue As Object, nDefault As String) As String
+        Try
+            If nValue Is Nothing OrElse IsDBNull(nValue) Then Return ""
+            Return nValue.ToString.Trim
+        Catch ex As Exception
+            Return nDefault
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' A cell of a sheet read as number, in either notation; nDefault for anything else.
+    ''' </summary>
+    Private Function DataRange2Double(nValue As Object, nDefault As Double) As Double
+        If nValue Is Nothing OrElse IsDBNull(nValue) Then Return nDefault
+        If TypeOf nValue Is Double OrElse TypeOf nValue Is Decimal OrElse TypeOf nValue Is Integer Then Return CDbl(nValue)
+        Dim Text As String = nValue.ToString.Trim
+        If Text = "" Then Return nDefault
+        Dim Wert As Double
+        If Double.TryParse(Text, Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, Wert) Then Return Wert
+        If Double.TryParse(Text, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Wert) Then Return Wert
+        Return nDefault
+    End Function
+
+    ''' <summary>
+    ''' A text of a sheet as HTML for the long-text view: markup characters escaped, line ends as
+    ''' line breaks.
+    ''' </summary>
+    Private Function DataRange2Html(nText As String) As String
+        Return StringSonderZeichen(If(nText, "")).Replace(vbCrLf, "<br/>").Replace(vbLf, "<br/>").Replace(vbCr, "<br/>")
+    End Function
+
+    ''' <summary>
+    ''' The basic details of an Excel bill of quantities: its kind ("EXCEL" and the file type),
+    ''' its name (the file name) and its date (last change, yyyy-MM-dd).
+    ''' </summary>
+    Private Sub EXCEL_AttributeBasis(nFile As String, ByRef nType As String, ByRef nName As String, ByRef nDate As String)
+        nType = "EXCEL " & Path.GetExtension(nFile).TrimStart("."c).ToLower
+        nName = Path.GetFileNameWithoutExtension(nFile)
+        nDate = If(File.Exists(nFile), File.GetLastWriteTime(nFile).ToString("yyyy-MM-dd"), "")
+    End Sub
+
+#End Region
+
+#Region "Baum, Summen, Texte"
+
+    ''' <summary>
+    ''' Hides the pickers of the mapping tab (outline numbers, columns, functions).
+    ''' </summary>
+    Private Sub Ausblenden()
+        OZgridP.Visible = False
+        OZspaltenP.Visible = False
+        OZfunctionsP.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Sums the prices in column nColumn up the AVA tree: each item's price is its unit price
+    ''' times its quantity (LV quantity with nLV, else the quantity from Allplan), rounded to two
+    ''' places; each chapter and the root get the sum of the items below them.
+    ''' </summary>
+    Private Sub AVACalcTotal(nLV As Boolean, nColumn As String)
+        Dim Menge As String = If(nLV, "UnitQuantityLV", "UnitQuantityRevit")
+        If AVAgrid.Rows.Count > 0 AndAlso AVAgrid.Cols.Count > 0 Then
+            With AVAgrid
+                .BeginUpdate()
+                Dim Summen As New Dictionary(Of Integer, Decimal)
+                For r As Integer = .Rows.Count - 1 To 0 Step -1
+                    Dim Typ As String = .Cells(r, "Type").Text.ToLower
+                    Dim Ebene As Integer = .Rows(r).Level
+                    If Typ = "item" OrElse Typ = "markupitem" Then
+                        Dim Preis As Decimal = 0
+                        If .Cells(r, "ItemProvis").Text <> "1" Then Preis = Math.Round(CDec(Val(.Cells(r, "UnitPrice").Value)) * CDec(Val(.Cells(r, Menge).Value)), 2, MidpointRounding.AwayFromZero)
+                        .Cells(r, nColumn).Value = Preis
+                        For Each k As Integer In Summen.Keys.ToList
+                            If k < Ebene Then Summen(k) += Preis
+                        Next
+                        For k As Integer = 0 To Ebene - 1
+                            If Not Summen.ContainsKey(k) Then Summen(k) = Preis
+                        Next
+                    ElseIf Typ = "title" OrElse Typ = "root" Then
+                        .Cells(r, nColumn).Value = If(Summen.ContainsKey(Ebene), Summen(Ebene), 0D)
+                        Summen.Remove(Ebene)
+                    End If
+                Next
+                .EndUpdate()
+            End With
+        ElseIf AVAdb IsNot Nothing AndAlso AVAdb.Columns.Contains(nColumn) Then
+            Dim Gesamt As Double = 0
+            For Each Zeile As DataRow In AVAdb.Rows
+                Dim Typ As String = Zeile("Type").ToString.ToLower
+                If Typ = "item" OrElse Typ = "markupitem" Then
+                    Zeile(nColumn) = Math.Round(CDbl(Zeile("UnitPrice")) * CDbl(Zeile(Menge)), 2, MidpointRounding.AwayFromZero)
+                    Gesamt += CDbl(Zeile(nColumn))
+                End If
+            Next
+            For Each Zeile As DataRow In AVAdb.Rows
+                Dim Typ As String = Zeile("Type").ToString.ToLower
+                If Typ = "title" Then
+                    Dim Summe As Double = 0
+                    Dim Pfad As String = Zeile("FullWBS").ToString & AVAtrennerNormal
+                    For Each Kind As DataRow In AVAdb.Rows
+                        Dim KTyp As String = Kind("Type").ToString.ToLower
+                        If (KTyp = "item" OrElse KTyp = "markupitem") AndAlso Kind("FullWBS").ToString.StartsWith(Pfad) Then Summe += CDbl(Kind(nColumn))
+                    Next
+                    Zeile(nColumn) = Summe
+                ElseIf Typ = "root" Then
+                    Zeile(nColumn) = Gesamt
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the indicator columns of the AVA tree, the differences between the quantities and
+    ''' prices from Allplan and those of the bill of quantities, and shows them when the
+    ''' indicators are switched on.
+    ''' </summary>
+    Private Sub AVAIndikatoren()
+        If AVAgrid.Cols.Count = 0 Then Exit Sub
+        With AVAgrid
+            .BeginUpdate()
+            For r As Integer = 0 To .Rows.Count - 1
+                .Cells(r, "UnitQuantityDif").Value = CDec(Val(.Cells(r, "UnitQuantityRevit").Value)) - CDec(Val(.Cells(r, "UnitQuantityLV").Value))
+                .Cells(r, "PriceDif").Value = CDec(Val(.Cells(r, "PriceRevit").Value)) - CDec(Val(.Cells(r, "PriceLV").Value))
+            Next
+            .EndUpdate()
+        End With
+        IndikatorenTrueFalse()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the quantity details of the current row of the AVA tree in the quantity grid and its
+    ''' long text in the long-text view.
+    ''' </summary>
+    Private Sub AvaRowChange()
+        If AVAgrid.CurRow Is Nothing Then Exit Sub
+        Dim Wbs As String = AVAgrid.Cells(AVAgrid.CurRow.Index, "WBSzeroFalse").Text
+        Dim Quelle As BindingSource = TryCast(MengeAVA.DataSource, BindingSource)
+        If Quelle IsNot Nothing Then Quelle.Filter = "([b6] = '" & Wbs.Replace("'", "''") & "')"
+        If AVALangtext.Visible Then LangtextShow(AVAgrid, AVALangtext)
+    End Sub
+
+    ''' <summary>
+    ''' Switches the lower AVA panel between its tabs: A_TAB11 the quantities, A_TAB12 the long
+    ''' text.
+    ''' </summary>
+    Private Sub A_TAB_ToDo2(nTab As String)
+        Dim Langtext As Boolean = nTab = "A_TAB12"
+        A_TAB11.BackColor = If(Langtext, SystemColors.Control, SystemColors.Highlight)
+        A_TAB11.ForeColor = If(Langtext, SystemColors.ControlText, SystemColors.HighlightText)
+        A_TAB12.BackColor = If(Langtext, SystemColors.Highlight, SystemColors.Control)
+        A_TAB12.ForeColor = If(Langtext, SystemColors.HighlightText, SystemColors.ControlText)
+        MengeAVA.Visible = Not Langtext
+        AVALangtext.Visible = Langtext
+        If Langtext Then LangtextShow(AVAgrid, AVALangtext)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the long text (TextLongXML) of the grid's current row in the browser, with the
+    ''' search term (htmlReplace) marked.
+    ''' </summary>
+    Private Sub LangtextShow(nGrid As iGrid, nBrowser As WebBrowser)
+        Dim Html As String = ""
+        If nGrid.CurRow IsNot Nothing Then
+            Dim r As Integer = nGrid.CurRow.Index
+            Html = "<b>" & StringSonderZeichen(nGrid.Cells(r, "TextShortTXT").Text) & "</b><br/>" & nGrid.Cells(r, "TextLongXML").Text
+            If htmlReplace IsNot Nothing AndAlso htmlReplace.Trim <> "" Then
+                Html = System.Text.RegularExpressions.Regex.Replace(Html, "(?<=>[^<]*)(" & System.Text.RegularExpressions.Regex.Escape(htmlReplace.Trim) & ")", "<span style=""background:yellow"">$1</span>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            End If
+        End If
+        nBrowser.DocumentText = "<html><body style=""font-family:Arial;font-size:9pt"">" & Html & "</body></html>"
+    End Sub
+
+    ''' <summary>
+    ''' The outline of a row of an AVA tree: its parents' numbers and short texts, one line each,
+    ''' outermost first, then the row itself. nColumn StructureZeroTrue gives the numbers with
+    ''' leading zeros, anything else without.
+    ''' </summary>
+    Private Function AVAGrid_TooltipText(nGrid As iGrid, nRow As Integer, nColumn As String) As String
+        If nRow < 0 OrElse nRow >= nGrid.Rows.Count Then Return ""
+        Dim Nummer As String = If(nColumn.ToLower = "structurezerotrue", "WBSzeroTrue", "WBSzeroFalse")
+        Dim Zeilen As New List(Of String)
+        Dim Ebene As Integer = nGrid.Rows(nRow).Level
+        Zeilen.Add(nGrid.Cells(nRow, Nummer).Text & "  " & nGrid.Cells(nRow, "TextShortTXT").Text)
+        For r As Integer = nRow - 1 To 0 Step -1
+            If nGrid.Rows(r).Level < Ebene Then
+                Ebene = nGrid.Rows(r).Level
+                Zeilen.Insert(0, nGrid.Cells(r, Nummer).Text & "  " & nGrid.Cells(r, "TextShortTXT").Text)
+            End If
+        Next
+        Return String.Join(vbNewLine, Zeilen).Trim
+    End Function
+
+    ''' <summary>
+    ''' Lays out an iGrid as Form_Tabelle does for its table.
+    ''' </summary>
+    Private Sub Layout_Tabelle(nMultiselect As Boolean, nTabelle As iGrid)
+        Using Tabelle As New Form_Tabelle
+            Tabelle.Layout_Tabelle(nMultiselect, nTabelle)
+        End Using
+    End Sub
+
+#End Region
+
+#Region "Export"
+
+    ''' <summary>
+    ''' Writes the export settings a GAEB bill of quantities starts with into EXPORT.ini, for each
+    ''' export type that has none yet: its numbering mask, the sheet step and no empty titles.
+    ''' </summary>
+    Private Sub GAEB_ExportDef(nOZMaske As String)
+        For Each Typ As String In {"DA11", "DA11S", "DA12", "X31", "NEVARIS", "XLSxml", "CSV"}
+            If EXPOini.WertLesen(Typ, "OZMask", "", 1024) = "" Then EXPOini.WertSchreiben(Typ, "OZMask", nOZMaske)
+            If EXPOini.WertLesen(Typ, "SheetStep", "", 1024) = "" Then EXPOini.WertSchreiben(Typ, "SheetStep", "10")
+            If EXPOini.WertLesen(Typ, "FillEmptyTitle", "", 1024) = "" Then EXPOini.WertSchreiben(Typ, "FillEmptyTitle", "0")
+            If EXPOini.WertLesen(Typ, "AddToLV", "", 1024) = "" Then EXPOini.WertSchreiben(Typ, "AddToLV", "NO")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The same for an ÖNORM bill of quantities, with the ÖNORM version it was read in.
+    ''' </summary>
+    Private Sub ONORM_ExportDef(nVersion As String, nOZMaske As String)
+        For Each Typ As String In {"ONupdate", "ONava", "XLSxml", "CSV"}
+            If EXPOini.WertLesen(Typ, "Version", "", 1024) = "" Then EXPOini.WertSchreiben(Typ, "Version", nVersion)
+            If EXPOini.WertLesen(Typ, "OZMask", "", 1024) = "" Then EXPOini.WertSchreiben(Typ, "OZMask", nOZMaske)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The number of the quantity sheet line for a GAEB quantity take-off: sheet (5 digits),
+    ''' line (2 digits) and letter. nStep 0 continues on the current sheet, a step moves to the
+    ''' sheet that many numbers further on; a full sheet (99 lines) continues with the next letter.
+    ''' </summary>
+    Private Function GAEB_BlattNr(nStep As Integer) As String
+        If nStep > 0 AndAlso expIndex > -1 Then
+            expZeile += nStep
+            expIndex = -1
+            expBuchstabe = 65
+        End If
+        expIndex += 1
+        If expIndex > 99 Then
+            expIndex = 1
+            expBuchstabe += 1
+        End If
+        Return Format(expZeile, "00000") & Format(expIndex, "00") & Chr(expBuchstabe)
+    End Function
+
+    ''' <summary>
+    ''' A text broken into lines of at most nWidth characters at blanks (longer words are cut);
+    ''' the lines are entries 1 and on, entry 0 is empty.
+    ''' </summary>
+    Private Function GAEB_InfoZeile(nText As String, nWidth As Integer) As Array
+        Dim Zeilen As New List(Of String) From {""}
+        Dim Zeile As String = ""
+        For Each Wort As String In If(nText, "").Replace(vbCrLf, " ").Replace(vbLf, " ").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim w As String = Wort
+            Do While w.Length > nWidth
+                If Zeile <> "" Then Zeilen.Add(Zeile) : Zeile = ""
+                Zeilen.Add(w.Substring(0, nWidth))
+                w = w.Substring(nWidth)
+            Loop
+            If Zeile = "" Then
+                Zeile = w
+            ElseIf Zeile.Length + 1 + w.Length <= nWidth Then
+                Zeile &= " " & w
+            Else
+                Zeilen.Add(Zeile)
+                Zeile = w
+            End If
+        Next
+        If Zeile <> "" Then Zeilen.Add(Zeile)
+        Return Zeilen.ToArray
+    End Function
+
+    ''' <summary>
+    ''' The quantity lines of an item for the GAEB X31 export: for row nRow of the AVA tree, its
+    ''' quantity details (one per element) as QtyDetermItem elements, written before the item
+    ''' (nBefore) as comment or after it as quantity list; "" when the item has none. nAll also
+    ''' lists details without quantity.
+    ''' </summary>
+    Private Function GAEB_getItemList(nBefore As Boolean, nRow As Integer, nAll As Boolean) As String
+        If tabMenge Is Nothing OrElse Not tabMenge.Columns.Contains("b6") Then Return ""
+        Dim Wbs As String = AVAgrid.Cells(nRow, "WBSzeroFalse").Text
+        Dim Zeilen() As DataRow = tabMenge.Select("[b6] = '" & Wbs.Replace("'", "''") & "'")
+        If Zeilen.Length = 0 Then Return ""
+        Dim sb As New System.Text.StringBuilder
+        If nBefore Then
+            sb.Append("<!-- " & StringSonderZeichen(AVAgrid.Cells(nRow, "TextShortTXT").Text).Replace("--", "-") & ": " & Zeilen.Length & " -->")
+            Return sb.ToString
+        End If
+        sb.AppendLine("<QtyDeterm>")
+        For Each Zeile As DataRow In Zeilen
+            Dim Menge As Double = If(tabMenge.Columns.Contains("b13"), Val(Zeile("b13").ToString.Replace(",", ".")), 0)
+            If Menge = 0 AndAlso Not nAll Then Continue For
+            sb.AppendLine("<QtyDetermItem><ID>" & StringSonderZeichen(If(tabMenge.Columns.Contains("b4"), Zeile("b4").ToString, "")) & "</ID><Qty>" & Menge.ToString("0.000", Globalization.CultureInfo.InvariantCulture) & "</Qty></QtyDetermItem>")
+        Next
+        sb.Append("</QtyDeterm>")
+        Return sb.ToString
+    End Function
+
+    Private Sub G_GAEB_Click(sender As Object, e As EventArgs)
+        AVAexportieren(CType(sender, ToolStripItem).Name)
+    End Sub
+
+    Private Sub G_EXCEL_Click(sender As Object, e As EventArgs)
+        AVAexportieren(CType(sender, ToolStripItem).Name)
+    End Sub
+
+    Private Sub G_ONORM_Click(sender As Object, e As EventArgs)
+        AVAexportieren(CType(sender, ToolStripItem).Name)
+    End Sub
+
+    ''' <summary>
+    ''' An export of the open bill of quantities: the export type's options (Form_GAEBexport, which
+    ''' writes them to EXPORT.ini), the file to write, then the exporter of the type.
+    ''' </summary>
+    Private Sub AVAexportieren(nTyp As String)
+        Fokus.Focus()
+        Using Optionen As New Form_GAEBexport
+            If Not Optionen.Initialize(EXPOini.Pfad, nTyp, AVAattribute, AVAprj, AVAlv) Then Exit Sub
+            If Optionen.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim Modus As Integer = CInt(Val("" & Optionen.ButOk.Tag))
+
+            Dim Endung As String
+            Select Case nTyp
+                Case "DA11" : Endung = "d11"
+                Case "DA11S" : Endung = "d11s"
+                Case "DA12" : Endung = "d12"
+                Case "X31" : Endung = "x31"
+                Case "NEVARIS" : Endung = "xlsx"
+                Case "XLSxml" : Endung = "xml"
+                Case "CSV" : Endung = "csv"
+                Case "ONupdate" : Endung = "onlv"
+                Case Else : Endung = "xml"
+            End Select
+            Dim Datei As String
+            Using Dialog As New SaveFileDialog
+                Dialog.Filter = nTyp & " (*." & Endung & ")|*." & Endung
+                Dialog.FileName = AVAlv & "." & Endung
+                If Directory.Exists(AVAaktordner) Then Dialog.InitialDirectory = AVAaktordner
+                If Dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                Datei = Dialog.FileName
+            End Using
+
+            Dim Schluessel() As String = {"", "SheetNumber", "OnlyTotals", "NameProject", "NameBOQ", "NameFilter", "FunctionFilter", "FunctionFormula", "ValueFormula", "Comment", "CommentRow", "DelimiterPoint", "DelimiterSeparator", "", "", "FillEmptyTitle", "ZeroQuantities"}
+            Dim Check(Schluessel.Length - 1) As Boolean
+            Dim Infos(Schluessel.Length - 1) As String
+            For i As Integer = 0 To Schluessel.Length - 1
+                Infos(i) = ""
+                If Schluessel(i) = "" Then Continue For
+                Check(i) = EXPOini.WertLesen(nTyp, Schluessel(i), "0", 1024) = "1"
+                Infos(i) = EXPOini.WertLesen(nTyp, Schluessel(i) & "_Text", "", 1024)
+            Next
+            Check(1) = True
+
+            Select Case nTyp
+                Case "DA11", "DA11S" : GAEB_EXPda11(Datei, Endung, nTyp, Check, Infos, "", Modus)
+                Case "DA12" : GAEB_EXPda12(Datei, Endung, nTyp, Check, Infos, "", Modus)
+                Case "X31" : GAEB_EXPx31(Datei, Endung, nTyp, Check, Infos, "", Modus)
+                Case "NEVARIS" : GAEB_EXPnevaris(Datei, Endung, nTyp, Check, Infos, "", Modus)
+                Case "XLSxml" : EXP_xlsxml(Datei, Endung, nTyp, Check, Infos, "", Modus)
+                Case "CSV" : EXP_csv(Datei, Endung, nTyp, Check, Infos, "", Modus)
+                Case "ONupdate" : ONORM_EXPdaUpdate(Datei, Endung, nTyp)
+                Case Else : ONORM_EXPava(Datei, False, "")
+            End Select
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Extracts the entry nEntry of the zip file nZip into nFolder, under nTarget when given,
+    ''' replacing a file of that name. False when the zip or the entry is missing.
+    ''' </summary>
+    Private Function UnZippen(nZip As String, nEntry As String, nTarget As String, nFolder As String) As Boolean
+        Try
+            If Not File.Exists(nZip) Then Return False
+            Using Archiv As IO.Compression.ZipArchive = IO.Compression.ZipFile.OpenRead(nZip)
+                For Each Eintrag As IO.Compression.ZipArchiveEntry In Archiv.Entries
+                    If String.Equals(Eintrag.Name, nEntry, StringComparison.OrdinalIgnoreCase) Then
+                        Dim Ziel As String = nFolder & "\" & If(nTarget = "", Eintrag.Name, nTarget)
+                        If File.Exists(Ziel) Then File.Delete(Ziel)
+                        Using Quelle As Stream = Eintrag.Open(), Aus As FileStream = File.Create(Ziel)
+                            Quelle.CopyTo(Aus)
+                        End Using
+                        Return True
+                    End If
+                Next
+            End Using
+        Catch ex As Exception
+        End Try
+        Return False
+    End Function
+
+#End Region
+
+End Class

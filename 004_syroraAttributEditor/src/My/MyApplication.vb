@@ -1,0 +1,28 @@
+' The application settings of the Windows Forms application model (what Visual Studio keeps in
+' Application.myapp): Form_Main, through its default instance My.Forms.Form_Main, is the startup
+' form, and the program ends when it closes.
+'
+' Allplan starts the editor with the export file of its report as first argument, the Allplan
+' version as an optional second one, and its folders in the environment or csp.ini; see
+' StartEinstellungen (Modul_Allgemein.5.vb).
+Namespace My
+
+    Partial Friend Class MyApplication
+
+        <Global.System.Diagnostics.DebuggerStepThrough()>
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = False
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        <Global.System.Diagnostics.DebuggerStepThrough()>
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.syrora.AttributEditor.My.Forms.Form_Main
+        End Sub
+
+    End Class
+
+End Namespace
