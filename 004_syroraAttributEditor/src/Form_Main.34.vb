@@ -295,7 +295,7 @@ Partial Public Class Form_Main
         On Error Resume Next
         If File.Exists(nPath & "\MAPPING.ini") = False Then Exit Sub
         Dim MappingInhalt As String = File.ReadAllText(nPath & "\MAPPING.ini", System.Text.Encoding.Unicode)
-        ' InStr compare mode 1 is a text comparison, so the check ignores case, as the Replace
+        ' InStr compares as text, so the check ignores case, as the Replace
         ' below does; a file already migrated is neither rewritten nor backed up again.
         If InStr(MappingInhalt, ".GAEB=", CompareMethod.Text) > 0 Then
             For x0 As Integer = 1 To MaxMappingZeilen

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ' The start of the main window and the helpers its layout code calls: locking the window while a
-' job runs (FormSperren/FormFrei), the cover used while the layout is rebuilt (FormRefresh), the
+' job runs (FormSperren/FormFrei), laying the window out (FormRefresh, also on a new size), the
 ' tab strip, the header buttons of the column trees, the help menu, the object selector and the
 ' tree of Allplan attributes, the current row, and keeping the filter, footer and SUB grids in
 ' step with the attribute table (SpaltenAktualisieren, FussRechnen, Filtern).
@@ -31,7 +31,7 @@ Partial Public Class Form_Main
         SchriftSize = 1
         ColActArray = New List(Of ColAct)
 
-        StartEinstellungen(My.Application.CommandLineArgs.ToArray)
+        StartEinstellungen(StartArgumente)
 
         FormSplash = New Form_Splash
         FormSplash.Zeigen(SprachInfo(31) & " ...")
@@ -71,14 +71,6 @@ Partial Public Class Form_Main
         FormFrei()
         Me.Visible = True
         FormSplash.Hide()
-        If Environment.GetEnvironmentVariable("SYRORA_DEBUGLAYOUT") = "1" Then DebugLayout(Me, 0)
-    End Sub
-    Private Sub DebugLayout(c As Control, n As Integer)
-        If n > 3 Then Exit Sub
-        For Each k As Control In c.Controls
-            If k.Visible Then Console.WriteLine(New String(" "c, n * 2) & k.Name & " " & k.Bounds.ToString & " dock=" & k.Dock.ToString)
-            DebugLayout(k, n + 1)
-        Next
     End Sub
 
     ''' <summary>

@@ -117,6 +117,11 @@ Partial Module Modul_Allgemein
 #Region "Start"
 
     ''' <summary>
+    ''' The command line the program was started with (set by My.Application at its start).
+    ''' </summary>
+    Public StartArgumente() As String = {}
+
+    ''' <summary>
     ''' Takes what Allplan hands the editor when it starts it, and sets the globals the start
     ''' needs before ProgramFolders2:
     ''' - the command line: the export file (.obj, or .objx in UTF-16), then optionally the
@@ -612,22 +617,18 @@ Partial Module Modul_Allgemein
     End Function
 
     ''' <summary>
-    ''' The licence texts' cipher, the scheme of Form_Licence's StringCryptSimple: each character
-    ''' XOR the key's character in turn, as two hex digits; nEncode False reads such hex text back.
+    ''' Reads a licence text written in the scheme of Form_Licence's StringCryptSimple: two hex
+    ''' digits per character, each XOR the key's character in turn. The editor only reads such
+    ''' texts (every caller passes nEncode False); writing one is not its business.
     ''' </summary>
     Public Function LicCryptSimple(nString As String, nKey As String, nEncode As Boolean) As String
+        If nEncode Then Throw New NotSupportedException("LicCryptSimple only reads licence texts.")
         If nString Is Nothing OrElse nKey Is Nothing OrElse nKey = "" Then Return ""
         Dim sb As New System.Text.StringBuilder
         Try
-            If nEncode Then
-                For i As Integer = 0 To nString.Length - 1
-                    sb.Append((AscW(nString(i)) Xor AscW(nKey(i Mod nKey.Length))).ToString("X2"))
-                Next
-            Else
-                For i As Integer = 0 To nString.Length \ 2 - 1
-                    sb.Append(ChrW(Convert.ToInt32(nString.Substring(i * 2, 2), 16) Xor AscW(nKey(i Mod nKey.Length))))
-                Next
-            End If
+            For i As Integer = 0 To nString.Length \ 2 - 1
+                sb.Append(ChrW(Convert.ToInt32(nString.Substring(i * 2, 2), 16) Xor AscW(nKey(i Mod nKey.Length))))
+            Next
         Catch ex As Exception
             Return ""
         End Try
@@ -635,7 +636,7 @@ Partial Module Modul_Allgemein
     End Function
 
     ''' <summary>
-    ''' The cipher of the licence code the Allplan Austria edition is given; the same scheme as
+    ''' Reads the licence code the Allplan Austria edition is given; the same scheme as
     ''' LicCryptSimple.
     ''' </summary>
     Public Function LicCrypt(nString As String, nKey As String, nEncode As Boolean) As String

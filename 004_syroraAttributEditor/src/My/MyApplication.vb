@@ -4,7 +4,9 @@
 '
 ' Allplan starts the editor with the export file of its report as first argument, the Allplan
 ' version as an optional second one, and its folders in the environment or csp.ini; see
-' StartEinstellungen (Modul_Allgemein.5.vb).
+' StartEinstellungen (Modul_Allgemein.5.vb). The tests reach the start's globals.
+<Assembly: Global.System.Runtime.CompilerServices.InternalsVisibleTo("syrora.Tests")>
+
 Namespace My
 
     Partial Friend Class MyApplication
@@ -17,6 +19,14 @@ Namespace My
             Me.SaveMySettingsOnExit = False
             Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
         End Sub
+
+        ''' <summary>
+        ''' Keeps the command line for the start of the main window.
+        ''' </summary>
+        Protected Overrides Function OnStartup(eventArgs As Global.Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) As Boolean
+            Global.syrora.AttributEditor.Modul_Allgemein.StartArgumente = eventArgs.CommandLine.ToArray
+            Return MyBase.OnStartup(eventArgs)
+        End Function
 
         <Global.System.Diagnostics.DebuggerStepThrough()>
         Protected Overrides Sub OnCreateMainForm()
