@@ -162,10 +162,30 @@ Partial Public Class Form_Main
         End If
         Me.PerformLayout()
         Me.Refresh()
+        FensterSpeichern()
         Try
             Me.Opacity = 1
         Catch ex As Exception
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the window's place and panel sizes in the user INI ([Program]) for FormInit to
+    ''' restore: Width, Height, Left, Top, Panel1 (the left panel's width, negative while it is
+    ''' closed), Panel2 (left upper panel), Panel3 (right lower panel), Panel4 (lower AVA panel).
+    ''' Only a shown, normal window is kept: FormInit hides the window while it lays it out, so
+    ''' that no half-made state is written.
+    ''' </summary>
+    Private Sub FensterSpeichern()
+        If Not Me.Visible OrElse Me.WindowState <> FormWindowState.Normal OrElse Ini_USER Is Nothing Then Exit Sub
+        Ini_USER.WertSchreiben("Program", "Width", Me.Width.ToString)
+        Ini_USER.WertSchreiben("Program", "Height", Me.Height.ToString)
+        Ini_USER.WertSchreiben("Program", "Left", Me.Left.ToString)
+        Ini_USER.WertSchreiben("Program", "Top", Me.Top.ToString)
+        Ini_USER.WertSchreiben("Program", "Panel1", If(If(But_PanelOnOff.Tag, "").ToString = "zu", "-", "") & PanelLinks.Width)
+        Ini_USER.WertSchreiben("Program", "Panel2", PanelLinksOben.Height.ToString)
+        Ini_USER.WertSchreiben("Program", "Panel3", PanelRechtsUnten.Height.ToString)
+        Ini_USER.WertSchreiben("Program", "Panel4", G_Bottom.Height.ToString)
     End Sub
 
     ''' <summary>
