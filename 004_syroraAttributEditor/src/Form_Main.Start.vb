@@ -144,6 +144,14 @@ Partial Public Class Form_Main
         Catch ex As Exception
         End Try
         If Not nFertig Then Exit Sub
+        ' A window larger than the screen it is on is fitted into it, as Windows does with any
+        ' window (Mono does not, and its larger font makes the designed window wider).
+        Dim Schirm As Rectangle = Screen.FromControl(Me).WorkingArea
+        If Me.WindowState = FormWindowState.Normal AndAlso (Me.Width > Schirm.Width OrElse Me.Height > Schirm.Height) Then
+            Dim Breite As Integer = Math.Min(Me.Width, Schirm.Width)
+            Dim Hoehe As Integer = Math.Min(Me.Height, Schirm.Height)
+            Me.SetBounds(Math.Max(Schirm.Left, Math.Min(Me.Left, Schirm.Right - Breite)), Math.Max(Schirm.Top, Math.Min(Me.Top, Schirm.Bottom - Hoehe)), Breite, Hoehe)
+        End If
         Dim Flaeche As Rectangle = Me.ClientRectangle
         pan_ModulTop.Left = 0
         pan_ModulTop.Top = 0
@@ -274,11 +282,17 @@ Partial Public Class Form_Main
     End Sub
 
     ''' <summary>
-    ''' Opens the help document whose path the menu entry carries.
+    ''' Opens the help document whose path the menu entry carries in the program the system has
+    ''' for it; where there is none, says so and names the document.
     ''' </summary>
     Private Sub HelpMenu_Click(sender As Object, e As EventArgs)
         Dim Datei As String = CType(sender, ToolStripItem).Tag.ToString
-        If File.Exists(Datei) Then Process.Start(Datei)
+        If Not File.Exists(Datei) Then Exit Sub
+        Try
+            Process.Start(Datei)
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & Datei, MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+        End Try
     End Sub
 
 #End Region
