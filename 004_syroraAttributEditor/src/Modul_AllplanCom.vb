@@ -19,21 +19,29 @@ Public Module Modul_AllplanCom
     End Function
 
     ''' <summary>
-    ''' Marks the element with component ID nID in Allplan, or with nID "" clears the marks.
-    ''' 1: done; -2: Allplan or its active project cannot be reached (nothing to mark in); -1:
-    ''' the element is not found, nErr then names it with nInfo1 and nInfo2.
+    ''' Marks the element with component ID nID in Allplan, or with nID "" clears the marks. As
+    ''' the Allplan bridge does, the drawing file named by the first four characters of the ID is
+    ''' loaded (background-active, attached to the file set first when it is not there) before
+    ''' the element is marked. 1: done; 0: Allplan cannot be reached (nErr); -2: Allplan runs
+    ''' without an open project; -1: the element is not found, nErr then names it with nInfo1
+    ''' and nInfo2.
     ''' </summary>
     Public Function SetAllplanSelect(nID As String, ByRef nErr As String, nInfo1 As String, nInfo2 As String) As Integer
         nErr = ""
         Dim App As NALLCOMSERVERLib.AllplApplication = Allplan(nErr)
-        If App Is Nothing Then Return -2
+        If App Is Nothing Then Return 0
         Try
             If App.ActiveProject Is Nothing Then Return -2
-            Dim Werkzeug = App.ActiveDocument.CadUtility
+        Catch ex As Exception
+            nErr = ex.Message
+            Return -2
+        End Try
+        Try
             If nID.Trim = "" Then
-                Werkzeug.ResetMark()
+                App.ActiveDocument.CadUtility.ResetMark()
             Else
-                Werkzeug.FindAndMarkElementsByComponentID(nID.Trim)
+                DateiLaden(App, nID.Trim)
+                App.ActiveDocument.CadUtility.FindAndMarkElementsByComponentID(nID.Trim, True)
             End If
             App.RefreshViews()
             Return 1
@@ -44,8 +52,10 @@ Public Module Modul_AllplanCom
     End Function
 
     ''' <summary>
-    ''' Hands the attribute file nFile (allpl.xac: component ID, attribute and value per line) to
-    ''' Allplan's attribute import. 1: sent; 0: Allplan cannot be reached or refused it (nErr).
+    ''' Hands the attribute file nFile (allpl.xac: the ID key and the attribute name, then
+    ''' component ID and value per line) to Allplan's attribute import, after loading the drawing
+    ''' files of its IDs as the Allplan bridge does. 1: sent; 0: Allplan cannot be reached or
+    ''' refused it (nErr).
     ''' </summary>
     Public Function SetAllplanValueString(nFile As String, ByRef nErr As String) As Integer
         nErr = ""
@@ -56,7 +66,10 @@ Public Module Modul_AllplanCom
         Dim App As NALLCOMSERVERLib.AllplApplication = Allplan(nErr)
         If App Is Nothing Then Return 0
         Try
-            App.ActiveDocument.CadUtility.AVAImport(nFile)
+            For Each Zeile As String In File.ReadAllLines(nFile, System.Text.Encoding.Default)
+                DateiLaden(App, Zeile.Trim)
+            Next
+            App.ActiveDocument.CadUtility.AVAImport(nFile, 0)
             App.RefreshViews()
             Return 1
         Catch ex As Exception
@@ -64,6 +77,29 @@ Public Module Modul_AllplanCom
             Return 0
         End Try
     End Function
+
+    ''' <summary>
+    ''' Loads the drawing file whose number starts nID ("0012..." is file 12) into the active file
+    ''' set: a file that is passive there becomes background-active, a file not there is attached
+    ''' first. IDs without a file number (not numeric, "0000") load nothing.
+    ''' </summary>
+    Private Sub DateiLaden(App As NALLCOMSERVERLib.AllplApplication, nID As String)
+        If nID.Length < 4 OrElse Left(nID, 4) = "0000" OrElse Not IsNumeric(Left(nID, 4)) Then Exit Sub
+        Dim Nummer As Integer = CInt(Left(nID, 4))
+        Dim Satz As NALLCOMSERVERLib.AllplFileSet = App.ActiveProject.ActiveFileSet
+        For Each Datei As NALLCOMSERVERLib.AllplFile In Satz
+            If Datei.Number = Nummer Then
+                If Datei.SelectedState = NALLCOMSERVERLib.AllSelectionState.AllPassive Then
+                    Satz.SetBackgroundActive(Nummer)
+                    App.ApplyProject()
+                End If
+                Exit Sub
+            End If
+        Next
+        Satz.Attach(Nummer)
+        Satz.SetBackgroundActive(Nummer)
+        App.ApplyProject()
+    End Sub
 
     ''' <summary>
     ''' The number of Allplan's active project, -1 when Allplan cannot be reached or the number is

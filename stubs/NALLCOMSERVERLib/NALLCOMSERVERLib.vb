@@ -13,7 +13,8 @@
 '     </project>
 '   </allplan>
 ' Only elements of files open in the document (active or background-active at the last ApplyProject)
-' can be found. Each call that changes something is appended to <data file without extension>.journal.
+' can be found. Each call that changes something is appended to <data file without extension>.journal;
+' each file handed to AVAImport is kept beside it as <data file without extension>.import<n> (n = 1, 2 ...).
 Imports System.Globalization
 Imports System.IO
 
@@ -29,14 +30,14 @@ End Enum
 Friend Module StandIn
     Friend DataFile As String, Prj As XElement, ActiveSet As Integer, PendingSet As Integer = -1
     Friend Sets As New Dictionary(Of Integer, AllplFileSet)
-    Friend Open As New HashSet(Of Integer), Marked As New List(Of String)
+    Friend Open As New HashSet(Of Integer), Marked As New List(Of String), ImportCount As Integer
 
     Friend Sub Load()
         Dim f = Environment.GetEnvironmentVariable("ALLPLAN_STANDIN")
         If f = "" OrElse Not File.Exists(f) Then Throw New Runtime.InteropServices.COMException("Allplan is not running", &H800401E3)
         If f = DataFile Then Return
         Prj = XDocument.Load(f).Root.Element("project")
-        DataFile = f : Sets.Clear() : Marked.Clear() : ActiveSet = 0 : PendingSet = -1
+        DataFile = f : Sets.Clear() : Marked.Clear() : ActiveSet = 0 : PendingSet = -1 : ImportCount = 0
         If Prj Is Nothing Then Return
         For Each s In Prj.Elements("fileset")
             Dim fs As New AllplFileSet With {.Number = CInt(s.@number)}
@@ -181,6 +182,8 @@ Public Class CadUtility
     Public Sub AVAImport(file As String, Optional mode As Integer = 0)
         If Not IO.File.Exists(file) Then Throw New FileNotFoundException(file)
         Journal("AVAImport", file, mode)
+        ImportCount += 1
+        IO.File.Copy(file, Path.ChangeExtension(DataFile, ".import" & ImportCount), True)
     End Sub
     Public Sub ChangeActiveViewClipping(xmin As Double, ymin As Double, zmin As Double, xmax As Double, ymax As Double, zmax As Double)
         Journal("ChangeActiveViewClipping", xmin, ymin, zmin, xmax, ymax, zmax)

@@ -1,0 +1,159 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports syrora.AttributEditor
+
+' Issue 7 (jobs 15 to 18): editing the attribute table and talking to Allplan, run from the editor's start
+' on a copy of the sample Allplan folder (as EditorStartTests), with the Allplan stand-in's data file
+' (ALLPLAN_STANDIN) holding the sample's elements: drawing file 12 is in the active file set but passive.
+' The buttons' events are raised on the buttons, so the handlers run as the program joins them; message
+' boxes are answered by a timer on the window's thread, which notes their texts.
+Public MustInherit Class AllplanUmgebung
+    Implements IDisposable
+
+    Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "allplan-" & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly DataFile As String = Path.Combine(Root, "allplan.xml")
+    Protected ReadOnly Temp As String = Path.Combine(Root, "temp")
+    Protected Fenster As Form_Main
+    Protected ReadOnly Meldungen As New List(Of String)
+    Private WithEvents Antworter As New Timer With {.Interval = 100}
+    Private Antwort As DialogResult = DialogResult.OK
+
+    Public Sub New()
+        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
+        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
+            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
+            File.Copy(Datei, Ziel)
+        Next
+        Directory.CreateDirectory(Temp)
+        Dim Elemente = File.ReadAllLines(Path.Combine(Root, "Export", "Beispiel.obj")).Skip(1).Where(Function(z) z.Length > 17 AndAlso Char.IsDigit(z(0))).
+            Select(Function(z) <element id=<%= z.Substring(0, 17) %> file=<%= CInt(z.Substring(0, 4)) %> nr=<%= CInt(z.Substring(10, 7)) %>/>)
+        Dim Daten = <allplan><project name="Beispiel" number="4711" path=<%= Root %>>
+                        <fileset number="3" active="true"><file number="12" state="AllPassive"/></fileset>
+                        <%= Elemente %>
+                    </project></allplan>
+        Daten.Save(DataFile)
+        Environment.SetEnvironmentVariable("ALLPLAN_STANDIN", DataFile)
+        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
+        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
+        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
+        Fenster = New Form_Main
+        Fenster.Show()
+        Modul_Allgemein.Folder_Temp = Temp
+        Antworter.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Antworter.Stop()
+        Fenster.Dispose()
+        Modul_Allgemein.App_Debug = False
+        Environment.SetEnvironmentVariable("ALLPLAN_STANDIN", Nothing)
+        Directory.Delete(Root, True)
+    End Sub
+
+    ' Answers every open message box with the given answer.
+    Protected Sub Antworten(nAntwort As DialogResult)
+        Antwort = nAntwort
+    End Sub
+
+    Private Sub Antworter_Tick(sender As Object, e As EventArgs) Handles Antworter.Tick
+        For Each Box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name.Contains("MessageBox")).ToList
+            Dim Text = Box.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(Box))).Where(Function(t) t IsNot Nothing).ToList
+            Meldungen.Add(String.Join(vbLf, Text))
+            Box.DialogResult = Antwort
+            Box.Close()
+        Next
+    End Sub
+
+    Protected Function Journal() As String()
+        Dim j = Path.ChangeExtension(DataFile, ".journal")
+        Return If(File.Exists(j), File.ReadAllLines(j), {})
+    End Function
+
+    ' Raises a control's event (e.g. "OnMouseDown") as a user's action would.
+    Protected Sub Ausloesen(nControl As Control, nMethode As String, nArgs As EventArgs)
+        nControl.GetType.GetMethod(nMethode, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {nArgs.GetType}, Nothing).Invoke(nControl, {nArgs})
+        Application.DoEvents()
+    End Sub
+
+    Protected Sub Klicken(nKnopf As Control, Optional nTaste As MouseButtons = MouseButtons.Left)
+        Ausloesen(nKnopf, "OnMouseDown", New MouseEventArgs(nTaste, 1, 2, 2, 0))
+    End Sub
+
+    ' The entries of the menu the last button showed.
+    Protected Function Menue() As ToolStripItemCollection
+        Return CType(GetType(Form_Main).GetField("SubMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fenster), ContextMenuStrip).Items
+    End Function
+
+    Protected Sub MenueKlicken(nTag As String)
+        Menue().Cast(Of ToolStripItem).Single(Function(i) If(i.Tag, "").ToString = nTag).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Protected ReadOnly Property Tabelle As DataGridView
+        Get
+            Return Fenster.DatagridViewAuswertung
+        End Get
+    End Property
+
+    Protected Function Zeile(nID As String) As DataRow
+        Return Modul_Allgemein.dt.Select("a1 = '" & nID & "'").Single()
+    End Function
+
+    Protected Function GridZeile(nID As String) As Integer
+        Return Tabelle.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("a1").Value.ToString = nID).Index
+    End Function
+
+    Protected Function Spalte(nKopf As String) As DataGridViewColumn
+        Return Tabelle.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = nKopf)
+    End Function
+End Class
+
+' Job 15: editing cells.
+<Collection("Editor")>
+Public Class AllplanEditTests
+    Inherits AllplanUmgebung
+
+    ' Opens the cell by a double click, types nText and ends the edit as leaving the cell does.
+    Private Sub Bearbeiten(nID As String, nKopf As String, nText As String)
+        Ausloesen(Tabelle, "OnCellDoubleClick", New DataGridViewCellEventArgs(Spalte(nKopf).Index, GridZeile(nID)))
+        Assert.True(Tabelle.IsCurrentCellInEditMode)
+        Tabelle.EditingControl.Text = nText
+        ' A refused value comes back as the old one; leaving the cell again keeps that.
+        If Not Tabelle.EndEdit() Then Assert.True(Tabelle.EndEdit())
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickEditsATextCellAndMarksItsRow()
+        Bearbeiten("0012RAU0000016803", "Bezeichnung", "Kochen")
+        Assert.Equal("Kochen", Zeile("0012RAU0000016803")(Spalte("Bezeichnung").Name))
+        Assert.Contains("," & Spalte("Bezeichnung").Name & ",", Zeile("0012RAU0000016803")("a0").ToString)
+        Assert.True(Tabelle.ReadOnly)
+    End Sub
+
+    <Fact>
+    Public Sub OnlyRealChangesOfEditableColumnsAreMarked()
+        Dim Gewerk = Spalte("Gewerk").Name, ID = "0012HWA0000016806"
+        ' Locked columns do not open.
+        Ausloesen(Tabelle, "OnCellDoubleClick", New DataGridViewCellEventArgs(Spalte("Objektname").Index, GridZeile(ID)))
+        Assert.False(Tabelle.IsCurrentCellInEditMode)
+        ' The trade's fixed list refuses other values; the old value is no change.
+        Bearbeiten(ID, "Gewerk", "Keller")
+        Bearbeiten(ID, "Bezeichnung", "Außenwand")
+        Assert.Equal("Rohbau", Zeile(ID)(Gewerk))
+        Assert.Equal(",", Zeile(ID)("a0"))
+        Bearbeiten(ID, "Gewerk", "Ausbau")
+        Assert.Equal("," & Gewerk & ",", Zeile(ID)("a0"))
+        ' The checkbox switches 1 → undefined (-1, Allplan 2024) → 0.
+        Ausloesen(Tabelle, "OnCellDoubleClick", New DataGridViewCellEventArgs(Spalte("Tragend").Index, GridZeile(ID)))
+        Assert.Equal(-1, CInt(Zeile(ID)(Spalte("Tragend").Name)))
+        Ausloesen(Tabelle, "OnCellDoubleClick", New DataGridViewCellEventArgs(Spalte("Tragend").Index, GridZeile(ID)))
+        Assert.Equal(0, CInt(Zeile(ID)(Spalte("Tragend").Name)))
+        Assert.Equal("," & Gewerk & "," & Spalte("Tragend").Name & ",", Zeile(ID)("a0"))
+        ' A mark is kept once; clearing takes it and its delete form.
+        Assert.Equal(",b7,", Modul_Allgemein.EditStringCheck(",b7,", "b7"))
+        Assert.Equal(",b5,", Modul_Allgemein.EditStringClear(",b7,b5,-b7-,", "b7"))
+    End Sub
+
+End Class
