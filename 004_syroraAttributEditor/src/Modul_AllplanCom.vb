@@ -292,7 +292,9 @@ Public Module Modul_AllplanCom
             For Each c As Char In Path.GetInvalidFileNameChars
                 Name = Name.Replace(c, "_"c)
             Next
-            Bild.Save(Ordner & "\" & Name & ".png", Imaging.ImageFormat.Png)
+            Using Datei As New FileStream(Ordner & "\" & Name & ".png", FileMode.Create)
+                Bild.Save(Datei, Imaging.ImageFormat.Png)
+            End Using
         End Using
     End Sub
 

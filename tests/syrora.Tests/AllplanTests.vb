@@ -157,3 +157,138 @@ Public Class AllplanEditTests
     End Sub
 
 End Class
+
+' Job 16: sending the edited values to Allplan (allpl.xac per edited column), deleting values.
+<Collection("Editor")>
+Public Class AllplanSendTests
+    Inherits AllplanUmgebung
+
+    ' The files Allplan's import received, in order.
+    Private Function Importe() As String()()
+        Return Enumerable.Range(1, 20).Select(Function(n) Path.ChangeExtension(DataFile, ".import" & n)).Where(Function(f) File.Exists(f)).Select(Function(f) File.ReadAllLines(f)).ToArray
+    End Function
+
+    ' Changes a cell as the program's own changes do (layer picker, checkbox): through the grid.
+    Private Sub Setzen(nID As String, nKopf As String, nWert As Object)
+        Tabelle.Item(Spalte(nKopf).Index, GridZeile(nID)).Value = nWert
+    End Sub
+
+    ' Runs a menu entry as SubMenu_Click receives it.
+    Private Sub Menuepunkt(nTag As String)
+        Dim Eintrag As New ToolStripMenuItem With {.Tag = nTag}
+        GetType(Form_Main).GetMethod("SubMenu_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Fenster, {Eintrag, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub SendHandsTheEditedColumnToAllplanAndClearsTheMarks()
+        Setzen("0012RAU0000016803", "Bezeichnung", "Kochen")
+        Klicken(Fenster.But_AllplanSenden)
+        Assert.Equal({"ResetMark()", "SetBackgroundActive(12)", "ApplyProject()", "AVAImport(" & Temp & "\allpl.xac, 0)"}, Journal())
+        Assert.Equal({"Allright_Bauteil_ID" & vbTab & "Bezeichnung", "0012RAU0000016803" & vbTab & "Kochen"}, Importe().Single())
+        Assert.Equal(",", Zeile("0012RAU0000016803")("a0"))
+        Assert.False(File.Exists(Path.Combine(Temp, "allpl.xac")))
+    End Sub
+
+    <Fact>
+    Public Sub EachTypeIsWrittenInAllplanForm()
+        Dim ID = "0012FEN0000016820"
+        Setzen(ID, "Bezeichnung", "")
+        Setzen(ID, "Gewerk", "Rohbau")
+        Setzen(ID, "Glasanteil", 12.5D)
+        Setzen(ID, "Einbaudatum", "06/30/2024")
+        Setzen(ID, "Tragend", 1)
+        Setzen(ID, "Tragend", -1)
+        Klicken(Fenster.But_AllplanSenden)
+        Assert.Equal({{"Bezeichnung", "<delete>"}, {"Gewerk", "Rohbau"}, {"Glasanteil", "12.5"}, {"Einbaudatum", "30.06.2024"}, {"Tragend", "<undefined>"}}.Cast(Of String).ToArray,
+                     Importe().SelectMany(Function(f) {f(0).Split(vbTab(0))(1), f(1).Split(vbTab(0))(1)}).ToArray)
+        Assert.True(Importe().All(Function(f) f.Length = 2 AndAlso f(1).StartsWith(ID & vbTab)))
+    End Sub
+
+    <Fact>
+    Public Sub TheSendMenuDeletesTheSelectedValueInAllplan()
+        Dim s = Spalte("Brandschutz"), ID = "0012TUE0000016815"
+        Tabelle.ClearSelection()
+        Tabelle.Item(s.Index, GridZeile(ID)).Selected = True
+        Klicken(Fenster.But_AllplanSendenX)
+        MenueKlicken("AllplanClear|" & s.Index & "|" & ID)
+        Assert.Equal({"Allright_Bauteil_ID" & vbTab & "Brandschutz", ID & vbTab & "<delete>"}, Importe().Single())
+        Assert.Contains(Modul_Allgemein.SprachInfo(229), Meldungen.Single())
+    End Sub
+
+    <Fact>
+    Public Sub ClearingCellsDeletesTheirValuesInAllplanAndRestoringMarksThemForSending()
+        Dim s = Spalte("Bezeichnung")
+        Tabelle.ClearSelection()
+        Tabelle.Item(s.Index, GridZeile("0012TUE0000016813")).Selected = True
+        Tabelle.Item(s.Index, GridZeile("0012TUE0000016814")).Selected = True
+        Menuepunkt("ClearCells|" & s.Index)
+        Dim Datei = Importe().Single()
+        Assert.Equal("Allright_Bauteil_ID" & vbTab & "Bezeichnung", Datei(0))
+        Assert.Equal({"0012TUE0000016813" & vbTab & "<delete>", "0012TUE0000016814" & vbTab & "<delete>"}, Datei.Skip(1).OrderBy(Function(z) z))
+        Assert.Equal(",-" & s.Name & "-,", Zeile("0012TUE0000016813")("a0"))
+        Tabelle.Item(s.Index, GridZeile("0012TUE0000016814")).Selected = False
+        Menuepunkt("RestoreCells|")
+        Assert.Equal(",-" & s.Name & "-," & s.Name & ",", Zeile("0012TUE0000016813")("a0"))
+        Assert.Equal(",-" & s.Name & "-,", Zeile("0012TUE0000016814")("a0"))
+    End Sub
+
+End Class
+
+' Job 17: selecting in Allplan, resetting the selection, room pictures.
+<Collection("Editor")>
+Public Class AllplanSelectTests
+    Inherits AllplanUmgebung
+
+    Private Sub Markieren(ParamArray nIDs() As String)
+        Tabelle.ClearSelection()
+        For Each ID In nIDs
+            Tabelle.Rows(GridZeile(ID)).Selected = True
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FillSelectsTheRoomsOfTheSelectedDoorsInAllplan()
+        Markieren("0012TUE0000016813", "0012TUE0000016814")
+        Klicken(Fenster.G_AllplanFill)
+        Assert.Equal({"AllplanFill|a1", "AllplanFill|a2", "AllplanFill|a5", "AllplanFill|a6"}, Menue().Cast(Of ToolStripItem).Select(Function(i) i.Tag.ToString))
+        MenueKlicken("AllplanFill|a5")
+        Assert.Equal({"ResetMark()", "SetBackgroundActive(12)", "ApplyProject()", "FindAndMarkElementsByComponentID(0012RAU0000016802, True)", "FindAndMarkElementsByComponentID(0012RAU0000016803, True)"}, Journal())
+    End Sub
+
+    <Fact>
+    Public Sub AMainWallSelectsWhatItHoldsInsteadOfItself()
+        Markieren("0012HWA0000016806")
+        Klicken(Fenster.But_AllplanFill)
+        Assert.Equal({"0012FEN0000016819", "0012FEN0000016820", "0012FEN0000016821", "0012TUE0000016817"},
+                     Journal().Where(Function(z) z.StartsWith("FindAndMark")).Select(Function(z) z.Substring(33, 17)))
+    End Sub
+
+    <Fact>
+    Public Sub ResetClearsTheMarks_OrSaysAllplanIsNotThere()
+        Klicken(Fenster.G_AllplanReset)
+        Assert.Equal({"ResetMark()"}, Journal())
+        Assert.Empty(Meldungen)
+        Environment.SetEnvironmentVariable("ALLPLAN_STANDIN", Nothing)
+        Klicken(Fenster.But_AllplanReset)
+        Assert.Contains(Modul_Allgemein.SprachInfo(191), Meldungen.Single())
+    End Sub
+
+    <Fact>
+    Public Sub RoomPicturesFillTheRoomsOutline()
+        Dim Raum = Zeile("0012RAU0000016802"), Gruppe = Zeile("0012RGR0000016801"), Fehler As String = ""
+        Modul_AllplanCom.GetImageFromRoom(Raum("a3").ToString, "0012RAU0000016802", 30, True, 100, 250, Fehler)
+        Modul_AllplanCom.GetImageFromRoomGroup(Gruppe("a3").ToString, "0012RGR0000016801", 100, Fehler)
+        Assert.Equal("", Fehler)
+        ' The room (0..6 x 0..5) is filled; the kitchen beside it (6..9 x 0..3) is only outlined.
+        Using Bild As New Bitmap(Path.Combine(Temp, "LG_Referenz", "0012RAU0000016802.png"))
+            Assert.NotEqual(Color.White.ToArgb, Bild.GetPixel(10 + 3 * 380 \ 9, 390 - 2 * 380 \ 9).ToArgb)
+            Assert.Equal(Color.White.ToArgb, Bild.GetPixel(10 + 8 * 380 \ 9, 390 - 1 * 380 \ 9).ToArgb)
+        End Using
+        Using Bild As New Bitmap(Path.Combine(Temp, "LG_Referenz", "0012RGR0000016801.png"))
+            Assert.NotEqual(Color.White.ToArgb, Bild.GetPixel(10 + 8 * 380 \ 9, 390 - 1 * 380 \ 9).ToArgb)
+        End Using
+        Modul_AllplanCom.GetImageFromRoom("", "0012RAU0000016899", 30, False, 100, 250, Fehler)
+        Assert.Contains("0012RAU0000016899", Fehler)
+    End Sub
+
+End Class
