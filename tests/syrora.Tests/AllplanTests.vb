@@ -292,3 +292,81 @@ Public Class AllplanSelectTests
     End Sub
 
 End Class
+
+' Job 18: reloading, saving, opening, adding and deleting Allplan export files; the checks of an export file.
+<Collection("Editor")>
+Public Class AllplanExportFileTests
+    Inherits AllplanUmgebung
+
+    Private ReadOnly Export As String = Path.Combine(Root, "Export")
+
+    ' The sample's header and its elements of drawing file 11 (beyond the starter version's rows).
+    Private Function Datei11() As String()
+        Dim Zeilen = File.ReadAllLines(Path.Combine(Export, "Beispiel.obj"))
+        Return {Zeilen(0).TrimStart(ChrW(&HFEFF))}.Concat(Zeilen.Where(Function(z) z.StartsWith("0011"))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub ReloadReadsTheExportFileAgain()
+        Tabelle.Item(Spalte("Bezeichnung").Index, GridZeile("0012RAU0000016803")).Value = "Kochen"
+        Antworten(DialogResult.Yes)
+        Klicken(Fenster.But_AllplanReload)
+        Assert.Contains(Modul_Allgemein.SprachInfo(172), Meldungen.Single())
+        Assert.Equal("Küche", Zeile("0012RAU0000016803")(Spalte("Bezeichnung").Name))
+        Assert.Equal(",", Zeile("0012RAU0000016803")("a0"))
+        Assert.Equal(25, Tabelle.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SaveOpenAndAddAreNotInTheStarterVersion()
+        For Each Eintrag In {"save", "open", "add"}
+            Klicken(Fenster.But_AllplanReloadX)
+            MenueKlicken("AllplanReload|" & Eintrag)
+        Next
+        Assert.Equal(Enumerable.Repeat(Modul_Allgemein.SprachInfo(141), 3), Meldungen)
+        Assert.Equal({"Beispiel.obj"}, Directory.GetFiles(Export).Select(Function(f) Path.GetFileName(f)))
+    End Sub
+
+    ' Behind the licence gate: adding a file as "add" does for each chosen file.
+    <Theory>
+    <InlineData("Teil.4711.obj")>
+    <InlineData("Teil.4711.objx")>
+    Public Sub AddReadsAnsiObjAndUtf16Objx(nName As String)
+        Dim Datei = Path.Combine(Export, nName)
+        File.WriteAllLines(Datei, Datei11(), If(nName.EndsWith("x"), Text.Encoding.Unicode, Text.Encoding.Default))
+        Fenster.AllplanExportDateiAdd(Fenster.Info, Datei, "Teil")
+        Assert.Equal(30, Modul_Allgemein.dt.Rows.Count)
+        Assert.Equal("Decke über EG", Zeile("0011DEC0000016831")(Spalte("Bezeichnung").Name))
+        Assert.Equal(30, Tabelle.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AFileWithoutAKeyColumnIsNotAdded()
+        Dim Datei = Path.Combine(Export, "Teil.4711.obj")
+        File.WriteAllLines(Datei, Datei11().Select(Function(z) String.Join(vbTab, z.Split(vbTab(0)).Where(Function(f, i) i <> 2))), Text.Encoding.Default)
+        Fenster.AllplanExportDateiAdd(Fenster.Info, Datei, "Teil")
+        Assert.Contains("SVGMAP", Meldungen.Single())
+        Assert.Equal(25, Modul_Allgemein.dt.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheExportFilesOfThisExportOnly()
+        File.WriteAllText(Path.Combine(Export, "Beispiel.objx"), "")
+        File.WriteAllText(Path.Combine(Export, "Anderes.obj"), "")
+        Antworten(DialogResult.Yes)
+        Klicken(Fenster.But_AllplanReloadX)
+        MenueKlicken("AllplanReload|delete")
+        Assert.Equal({"Anderes.obj"}, Directory.GetFiles(Export).Select(Function(f) Path.GetFileName(f)))
+    End Sub
+
+    <Fact>
+    Public Sub TheLineCheckFindsLongAndShortLinesAndEmptyNames()
+        Dim Fehler As String = ""
+        Assert.Equal(-1, Modul_Allgemein.AllplanFileCheck({"A" & vbTab & "B" & vbTab, "1" & vbTab & "2", ChrW(0) & "1" & vbTab & "x" & vbTab & "y" & vbTab & "z", ""}, Fehler))
+        Assert.Equal(2, Modul_Allgemein.AllplanFileCheck({"A" & vbTab & "B" & vbTab & "C", "1", "1" & vbTab & "2", "1" & vbTab & "2" & vbTab & "3"}, Fehler))
+        Assert.Equal(-2, Modul_Allgemein.AllplanFileCheck({"A" & vbTab & "B", "1" & vbTab & "2", "1" & vbTab & "2" & vbTab & "3"}, Fehler))
+        Assert.Contains(" 3: 3 / 2", Fehler)
+        Assert.Equal(-3, Modul_Allgemein.AllplanFileCheck({"A" & vbTab & vbTab & "C", "1"}, Fehler))
+    End Sub
+
+End Class
