@@ -9,7 +9,7 @@ Partial Public Class Form_Main
     ''' <summary>
     ''' The cell being edited (from CellBeginEdit) and its value before the edit.
     ''' </summary>
-    Private EditSpalte As Integer = -1, EditZeile As Integer = -1, EditVorher As String = ""
+    Private EditSpalte As Integer = -1, EditVorher As String = ""
 
     ''' <summary>
     ''' Whether the user may change the cells of a column: never the row data (names starting with
@@ -56,7 +56,6 @@ Partial Public Class Form_Main
             Exit Sub
         End If
         EditSpalte = e.ColumnIndex
-        EditZeile = e.RowIndex
         Dim Wert As Object = DatagridViewAuswertung.Item(e.ColumnIndex, e.RowIndex).Value
         EditVorher = If(Wert Is Nothing OrElse IsDBNull(Wert), "", Wert.ToString)
     End Sub
