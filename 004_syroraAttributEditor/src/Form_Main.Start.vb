@@ -47,6 +47,7 @@ Partial Public Class Form_Main
         objSel()
         objAllpl()
         FormInit()
+        FavMenueAnlegen()
 
         KonfigStart()
         einlesen = False
@@ -380,7 +381,8 @@ Partial Public Class Form_Main
                 Next
             End If
 
-            For Each Spalte As DataGridViewColumn In .Columns
+            ' In the order shown, so that each position set moves no column set before it.
+            For Each Spalte As DataGridViewColumn In .Columns.Cast(Of DataGridViewColumn).OrderBy(Function(c) c.DisplayIndex).ToList
                 For Each Raster As DataGridView In {DataGridViewFilter, DataGridViewFuss, DatagridViewSUB}
                     If Not Raster.Columns.Contains(Spalte.Name) Then Continue For
                     Dim Gleich As DataGridViewColumn = Raster.Columns(Spalte.Name)
@@ -451,16 +453,16 @@ Partial Public Class Form_Main
 
     ''' <summary>
     ''' Filters the table by the object selector's choice (objWhere), the global filter (sWhere)
-    ''' and the entries of the filter row, then returns to the row with ID nRowID if it is still
-    ''' shown. An entry filters its column: text by "contains" (* and ? as wildcards), numbers by
-    ''' =, &lt;, &gt;, &lt;=, &gt;= or &lt;&gt; followed by a value, or the value alone. With nNeu the filter
-    ''' row is read again even while loading; with nFussOnly only the footer is recomputed.
+    ''' and the entries of the filter row (see FilterBedingung), then returns to the row with ID
+    ''' nRowID if it is still shown. With nNeu the filter row is read even while loading; with
+    ''' nFussOnly only the footer is recomputed. The filter symbol shows whether the filter row or
+    ''' the global filter filters.
     ''' </summary>
     Public Sub Filtern(nRowID As String, nNeu As Boolean, nFussOnly As Boolean)
         If dvGRID Is Nothing Then Exit Sub
         If einlesen AndAlso Not nNeu Then Exit Sub
         If Not nFussOnly Then
-            Dim Bedingung As String = objWhere & If(sWhere = "", "", "(" & sWhere & ") AND ")
+            Dim Bedingung As String = If(sWhere = "", "", "(" & sWhere & ") AND ")
             If DataGridViewFilter.Rows.Count > 0 Then
                 For Each Spalte As DataGridViewColumn In DataGridViewFilter.Columns
                     Dim Eintrag As String = If(DataGridViewFilter.Rows(0).Cells(Spalte.Name).Value, "").ToString.Trim
@@ -468,11 +470,13 @@ Partial Public Class Form_Main
                     Bedingung &= FilterBedingung(Spalte.Name, If(Spalte.Tag, "String").ToString, Eintrag) & " AND "
                 Next
             End If
+            Dim Gefiltert As Boolean = Bedingung <> ""
+            Bedingung = If(objWhere, "") & Bedingung
             If Bedingung.EndsWith(" AND ") Then Bedingung = Strings.Left(Bedingung, Bedingung.Length - 5)
             Try
                 dvGRID.RowFilter = Bedingung
-                FilterSym.Tag = If(Bedingung = "", "false", "true")
-                FilterSym.BackgroundImage = If(Bedingung = "", My.Resources.Res_Images.FilterDis, My.Resources.Res_Images.FilterAct)
+                FilterSym.Tag = If(Gefiltert, "true", "false")
+                FilterSym.BackgroundImage = If(Gefiltert, My.Resources.Res_Images.FilterAct, My.Resources.Res_Images.FilterDis)
             Catch ex As Exception
                 ' An entry the filter cannot read leaves the table as it was.
                 Info.Text = ex.Message
@@ -484,25 +488,81 @@ Partial Public Class Form_Main
         GesamtAnz.Text = DatagridViewAuswertung.Rows.Count & " / " & dt.Rows.Count
     End Sub
 
-    Private Function FilterBedingung(nSpalte As String, nTyp As String, nEintrag As String) As String
-        Dim Op As String = "="
-        Dim Wert As String = nEintrag
+    ''' <summary>
+    ''' The condition of one filter row entry for column nSpalte of type nTyp, as the program's
+    ''' menus and dialogs write them: "IN (a|b|...)" (Form_Filter: text values in quotes, an empty
+    ''' value for empty cells) is any of the values; "=''" is an empty cell, "&lt;&gt;''" a filled
+    ''' one; "=", "&lt;&gt;", "&lt;", "&gt;", "&lt;=", "&gt;=" followed by a value compare (numbers as
+    ''' numbers, text ignoring case, "=" and "&lt;&gt;" with * and ? as wildcards); an entry starting
+    ''' with LIKE, NOT LIKE, IS or NOT IN is SQL for the column; a number alone in a number column
+    ''' is that number; any other text is contained in the cell (* and ? as wildcards).
+    ''' </summary>
+    Public Shared Function FilterBedingung(nSpalte As String, nTyp As String, nEintrag As String) As String
+        Dim Spalte As String = "[" & nSpalte & "]"
+        Dim Text As String = "Convert(" & Spalte & ", 'System.String')"
+        Dim Leer As String = "(" & Spalte & " IS NULL OR " & Text & " = '')"
+        Dim Zahl As Boolean = InStr("|Int16|Int32|Int64|Integer|Long|Decimal|Double|Single|", "|" & nTyp & "|", CompareMethod.Text) > 0
+        Dim Eintrag As String = nEintrag.Trim
+
+        Dim Klammer As Integer = Eintrag.IndexOf("("c)
+        If Klammer > 1 AndAlso Eintrag.EndsWith(")") AndAlso Eintrag.Substring(0, Klammer).Trim.ToUpper = "IN" Then
+            Dim Werte As New List(Of String)
+            Dim MitLeer As Boolean = False
+            For Each Teil As String In Eintrag.Substring(Klammer + 1, Eintrag.Length - Klammer - 2).Split("|"c)
+                Dim Wert As String = Teil.Trim
+                If Wert.Length >= 2 AndAlso Wert.StartsWith("'") AndAlso Wert.EndsWith("'") Then Wert = Wert.Substring(1, Wert.Length - 2)
+                If Wert = "" Then
+                    MitLeer = True
+                ElseIf Zahl Then
+                    Werte.Add(FilterZahl(Wert))
+                Else
+                    Werte.Add("'" & Wert.Replace("'", "''") & "'")
+                End If
+            Next
+            Dim Teile As New List(Of String)
+            If Werte.Count > 0 Then Teile.Add(If(Zahl, Spalte, Text) & " IN (" & String.Join(", ", Werte) & ")")
+            If MitLeer Then Teile.Add(Leer)
+            Return "(" & String.Join(" OR ", Teile) & ")"
+        End If
+
+        For Each Wort As String In {"LIKE ", "NOT LIKE ", "IS ", "NOT IN "}
+            If Eintrag.ToUpper.StartsWith(Wort) Then Return "(" & Spalte & " " & Eintrag & ")"
+        Next
+
+        Dim Op As String = ""
         For Each Zeichen As String In {"<=", ">=", "<>", "=", "<", ">"}
-            If Wert.StartsWith(Zeichen) Then
+            If Eintrag.StartsWith(Zeichen) Then
                 Op = Zeichen
-                Wert = Wert.Substring(Zeichen.Length).Trim
+                Eintrag = Eintrag.Substring(Zeichen.Length).Trim
                 Exit For
             End If
         Next
-        If nTyp = "Int32" OrElse nTyp = "Decimal" Then
-            Dim Zahl As Decimal
-            If Decimal.TryParse(Wert, Zahl) Then Return "[" & nSpalte & "] " & Op & " " & Zahl.ToString(Globalization.CultureInfo.InvariantCulture)
+        If Eintrag = "''" Then Eintrag = ""
+        If Eintrag = "" AndAlso (Op = "=" OrElse Op = "<>") Then Return If(Op = "=", Leer, "(NOT " & Leer & ")")
+
+        Dim Nummer As Decimal
+        If Zahl AndAlso FilterZahlLesen(Eintrag, Nummer) Then
+            Return "(" & Spalte & " " & If(Op = "", "=", Op) & " " & Nummer.ToString(Globalization.CultureInfo.InvariantCulture) & ")"
         End If
-        Wert = Wert.Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "%").Replace("?", "_")
-        If Op = "=" AndAlso nEintrag.StartsWith("=") Then Return "Convert([" & nSpalte & "], 'System.String') = '" & Wert & "'"
-        If Op = "<>" Then Return "Convert([" & nSpalte & "], 'System.String') NOT LIKE '" & Wert & "'"
-        If Op = "=" Then Return "Convert([" & nSpalte & "], 'System.String') LIKE '%" & Wert & "%'"
-        Return "Convert([" & nSpalte & "], 'System.String') " & Op & " '" & Wert & "'"
+        Dim Muster As Boolean = Op = "" OrElse Eintrag.Contains("*") OrElse Eintrag.Contains("?")
+        If Muster AndAlso (Op = "" OrElse Op = "=" OrElse Op = "<>") Then
+            Dim Maske As String = Eintrag.Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "%").Replace("?", "_")
+            If Op = "" Then Maske = "%" & Maske & "%"
+            Return "(" & Text & If(Op = "<>", " NOT LIKE '", " LIKE '") & Maske & "')"
+        End If
+        Return "(" & Text & " " & Op & " '" & Eintrag.Replace("'", "''") & "')"
+    End Function
+
+    ' A number of a filter entry, written with the user's or the invariant decimal separator.
+    Private Shared Function FilterZahlLesen(nText As String, ByRef nZahl As Decimal) As Boolean
+        Return Decimal.TryParse(nText, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, nZahl) OrElse
+            Decimal.TryParse(nText, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, nZahl)
+    End Function
+
+    Private Shared Function FilterZahl(nText As String) As String
+        Dim Zahl As Decimal
+        If FilterZahlLesen(nText, Zahl) Then Return Zahl.ToString(Globalization.CultureInfo.InvariantCulture)
+        Return "'" & nText.Replace("'", "''") & "'"
     End Function
 
 #End Region
