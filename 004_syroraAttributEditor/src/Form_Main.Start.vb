@@ -553,10 +553,12 @@ Partial Public Class Form_Main
         Return "(" & Text & " " & Op & " '" & Eintrag.Replace("'", "''") & "')"
     End Function
 
-    ' A number of a filter entry, written with the user's or the invariant decimal separator.
+    ' A number of a filter entry, written with the user's or the invariant decimal separator and
+    ' no thousands separators, as the filter dialog lists them ("#0.000").
     Private Shared Function FilterZahlLesen(nText As String, ByRef nZahl As Decimal) As Boolean
-        Return Decimal.TryParse(nText, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, nZahl) OrElse
-            Decimal.TryParse(nText, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, nZahl)
+        Dim Art As Globalization.NumberStyles = Globalization.NumberStyles.Float
+        Return Decimal.TryParse(nText, Art, Globalization.CultureInfo.CurrentCulture, nZahl) OrElse
+            Decimal.TryParse(nText, Art, Globalization.CultureInfo.InvariantCulture, nZahl)
     End Function
 
     Private Shared Function FilterZahl(nText As String) As String

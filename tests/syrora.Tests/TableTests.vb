@@ -47,10 +47,12 @@ Public MustInherit Class TableStart
         GetType(Form_Main).GetMethod(nName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Fenster, nArgumente)
     End Sub
 
-    ' A click of the entry of the form's context menu whose Tag is nTag, after a handler opened it.
+    ' A click of the entry of the form's context menu whose Tag starts with nTag, after a handler
+    ' opened it.
     Protected Sub MenueKlick(nTag As String)
         Dim Menue = CType(GetType(Form_Main).GetField("SubMenu", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Fenster), ContextMenuStrip)
-        Dim Eintrag = Menue.Items.Cast(Of ToolStripItem).Single(Function(i) If(i.Tag, "").ToString = nTag)
+        Dim Eintrag = Menue.Items.Cast(Of ToolStripItem).SingleOrDefault(Function(i) If(i.Tag, "").ToString.StartsWith(nTag))
+        Assert.True(Eintrag IsNot Nothing, nTag & " not in " & String.Join(", ", Menue.Items.Cast(Of ToolStripItem).Select(Function(i) If(i.Tag, "").ToString)))
         Menue.Close()
         Eintrag.PerformClick()
     End Sub
@@ -132,6 +134,122 @@ Public Class TableJobTests
         Assert.Equal("Fenster", Tabelle.Rows(0).Cells(Spalte("Objekttyp").Name).Value)
         Assert.Equal(25, Tabelle.Rows.Count)
         Assert.Equal(70D.ToString(Format), Fuss("Glasanteil"))
+    End Sub
+
+End Class
+
+' The rules of the filter row's entries (Form_Main.FilterBedingung), as the menus and the filter
+' dialog write them, on a small table.
+Public Class TableFilterRuleTests
+
+    Private ReadOnly Daten As New DataTable
+
+    Public Sub New()
+        Daten.Columns.Add("s", GetType(String))
+        Daten.Columns.Add("n", GetType(Decimal))
+        Daten.Rows.Add("Ausbau", 2.5D)
+        Daten.Rows.Add("Rohbau", 0D)
+        Daten.Rows.Add("", 70D)
+        Daten.Rows.Add(DBNull.Value, DBNull.Value)
+        Daten.Rows.Add("Aus'bau", -2D)
+    End Sub
+
+    Private Function Treffer(nSpalte As String, nEintrag As String) As Integer
+        Return Daten.Select(Form_Main.FilterBedingung(nSpalte, If(nSpalte = "n", "Decimal", "String"), nEintrag)).Length
+    End Function
+
+    ' Form_Filter's IN lists: values joined by "|", text quoted, numbers as the dialog shows them (its
+    ' format), an empty value for the empty cells.
+    <Fact>
+    Public Sub InListsTakeAnyOfTheirValues()
+        Assert.Equal(2, Treffer("s", "IN ('Ausbau'|'Rohbau')"))
+        Assert.Equal(1, Treffer("s", "IN ('Aus'bau')"))
+        Assert.Equal(3, Treffer("s", "IN ('Rohbau'|'')"))
+        Assert.Equal(2, Treffer("n", "IN (" & Format(2.5D, "#0.000") & "|" & Format(70D, "#0.000") & ")"))
+        Assert.Equal(2, Treffer("n", "IN (0|)"))
+    End Sub
+
+    ' Comparisons: numbers as numbers, a number alone is that number, "=" on text is the whole
+    ' value (wildcards allowed), text alone is contained, SQL words pass to the column.
+    <Fact>
+    Public Sub ComparisonsOfNumbersAndText()
+        Assert.Equal(2, Treffer("n", ">0"))
+        Assert.Equal(3, Treffer("n", "<= 2.5"))
+        Assert.Equal(1, Treffer("n", "-2"))
+        Assert.Equal(1, Treffer("s", "=ausbau"))
+        Assert.Equal(2, Treffer("s", "=aus*"))
+        Assert.Equal(1, Treffer("s", "hba"))
+        Assert.Equal(3, Treffer("s", "<>Rohbau"))
+        Assert.Equal(2, Treffer("s", "not like 'Aus*'"))
+    End Sub
+
+    ' "=''" (the menu's filter for an empty cell) takes empty and missing values, "<>''" the rest.
+    <Fact>
+    Public Sub EmptyValues()
+        Assert.Equal(2, Treffer("s", "=''"))
+        Assert.Equal(1, Treffer("n", "="))
+        Assert.Equal(3, Treffer("s", "<>''"))
+    End Sub
+
+End Class
+
+' Saved filters: a column's filter saved from the header's menu is listed by the filter dialog
+' and filters again when chosen there; the filters set, saved as a multi filter, come back from
+' the global filter's list.
+<Collection("Editor")>
+Public Class TableSavedFilterTests
+    Inherits TableStart
+
+    ' Closes the filter dialog that the menu entry opens as a modal window.
+    Private Sub DialogSchliessen()
+        Fenster.BeginInvoke(Sub()
+                                For Each Dialog In Application.OpenForms.OfType(Of Form_Filter).ToList
+                                    Dialog.Close()
+                                Next
+                            End Sub)
+    End Sub
+
+    Private Sub Doppelklick(nDialog As Form_Filter, nKnoten As TreeNode)
+        GetType(Form_Filter).GetMethod("FilterTree_NodeMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(nDialog, {nDialog, New TreeNodeMouseClickEventArgs(nKnoten, MouseButtons.Left, 2, 0, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub AColumnsSavedFilterIsListedAndApplied()
+        Dim Gewerk As Integer = Spalte("Gewerk").Index
+        Fenster.DataGridViewFilter(Gewerk, 0).Value = "IN ('Rohbau')"
+        Assert.Equal(7, Tabelle.Rows.Count)
+        RechtsKlick(-1, Gewerk)
+        DialogSchliessen()
+        MenueKlick("DialogFilter|save|" & Gewerk)
+        Aufruf("FilterSym_MouseDown", Fenster.FilterSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Assert.Equal(25, Tabelle.Rows.Count)
+
+        Using Dialog As New Form_Filter
+            Dialog.Initialize(Tabelle, Fenster.DataGridViewFilter, Gewerk, "show", "", "")
+            Dim Gespeichert = Dialog.FilterTree.Nodes.Cast(Of TreeNode).SingleOrDefault(Function(n) n.Text = "IN ('Rohbau')")
+            Assert.True(Gespeichert IsNot Nothing, String.Join(", ", Dialog.FilterTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
+            Doppelklick(Dialog, Gespeichert)
+        End Using
+        Assert.Equal(7, Tabelle.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AMultiFilterIsSavedAndApplied()
+        Fenster.DataGridViewFilter(Spalte("Gewerk").Index, 0).Value = "=Ausbau"
+        Fenster.DataGridViewFilter(Spalte("Glasanteil").Index, 0).Value = ">0"
+        Assert.Equal(7, Tabelle.Rows.Count)
+        Aufruf("FilterGlob_MouseDown", Fenster.FilterGlob, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        DialogSchliessen()
+        MenueKlick("DialogFilter|Globsave|")
+        Aufruf("FilterSym_MouseDown", Fenster.FilterSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Assert.Equal(25, Tabelle.Rows.Count)
+
+        Using Dialog As New Form_Filter
+            Dialog.Initialize(Tabelle, Fenster.DataGridViewFilter, 0, "Globall", "", "")
+            Doppelklick(Dialog, Dialog.FilterTree.Nodes(1))
+        End Using
+        Assert.Equal(7, Tabelle.Rows.Count)
+        Assert.Equal(">0", Fenster.DataGridViewFilter(Spalte("Glasanteil").Index, 0).Value)
     End Sub
 
 End Class
