@@ -234,7 +234,8 @@ Partial Public Class Form_Main
 
     ''' <summary>
     ''' Marks the header button of the left panel that is chosen and shows its list: active
-    ''' columns, passive columns, all Allplan attributes, materials, outlines or the outline tree.
+    ''' columns, passive columns, all Allplan attributes, materials, outlines or the outline tree
+    ''' (with the list of outlines to choose from).
     ''' </summary>
     Private Sub HeaderDef(nButton As Button)
         Dim Knoepfe() As Button = {SpaltenAktH, SpaltenPasH, SpaltenAllH, SpaltenMatH, GliederungenH, TreeH}
@@ -252,6 +253,8 @@ Partial Public Class Form_Main
             End If
         Next
         HeaderCol.Tag = nButton.Name
+        ' The outline tree is chosen by its outline, in the list above it.
+        GliederSelect.Visible = nButton Is TreeH
     End Sub
 
     ''' <summary>
