@@ -80,7 +80,8 @@ Public Class TableJobTests
     Inherits TableStart
 
     ' Job 12: a column made passive leaves the table, the filter row and the footer, and comes
-    ' back when made active; the special column I is switched off from the header's menu.
+    ' back when made active; the list's search finds a column; the special column I is switched
+    ' off from the header's menu.
     <Fact>
     Public Sub ColumnsAreHiddenAndShownThroughTheColumnLists()
         Dim Bezeichnung = Spalte("Bezeichnung")
@@ -93,6 +94,12 @@ Public Class TableJobTests
         Fenster.SpaltenPasAkt(Fenster.SpaltenPas.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Bezeichnung"), "1")
         Assert.True(Bezeichnung.Visible)
         Assert.Equal(Bezeichnung.DisplayIndex, Fenster.DataGridViewFuss.Columns(Bezeichnung.Name).DisplayIndex)
+
+        ' The column list's search box finds a column and shows it in the table.
+        Fenster.xSuche.Text = "objekttyp"
+        Aufruf("xSuche_KeyPress", Fenster.xSuche, New KeyPressEventArgs(Chr(13)))
+        Assert.Equal("IFC-Objekttyp", Fenster.SpaltenAkt.SelectedNode.Text)
+        Assert.Equal(Spalte("IFC-Objekttyp").Index, Tabelle.FirstDisplayedScrollingColumnIndex)
 
         RechtsKlick(-1, Spalte("Gewerk").Index)
         MenueKlick("Sonderspalte|I")
