@@ -123,6 +123,27 @@ Public Class TableJobTests
         Assert.Equal("", Fenster.DataGridViewFilter(Spalte("Gewerk").Index, 0).Value)
     End Sub
 
+    ' Outlines: a definition built from the columns' menu (Gewerk, then Objekttyp) is offered in
+    ' the outline list; its tree groups the rows, and a node filters the table to its rows.
+    <Fact>
+    Public Sub AnOutlineTreeFiltersByItsNode()
+        Dim Gliederungen = Fenster.Gliederungen
+        Aufruf("GliederungenH_MouseDown", Fenster.GliederungenH, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Dim Feld = Gliederungen.Nodes(0).Bounds
+        For Each Kopf In {"Gewerk", "Objekttyp"}
+            Aufruf("Gliederungen_MouseDown", Gliederungen, New MouseEventArgs(MouseButtons.Right, 1, Feld.X + 2, Feld.Y + 2, 0))
+            MenueKlick("TreeFilter|0|" & Kopf)
+        Next
+        Assert.Equal("Gewerk\Objekttyp", Gliederungen.Nodes(0).Text)
+
+        Fenster.GliederSelect.SelectedItem = "Gewerk\Objekttyp"
+        Assert.Equal("TreeH", Fenster.HeaderCol.Tag)
+        Assert.Equal({"Ausbau", "Rohbau"}, Fenster.GliederTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Fenster.GliederTree.SelectedNode = Fenster.GliederTree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Tür")
+        Assert.Equal(6, Tabelle.Rows.Count)
+        Assert.Equal("true", Fenster.FilterSym.Tag)
+    End Sub
+
     ' Job 14: the footer's mode is chosen from its symbol's menu and counts the rows shown; a
     ' sort of the table keeps the footer and the rows.
     <Fact>
