@@ -1,0 +1,283 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports syrora.AttributEditor
+
+' The attribute table of 004 (jobs 12 to 14), run from the program's start on a copy of the sample
+' Allplan folder, as EditorStartTests does. The main window is the program's default instance
+' (My.Forms.Form_Main), since the filter dialog filters through it. The menus are opened through
+' the controls' handlers and their entries clicked, as a user does.
+Public MustInherit Class TableStart
+    Implements IDisposable
+
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "table-" & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly Fenster As Form_Main
+
+    Protected Sub New()
+        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
+        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
+            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
+            File.Copy(Datei, Ziel)
+        Next
+        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
+        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
+        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
+        Fenster = Global.syrora.AttributEditor.My.MyProject.Forms.Form_Main
+        Fenster.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Fenster.Close()
+        Fenster.Dispose()
+        Directory.Delete(Root, True)
+    End Sub
+
+    Protected ReadOnly Property Tabelle As DataGridView
+        Get
+            Return Fenster.DatagridViewAuswertung
+        End Get
+    End Property
+
+    Protected Function Spalte(nKopf As String) As DataGridViewColumn
+        Return Tabelle.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = nKopf)
+    End Function
+
+    Protected Sub Aufruf(nName As String, ParamArray nArgumente() As Object)
+        GetType(Form_Main).GetMethod(nName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Fenster, nArgumente)
+    End Sub
+
+    ' A click of the entry of the form's context menu whose Tag starts with nTag, after a handler
+    ' opened it.
+    Protected Sub MenueKlick(nTag As String)
+        Dim Menue = CType(GetType(Form_Main).GetField("SubMenu", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Fenster), ContextMenuStrip)
+        Dim Eintrag = Menue.Items.Cast(Of ToolStripItem).SingleOrDefault(Function(i) If(i.Tag, "").ToString.StartsWith(nTag))
+        Assert.True(Eintrag IsNot Nothing, nTag & " not in " & String.Join(", ", Menue.Items.Cast(Of ToolStripItem).Select(Function(i) If(i.Tag, "").ToString)))
+        Menue.Close()
+        Eintrag.PerformClick()
+    End Sub
+
+    ' A right click on the cell (nRow, nCol) of the table, or on its header for nRow -1.
+    Protected Sub RechtsKlick(nRow As Integer, nCol As Integer)
+        Tabelle.FirstDisplayedScrollingColumnIndex = Math.Max(0, If(Tabelle.Columns(nCol).Frozen, 0, nCol))
+        Dim Feld As Rectangle = Tabelle.GetCellDisplayRectangle(nCol, nRow, False)
+        Assert.False(Feld.IsEmpty)
+        Aufruf("DatagridViewAuswertung_MouseDown", Tabelle, New MouseEventArgs(MouseButtons.Right, 1, Feld.X + 3, Feld.Y + 3, 0))
+    End Sub
+
+    Protected Function Fuss(nKopf As String) As String
+        Return Fenster.DataGridViewFuss.Rows(0).Cells(Spalte(nKopf).Name).Value.ToString
+    End Function
+
+    Protected Function Zeile(nKopf As String, nWert As String) As Integer
+        Return Tabelle.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(Spalte(nKopf).Name).Value.ToString = nWert).Index
+    End Function
+
+End Class
+
+<Collection("Editor")>
+Public Class TableJobTests
+    Inherits TableStart
+
+    ' Job 12: a column made passive leaves the table, the filter row and the footer, and comes
+    ' back when made active; the list's search finds a column; the special column I is switched
+    ' off from the header's menu.
+    <Fact>
+    Public Sub ColumnsAreHiddenAndShownThroughTheColumnLists()
+        Dim Bezeichnung = Spalte("Bezeichnung")
+        Dim Knoten = Fenster.SpaltenAkt.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Bezeichnung")
+        Fenster.SpaltenPasAkt(Knoten, "0")
+        Assert.False(Bezeichnung.Visible)
+        Assert.False(Fenster.DataGridViewFilter.Columns(Bezeichnung.Name).Visible)
+        Assert.False(Fenster.DataGridViewFuss.Columns(Bezeichnung.Name).Visible)
+
+        Fenster.SpaltenPasAkt(Fenster.SpaltenPas.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Bezeichnung"), "1")
+        Assert.True(Bezeichnung.Visible)
+        Assert.Equal(Bezeichnung.DisplayIndex, Fenster.DataGridViewFuss.Columns(Bezeichnung.Name).DisplayIndex)
+
+        ' The column list's search box finds a column and shows it in the table.
+        Fenster.xSuche.Text = "objekttyp"
+        Aufruf("xSuche_KeyPress", Fenster.xSuche, New KeyPressEventArgs(Chr(13)))
+        Assert.Equal("IFC-Objekttyp", Fenster.SpaltenAkt.SelectedNode.Text)
+        Assert.Equal(Spalte("IFC-Objekttyp").Index, Tabelle.FirstDisplayedScrollingColumnIndex)
+
+        RechtsKlick(-1, Spalte("Gewerk").Index)
+        MenueKlick("Sonderspalte|I")
+        Assert.False(Tabelle.Columns("a1").Visible)
+        Assert.False(Fenster.DatagridViewSUB.Columns("a1").Visible)
+    End Sub
+
+    ' Job 13: filter by a cell's value from the cell's menu, then clear the filter with the filter
+    ' symbol.
+    <Fact>
+    Public Sub FilterByACellsValueAndClearIt()
+        RechtsKlick(Zeile("Gewerk", "Rohbau"), Spalte("Gewerk").Index)
+        MenueKlick("FilterMenu|addNormal|" & Zeile("Gewerk", "Rohbau") & "|" & Spalte("Gewerk").Index)
+
+        Assert.Equal("=Rohbau", Fenster.DataGridViewFilter(Spalte("Gewerk").Index, 0).Value)
+        Assert.Equal(7, Tabelle.Rows.Count)
+        Assert.Equal("true", Fenster.FilterSym.Tag)
+
+        Aufruf("FilterSym_MouseDown", Fenster.FilterSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Assert.Equal(25, Tabelle.Rows.Count)
+        Assert.Equal("", Fenster.DataGridViewFilter(Spalte("Gewerk").Index, 0).Value)
+    End Sub
+
+    ' Outlines: a definition built from the columns' menu (Gewerk, then Objekttyp) is offered in
+    ' the outline list; its tree groups the rows, and a node filters the table to its rows.
+    <Fact>
+    Public Sub AnOutlineTreeFiltersByItsNode()
+        Dim Gliederungen = Fenster.Gliederungen
+        Aufruf("GliederungenH_MouseDown", Fenster.GliederungenH, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Dim Feld = Gliederungen.Nodes(0).Bounds
+        For Each Kopf In {"Gewerk", "Objekttyp"}
+            Aufruf("Gliederungen_MouseDown", Gliederungen, New MouseEventArgs(MouseButtons.Right, 1, Feld.X + 2, Feld.Y + 2, 0))
+            MenueKlick("TreeFilter|0|" & Kopf)
+        Next
+        Assert.Equal("Gewerk\Objekttyp", Gliederungen.Nodes(0).Text)
+
+        Fenster.GliederSelect.SelectedItem = "Gewerk\Objekttyp"
+        Assert.Equal("TreeH", Fenster.HeaderCol.Tag)
+        Assert.Equal({"Ausbau", "Rohbau"}, Fenster.GliederTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Fenster.GliederTree.SelectedNode = Fenster.GliederTree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Tür")
+        Assert.Equal(6, Tabelle.Rows.Count)
+        Assert.Equal("true", Fenster.FilterSym.Tag)
+    End Sub
+
+    ' Job 14: the footer's mode is chosen from its symbol's menu and counts the rows shown; a
+    ' sort of the table keeps the footer and the rows.
+    <Fact>
+    Public Sub FooterModesAndSorting()
+        Dim Format = Spalte("Glasanteil").DefaultCellStyle.Format
+        Assert.Equal(490D.ToString(Format), Fuss("Glasanteil"))
+
+        Aufruf("FussSym_MouseDown", Fenster.FussSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        MenueKlick("FUSS|AVG")
+        Assert.Equal((490D / 25).ToString(Format), Fuss("Glasanteil"))
+        Aufruf("FussSym_MouseDown", Fenster.FussSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        MenueKlick("FUSS|MAX")
+        Assert.Equal(70D.ToString(Format), Fuss("Glasanteil"))
+
+        Tabelle.Sort(Spalte("Glasanteil"), System.ComponentModel.ListSortDirection.Descending)
+        Assert.Equal("Fenster", Tabelle.Rows(0).Cells(Spalte("Objekttyp").Name).Value)
+        Assert.Equal(25, Tabelle.Rows.Count)
+        Assert.Equal(70D.ToString(Format), Fuss("Glasanteil"))
+    End Sub
+
+End Class
+
+' The rules of the filter row's entries (Form_Main.FilterBedingung), as the menus and the filter
+' dialog write them, on a small table.
+Public Class TableFilterRuleTests
+
+    Private ReadOnly Daten As New DataTable
+
+    Public Sub New()
+        Daten.Columns.Add("s", GetType(String))
+        Daten.Columns.Add("n", GetType(Decimal))
+        Daten.Rows.Add("Ausbau", 2.5D)
+        Daten.Rows.Add("Rohbau", 0D)
+        Daten.Rows.Add("", 70D)
+        Daten.Rows.Add(DBNull.Value, DBNull.Value)
+        Daten.Rows.Add("Aus'bau", -2D)
+    End Sub
+
+    Private Function Treffer(nSpalte As String, nEintrag As String) As Integer
+        Return Daten.Select(Form_Main.FilterBedingung(nSpalte, If(nSpalte = "n", "Decimal", "String"), nEintrag)).Length
+    End Function
+
+    ' Form_Filter's IN lists: values joined by "|", text quoted, numbers as the dialog shows them (its
+    ' format), an empty value for the empty cells.
+    <Fact>
+    Public Sub InListsTakeAnyOfTheirValues()
+        Assert.Equal(2, Treffer("s", "IN ('Ausbau'|'Rohbau')"))
+        Assert.Equal(1, Treffer("s", "IN ('Aus'bau')"))
+        Assert.Equal(3, Treffer("s", "IN ('Rohbau'|'')"))
+        Assert.Equal(2, Treffer("n", "IN (" & Format(2.5D, "#0.000") & "|" & Format(70D, "#0.000") & ")"))
+        Assert.Equal(2, Treffer("n", "IN (0|)"))
+    End Sub
+
+    ' Comparisons: numbers as numbers, a number alone is that number, "=" on text is the whole
+    ' value (wildcards allowed), text alone is contained, SQL words pass to the column.
+    <Fact>
+    Public Sub ComparisonsOfNumbersAndText()
+        Assert.Equal(2, Treffer("n", ">0"))
+        Assert.Equal(3, Treffer("n", "<= 2.5"))
+        Assert.Equal(1, Treffer("n", "-2"))
+        Assert.Equal(1, Treffer("s", "=ausbau"))
+        Assert.Equal(2, Treffer("s", "=aus*"))
+        Assert.Equal(1, Treffer("s", "hba"))
+        Assert.Equal(3, Treffer("s", "<>Rohbau"))
+        Assert.Equal(2, Treffer("s", "not like 'Aus*'"))
+    End Sub
+
+    ' "=''" (the menu's filter for an empty cell) takes empty and missing values, "<>''" the rest.
+    <Fact>
+    Public Sub EmptyValues()
+        Assert.Equal(2, Treffer("s", "=''"))
+        Assert.Equal(1, Treffer("n", "="))
+        Assert.Equal(3, Treffer("s", "<>''"))
+    End Sub
+
+End Class
+
+' Saved filters: a column's filter saved from the header's menu is listed by the filter dialog
+' and filters again when chosen there; the filters set, saved as a multi filter, come back from
+' the global filter's list.
+<Collection("Editor")>
+Public Class TableSavedFilterTests
+    Inherits TableStart
+
+    ' Closes the filter dialog that the menu entry opens as a modal window.
+    Private Sub DialogSchliessen()
+        Fenster.BeginInvoke(Sub()
+                                For Each Dialog In Application.OpenForms.OfType(Of Form_Filter).ToList
+                                    Dialog.Close()
+                                Next
+                            End Sub)
+    End Sub
+
+    Private Sub Doppelklick(nDialog As Form_Filter, nKnoten As TreeNode)
+        GetType(Form_Filter).GetMethod("FilterTree_NodeMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(nDialog, {nDialog, New TreeNodeMouseClickEventArgs(nKnoten, MouseButtons.Left, 2, 0, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub AColumnsSavedFilterIsListedAndApplied()
+        Dim Gewerk As Integer = Spalte("Gewerk").Index
+        Fenster.DataGridViewFilter(Gewerk, 0).Value = "IN ('Rohbau')"
+        Assert.Equal(7, Tabelle.Rows.Count)
+        RechtsKlick(-1, Gewerk)
+        DialogSchliessen()
+        MenueKlick("DialogFilter|save|" & Gewerk)
+        Aufruf("FilterSym_MouseDown", Fenster.FilterSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Assert.Equal(25, Tabelle.Rows.Count)
+
+        Using Dialog As New Form_Filter
+            Dialog.Initialize(Tabelle, Fenster.DataGridViewFilter, Gewerk, "show", "", "")
+            Dim Gespeichert = Dialog.FilterTree.Nodes.Cast(Of TreeNode).SingleOrDefault(Function(n) n.Text = "IN ('Rohbau')")
+            Assert.True(Gespeichert IsNot Nothing, String.Join(", ", Dialog.FilterTree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
+            Doppelklick(Dialog, Gespeichert)
+        End Using
+        Assert.Equal(7, Tabelle.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AMultiFilterIsSavedAndApplied()
+        Fenster.DataGridViewFilter(Spalte("Gewerk").Index, 0).Value = "=Ausbau"
+        Fenster.DataGridViewFilter(Spalte("Glasanteil").Index, 0).Value = ">0"
+        Assert.Equal(7, Tabelle.Rows.Count)
+        Aufruf("FilterGlob_MouseDown", Fenster.FilterGlob, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        DialogSchliessen()
+        MenueKlick("DialogFilter|Globsave|")
+        Aufruf("FilterSym_MouseDown", Fenster.FilterSym, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Assert.Equal(25, Tabelle.Rows.Count)
+
+        Using Dialog As New Form_Filter
+            Dialog.Initialize(Tabelle, Fenster.DataGridViewFilter, 0, "Globall", "", "")
+            Doppelklick(Dialog, Dialog.FilterTree.Nodes(1))
+        End Using
+        Assert.Equal(7, Tabelle.Rows.Count)
+        Assert.Equal(">0", Fenster.DataGridViewFilter(Spalte("Glasanteil").Index, 0).Value)
+    End Sub
+
+End Class
