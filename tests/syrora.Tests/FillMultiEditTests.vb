@@ -1,0 +1,154 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports syrora.AttributEditor
+
+' AutoFill (Form_FillEdit), the layer picker (Form_Layer) and MultiEdit (Form_MultiEdit) on the
+' sample, each started as the filter row's menu starts it: SubMenu_Click with the item's tag
+' "DialogFilter|<action>|<column>". The modal dialogs are driven from a timer on the test's thread.
+Public Class FillEditorStart
+    Implements IDisposable
+
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "G-editor-" & Guid.NewGuid().ToString("N"))
+    Public Fenster As Form_Main
+
+    Public Sub New()
+        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
+        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
+            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
+            File.Copy(Datei, Ziel)
+        Next
+        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
+        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
+        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
+        Fenster = New Form_Main
+        Fenster.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Fenster.Dispose()
+        Directory.Delete(Root, True)
+    End Sub
+
+    ''' <summary>The grid column whose header is nHeader.</summary>
+    Public Function Spalte(nHeader As String) As DataGridViewColumn
+        Return Fenster.DatagridViewAuswertung.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = nHeader)
+    End Function
+
+    ''' <summary>The table row of element nID.</summary>
+    Public Function Zeile(nID As String) As DataRow
+        Return Modul_Allgemein.dt.Select("a1 = '" & nID & "'").Single()
+    End Function
+
+    ''' <summary>Selects the grid rows of the given elements, the first as current row.</summary>
+    Public Sub Waehlen(ParamArray nIDs() As String)
+        Dim Grid = Fenster.DatagridViewAuswertung
+        Grid.ClearSelection()
+        For Each r As DataGridViewRow In Grid.Rows
+            If nIDs.Contains(r.Cells("a1").Value.ToString) Then
+                If Grid.SelectedRows.Count = 0 Then Grid.CurrentCell = r.Cells(Spalte("Bezeichnung").Index)
+                r.Selected = True
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Runs nDialog once on the next open dialog of type T (from a timer, so inside its
+    ''' modal loop).</summary>
+    Public Shared Sub Bei(Of T As Form)(nDialog As Action(Of T))
+        Dim Uhr As New Timer With {.Interval = 50}
+        AddHandler Uhr.Tick, Sub()
+                                 Dim Dialog = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                                 If Dialog Is Nothing OrElse Not Dialog.Visible Then Return
+                                 Uhr.Stop()
+                                 Uhr.Dispose()
+                                 nDialog(Dialog)
+                             End Sub
+        Uhr.Start()
+    End Sub
+
+    ''' <summary>Clicks the filter row's menu item "DialogFilter|nAction|column of nHeader"; while
+    ''' its dialog of type T is open, nDialog runs on it.</summary>
+    Public Sub Menue(Of T As Form)(nAction As String, nHeader As String, nDialog As Action(Of T))
+        Bei(nDialog)
+        Dim Item As New ToolStripMenuItem With {.Tag = "DialogFilter|" & nAction & "|" & Spalte(nHeader).Index}
+        GetType(Form_Main).GetMethod("SubMenu_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Fenster, {Item, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Presses a mouse button handler (e.g. FilterOk_MouseDown) of a dialog.</summary>
+    Public Shared Sub Druecken(nForm As Form, nHandler As String)
+        nForm.GetType().GetMethod(nHandler, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(nForm, {Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+    End Sub
+End Class
+
+<Collection("Editor")>
+Public Class FillEditTests
+    Implements IDisposable
+
+    Private ReadOnly E As New FillEditorStart
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        E.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AutoFillWritesTheCheckedValuesIntoTheSelectedRows()
+        E.Waehlen("0012HWA0000016806", "0012HWA0000016807")
+        Dim Bezeichnung = E.Spalte("Bezeichnung")
+        E.Menue(Of Form_FillEdit)("autofill", "Bezeichnung",
+            Sub(Dialog)
+                Dim Attribute = DirectCast(Dialog.Controls.Find("Attribute", True)(0), DataGridView)
+                Dim Reihe = Attribute.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("aColName").Value.ToString = Bezeichnung.Name)
+                Reihe.Cells("aCHECK").Value = True
+                Reihe.Cells("aValue").Value = "Kelleraußenwand"
+                FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
+            End Sub)
+
+        Assert.Equal("Kelleraußenwand", E.Zeile("0012HWA0000016806")(Bezeichnung.DataPropertyName))
+        Assert.Equal("Kelleraußenwand", E.Zeile("0012HWA0000016807")(Bezeichnung.DataPropertyName))
+        Assert.Contains(Bezeichnung.Name, E.Zeile("0012HWA0000016807")("a0").ToString)
+        Assert.Equal("Außenwand", E.Zeile("0012HWA0000016808")(Bezeichnung.DataPropertyName))
+    End Sub
+
+    Private Shared Function Reihe(nDialog As Form, nName As String) As DataGridViewRow
+        Dim Attribute = DirectCast(nDialog.Controls.Find("Attribute", True)(0), DataGridView)
+        Return Attribute.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("aName").Value.ToString = nName)
+    End Function
+
+    <Fact>
+    Public Sub PresetIsSavedAndLoadedByDoubleClickWithValuesCheckedPerType()
+        E.Waehlen("0012HWA0000016806")
+        ' Save: the checked rows go into Ini_Autofill under the name typed in the input box.
+        E.Menue(Of Form_FillEdit)("autofill", "Bezeichnung",
+            Sub(Dialog)
+                For Each Wert In {({"Bezeichnung", "Vorgabe"}), ({"Bauteilnummer", "abc"}), ({"Glasanteil", "2.3456"})}
+                    Reihe(Dialog, Wert(0)).Cells("aCHECK").Value = True
+                    Reihe(Dialog, Wert(0)).Cells("aValue").Value = Wert(1)
+                Next
+                FillEditorStart.Bei(Of _myInputbox)(Sub(Box)
+                                                       Box.Controls.OfType(Of TextBox).Single().Text = "Wandvorgabe"
+                                                       Box.AcceptButton.PerformClick()
+                                                   End Sub)
+                FillEditorStart.Druecken(Dialog, "B_Save_MouseDown")
+                FillEditorStart.Druecken(Dialog, "FilterCancel_MouseDown")
+            End Sub)
+        Assert.Equal("Bezeichnung", Modul_Allgemein.Ini_Autofill.WertLesen("Wandvorgabe", "2.Name", "", 1024))
+        Assert.Equal("2.3456", Modul_Allgemein.Ini_Autofill.WertLesen("Wandvorgabe", "3.Value", "", 1024))
+        Assert.Equal("Außenwand", E.Zeile("0012HWA0000016806")(E.Spalte("Bezeichnung").DataPropertyName))
+
+        ' Load by double-click: a number column refuses "abc", a decimal is rounded.
+        E.Menue(Of Form_FillEdit)("autofill", "Bezeichnung",
+            Sub(Dialog)
+                Dim Liste = DirectCast(Dialog.Controls.Find("Vorschlag_Liste", True)(0), TreeView)
+                Liste.SelectedNode = Liste.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Wandvorgabe")
+                FillEditorStart.Druecken(Dialog, "Vorschlag_Liste_MouseDoubleClick")
+                Assert.False(CBool(Reihe(Dialog, "Bauteilnummer").Cells("aCHECK").Value))
+                FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
+            End Sub)
+        Dim Wand = E.Zeile("0012HWA0000016806")
+        Assert.Equal("Vorgabe", Wand(E.Spalte("Bezeichnung").DataPropertyName))
+        Assert.Equal(100, CInt(Wand(E.Spalte("Bauteilnummer").DataPropertyName)))
+        Assert.Equal(Math.Round(2.3456D, Modul_Allgemein.DecimalRounding, MidpointRounding.AwayFromZero), CDec(Wand(E.Spalte("Glasanteil").DataPropertyName)))
+    End Sub
+
+End Class
