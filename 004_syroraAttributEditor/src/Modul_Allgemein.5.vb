@@ -562,24 +562,25 @@ Partial Module Modul_Allgemein
 
     ''' <summary>
     ''' The value of a MultiEdit formula for a column of type nType (a leading "=" is optional):
-    ''' Excel computes it (ZelleRechnen) while MultiEdit has Excel running; otherwise IF ... THEN ... ELSE
-    ''' goes to Formula_IfElse, a calculation to DataTable.Compute for number columns, and a
-    ''' quoted text (e.g. "#DoNotEditCell#") gives the text; anything else is returned as it is.
+    ''' IF ... THEN ... ELSE goes to Formula_IfElse; any other formula Excel computes (ZelleRechnen)
+    ''' while MultiEdit has Excel running; without Excel a calculation goes to DataTable.Compute for
+    ''' number columns, and a quoted text (e.g. "#DoNotEditCell#") gives the text; anything else is
+    ''' returned as it is.
     ''' </summary>
     Public Function CalculateFormula(nFormula As String, nType As String) As Object
         Dim Formel As String = If(nFormula, "").Trim
         If Formel.StartsWith("=") Then Formel = Formel.Substring(1).Trim
-        Dim Ergebnis As Object = ZelleRechnen(Formel, nType)
-        If Ergebnis IsNot Nothing Then Return Ergebnis
-        If Formel.Length >= 2 AndAlso Formel.StartsWith("""") AndAlso Formel.EndsWith("""") AndAlso Formel.IndexOf(""""c, 1) = Formel.Length - 1 Then
-            Return Formel.Substring(1, Formel.Length - 2)
-        End If
-        If Formel.ToUpper.StartsWith("IF ") Then
+        If Formel.ToUpper.StartsWith("IF ") AndAlso InStr(Formel, " THEN ", CompareMethod.Text) > 0 Then
             Dim Zahl As Double, Text As String = ""
             If Formula_IfElse(Zahl, Formel, Text) Then
                 If InStr("|Int32|Int64|Integer|Long|Decimal|Double|", "|" & nType & "|", CompareMethod.Text) > 0 Then Return Zahl
                 Return Text
             End If
+        End If
+        Dim Ergebnis As Object = ZelleRechnen(Formel, nType)
+        If Ergebnis IsNot Nothing Then Return Ergebnis
+        If Formel.Length >= 2 AndAlso Formel.StartsWith("""") AndAlso Formel.EndsWith("""") AndAlso Formel.IndexOf(""""c, 1) = Formel.Length - 1 Then
+            Return Formel.Substring(1, Formel.Length - 2)
         End If
         If InStr("|Int32|Int64|Integer|Long|Decimal|Double|", "|" & nType & "|", CompareMethod.Text) > 0 Then
             Try

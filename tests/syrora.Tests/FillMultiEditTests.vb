@@ -152,3 +152,90 @@ Public Class FillEditTests
     End Sub
 
 End Class
+
+<Collection("Editor")>
+Public Class MultiEditTests
+    Implements IDisposable
+
+    Private ReadOnly E As New FillEditorStart
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Module_ExcelFormel.ExcelEnde()
+        E.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub MultiEditWritesAnExcelFormulaIntoTheSelectedRows()
+        E.Waehlen("0012HWA0000016806", "0012WAN0000016810")
+        E.Menue(Of Form_MultiEdit)("multiedit", "Bezeichnung",
+            Sub(Dialog)
+                Dialog.B_AllplanBauteilID.Checked = True
+                Dialog.Controls.Find("Allg_Formel", True)(0).Text = "=UPPER(""#Bezeichnung#"") & "" "" & #Bauteilnummer#"
+                FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
+            End Sub)
+
+        Dim Bezeichnung = E.Spalte("Bezeichnung").DataPropertyName
+        Assert.Equal("AUßENWAND 100", E.Zeile("0012HWA0000016806")(Bezeichnung))
+        Assert.Equal("INNENWAND 104", E.Zeile("0012WAN0000016810")(Bezeichnung))
+        Assert.Equal("Außenwand", E.Zeile("0012HWA0000016807")(Bezeichnung))
+    End Sub
+
+    ''' <summary>Runs MultiEdit_LetsGo for nHeader's column with nFormula on the given elements,
+    ''' as the menu does after the dialog (Excel running, sorter holding the rows).</summary>
+    Private Sub Rechnen(nHeader As String, nFormula As String, ParamArray nIDs() As String)
+        Assert.True(Module_ExcelFormel.ExcelStart())
+        Modul_Allgemein.TempString = nFormula
+        E.Fenster.sorter.Items.Clear()
+        For i = 0 To nIDs.Length - 1
+            E.Fenster.sorter.Items.Add("r" & Format(i, "000000000000") & "1|" & nIDs(i) & "| ")
+        Next
+        E.Fenster.MultiEdit_LetsGo(E.Spalte(nHeader).Index)
+    End Sub
+
+    <Theory>
+    <InlineData("SUM", 63.0)>
+    <InlineData("AVG", 15.75)>
+    <InlineData("MIN", 6.0)>
+    <InlineData("MAX", 30.0)>
+    Public Sub AggregateOverTheRowsTheCriteriaSelect(nAggregat As String, nErwartet As Decimal)
+        Rechnen("Glasanteil", nAggregat & "||<VOB_Fläche>||<Objekttyp> = 'Raum'", "0012HWA0000016806")
+        Assert.Equal(nErwartet, CDec(E.Zeile("0012HWA0000016806")(E.Spalte("Glasanteil").DataPropertyName)))
+    End Sub
+
+    <Fact>
+    Public Sub CountWritesTheNumberOfMatchingRowsWithTheRowsOwnValue()
+        ' #Material# takes each row's own value: four brick walls, three plasterboard walls.
+        Rechnen("Bauteilnummer", "COUNT||a1||<Material> = '#Material#' AND <Objekttyp> = 'Wand'", "0012HWA0000016806", "0012WAN0000016810")
+        Assert.Equal(4, CInt(E.Zeile("0012HWA0000016806")(E.Spalte("Bauteilnummer").DataPropertyName)))
+        Assert.Equal(3, CInt(E.Zeile("0012WAN0000016810")(E.Spalte("Bauteilnummer").DataPropertyName)))
+    End Sub
+
+    <Fact>
+    Public Sub SqlJoinsTheDistinctValuesInOrder()
+        Rechnen("Bezeichnung", "SQL||<Material>||<Objekttyp> = 'Wand'", "0012HWA0000016806")
+        Assert.Equal("Gipskarton,Ziegel", E.Zeile("0012HWA0000016806")(E.Spalte("Bezeichnung").DataPropertyName))
+    End Sub
+
+    <Fact>
+    Public Sub IfElseChoosesByTheRowsValue()
+        Rechnen("Bezeichnung", "IF #VOB_Fläche# > 10 THEN ""groß"" ELSE ""klein""", "0012RAU0000016802", "0012RAU0000016804")
+        Assert.Equal("groß", E.Zeile("0012RAU0000016802")(E.Spalte("Bezeichnung").DataPropertyName))
+        Assert.Equal("klein", E.Zeile("0012RAU0000016804")(E.Spalte("Bezeichnung").DataPropertyName))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelFormulaIsRoundedIntoANumberColumn()
+        Rechnen("Glasanteil", "ROUND(#VOB_Fläche# / 7, 3)", "0012RAU0000016802")
+        Assert.Equal(Math.Round(4.286D, Modul_Allgemein.DecimalRounding, MidpointRounding.AwayFromZero), CDec(E.Zeile("0012RAU0000016802")(E.Spalte("Glasanteil").DataPropertyName)))
+    End Sub
+
+    <Fact>
+    Public Sub FormulaWithAnErrorLeavesANumberAndGivesTheErrorAsText()
+        Dim Vorher = E.Zeile("0012RAU0000016802")(E.Spalte("Glasanteil").DataPropertyName)
+        Rechnen("Glasanteil", "#VOB_Fläche# / 0", "0012RAU0000016802")
+        Assert.Equal(Vorher, E.Zeile("0012RAU0000016802")(E.Spalte("Glasanteil").DataPropertyName))
+        Rechnen("Bezeichnung", "#VOB_Fläche# / 0", "0012RAU0000016802")
+        Assert.Equal("Error Div0", E.Zeile("0012RAU0000016802")(E.Spalte("Bezeichnung").DataPropertyName))
+    End Sub
+
+End Class
