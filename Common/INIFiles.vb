@@ -19,6 +19,8 @@ Public MustInherit Class INIDatei
     Public Function WertLesen(Sektion As String, Schlüssel As String, Optional Standard As String = "", Optional Größe As Integer = 1024) As String
         Dim z = Zeilen(), i = SchlüsselZeile(z, Sektion, Schlüssel)
         Dim Wert As String = If(i < 0, If(Standard, ""), z(i).Substring(z(i).IndexOf("="c) + 1).Trim)
+        ' As in Windows, a value enclosed in single or double quotes is read without them.
+        If i >= 0 AndAlso Wert.Length >= 2 AndAlso (Wert(0) = """"c OrElse Wert(0) = "'"c) AndAlso Wert(Wert.Length - 1) = Wert(0) Then Wert = Wert.Substring(1, Wert.Length - 2)
         Return Kürzen(Wert, Größe)
     End Function
 

@@ -525,8 +525,9 @@ Public Class Form_MultiEdit
     Private Function getLaenge(ByVal nText As String, ByVal nRefText As String, ByVal nfont As Font) As String
         getLaenge = nText
         ' Appends spaces until the measured width reaches the reference text. A text already wider
-        ' than the reference is returned unchanged.
-        While TextRenderer.MeasureText(getLaenge, nfont).Width < TextRenderer.MeasureText(nRefText, nfont).Width
+        ' than the reference is returned unchanged. Both are measured with a "|" behind them, as
+        ' Mono's MeasureText leaves trailing spaces out, which would never end the loop.
+        While TextRenderer.MeasureText(getLaenge & "|", nfont).Width < TextRenderer.MeasureText(nRefText & "|", nfont).Width
             getLaenge &= " "
         End While
     End Function

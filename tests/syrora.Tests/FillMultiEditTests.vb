@@ -127,7 +127,7 @@ Public Class FillEditTests
                 Next
                 FillEditorStart.Bei(Of _myInputbox)(Sub(Box)
                                                        Box.Controls.OfType(Of TextBox).Single().Text = "Wandvorgabe"
-                                                       Box.AcceptButton.PerformClick()
+                                                       Box.DialogResult = DialogResult.OK
                                                    End Sub)
                 FillEditorStart.Druecken(Dialog, "B_Save_MouseDown")
                 FillEditorStart.Druecken(Dialog, "FilterCancel_MouseDown")
@@ -178,6 +178,31 @@ Public Class MultiEditTests
         Assert.Equal("AUßENWAND 100", E.Zeile("0012HWA0000016806")(Bezeichnung))
         Assert.Equal("INNENWAND 104", E.Zeile("0012WAN0000016810")(Bezeichnung))
         Assert.Equal("Außenwand", E.Zeile("0012HWA0000016807")(Bezeichnung))
+    End Sub
+
+    <Fact>
+    Public Sub PresetIsSavedAndTakenBackThroughMultiUse()
+        E.Waehlen("0012RAU0000016802")
+        E.Menue(Of Form_MultiEdit)("multiedit", "Bezeichnung",
+            Sub(Dialog)
+                Dim Formel = Dialog.Controls.Find("Allg_Formel", True)(0)
+                Dialog.B_AllplanBauteilID.Checked = True
+                Formel.Text = "=""Raum "" & #VOB_Fläche#"
+                FillEditorStart.Bei(Of _myInputbox)(Sub(Box)
+                                                       Box.Controls.OfType(Of TextBox).Single().Text = "Raumtext"
+                                                       Box.DialogResult = DialogResult.OK
+                                                   End Sub)
+                FillEditorStart.Druecken(Dialog, "B_Save_MouseDown")
+                Formel.Text = ""
+                Dim Liste = DirectCast(Dialog.Controls.Find("FilterList", True)(0), TreeView)
+                Liste.SelectedNode = Liste.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Raumtext")
+                FillEditorStart.Bei(Of Form_MultiUse)(Sub(Use) FillEditorStart.Druecken(Use, "FilterOk_MouseDown"))
+                FillEditorStart.Druecken(Dialog, "FilterList_DoubleClick")
+                FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
+            End Sub)
+
+        Assert.Equal("""Raum "" & #VOB_Fläche#", Modul_Allgemein.Ini_Multiedit.WertLesen("Bezeichnung", "1.Formula", "", 1024))
+        Assert.Equal("Raum 30", E.Zeile("0012RAU0000016802")(E.Spalte("Bezeichnung").DataPropertyName))
     End Sub
 
     ''' <summary>Runs MultiEdit_LetsGo for nHeader's column with nFormula on the given elements,
