@@ -39,6 +39,7 @@ Partial Public Class Form_Main
         ProgramFolders2()
         LicenseCheck()
         AllplanAttributeLaden()
+        AllplanLayerLaden()
 
         AllplanExportDatei(FormSplash.Info)
         FormSplash.Info.Text = SprachInfo(32) & " ..."

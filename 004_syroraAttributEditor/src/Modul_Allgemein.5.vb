@@ -307,6 +307,30 @@ Partial Module Modul_Allgemein
     End Sub
 
     ''' <summary>
+    ''' Reads Allplan's layer structure into the parallel Allpl_Layer* arrays (main group, group,
+    ''' short name, full name, number), sorted by main group and group as the layer picker needs
+    ''' them. It comes from layer.txt in the office standard (std) or, when the project keeps its
+    ''' own layers (LAYER = PRJ), in the project folder: one layer a line, its five parts separated
+    ''' by tabs. Without the file the arrays are empty.
+    ''' </summary>
+    Public Sub AllplanLayerLaden()
+        Dim Ordner As String = If(Allpl_PathSettings(4) = 2 AndAlso Allpl_PathPrj <> "", Allpl_PathPrj, Allpl_PathNet & "\std")
+        Dim Layer As New List(Of String())
+        If File.Exists(Ordner & "\layer.txt") Then
+            For Each Zeile As String In File.ReadAllLines(Ordner & "\layer.txt", System.Text.Encoding.UTF8)
+                Dim Teile() As String = Zeile.Split(Chr(9))
+                If Teile.Length >= 5 AndAlso Teile(2).Trim <> "" AndAlso IsNumeric(Teile(4)) Then Layer.Add(Teile)
+            Next
+        End If
+        Layer = Layer.OrderBy(Function(t) t(0).Trim).ThenBy(Function(t) t(1).Trim).ToList
+        Allpl_LayerLevel1Name = Layer.Select(Function(t) t(0).Trim).ToArray
+        Allpl_LayerLevel2Name = Layer.Select(Function(t) t(1).Trim).ToArray
+        Allpl_LayerAbbreviation = Layer.Select(Function(t) t(2).Trim).ToArray
+        Allpl_LayerFullName = Layer.Select(Function(t) t(3).Trim).ToArray
+        Allpl_LayerNumber = Layer.Select(Function(t) CInt(t(4))).ToArray
+    End Sub
+
+    ''' <summary>
     ''' Checks the lines of an export file before they are loaded. -1: every line fits the header.
     ''' A positive count: so many data lines have fewer fields than the header (their missing
     ''' fields keep the column defaults). -2: a data line has more fields than the header, so its

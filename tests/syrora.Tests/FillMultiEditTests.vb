@@ -27,6 +27,11 @@ Public Class FillEditorStart
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' A dialog that never opened leaves its timer waiting: it must not act in the next test.
+        For Each Uhr In Wartend
+            Uhr.Dispose()
+        Next
+        Wartend.Clear()
         Fenster.Dispose()
         Directory.Delete(Root, True)
     End Sub
@@ -55,8 +60,11 @@ Public Class FillEditorStart
 
     ''' <summary>Runs nDialog once on the next open dialog of type T (from a timer, so inside its
     ''' modal loop).</summary>
+    Private Shared ReadOnly Wartend As New List(Of Timer)
+
     Public Shared Sub Bei(Of T As Form)(nDialog As Action(Of T))
         Dim Uhr As New Timer With {.Interval = 50}
+        Wartend.Add(Uhr)
         AddHandler Uhr.Tick, Sub()
                                  Dim Dialog = Application.OpenForms.OfType(Of T).FirstOrDefault()
                                  If Dialog Is Nothing OrElse Not Dialog.Visible Then Return
@@ -149,6 +157,34 @@ Public Class FillEditTests
         Assert.Equal("Vorgabe", Wand(E.Spalte("Bezeichnung").DataPropertyName))
         Assert.Equal(100, CInt(Wand(E.Spalte("Bauteilnummer").DataPropertyName)))
         Assert.Equal(Math.Round(2.3456D, Modul_Allgemein.DecimalRounding, MidpointRounding.AwayFromZero), CDec(Wand(E.Spalte("Glasanteil").DataPropertyName)))
+    End Sub
+
+    <Fact>
+    Public Sub LayerPickedInTheLayerTreeFillsLayerAndLayerName()
+        E.Waehlen("0012HWA0000016806")
+        E.Menue(Of Form_FillEdit)("autofill", "Bezeichnung",
+            Sub(Dialog)
+                Dim Attribute = DirectCast(Dialog.Controls.Find("Attribute", True)(0), DataGridView)
+                Dim Layer = Reihe(Dialog, "Layer")
+                Layer.Cells("aCHECK").Value = True
+                FillEditorStart.Bei(Of Form_Layer)(
+                    Sub(Auswahl)
+                        Dim Baum = DirectCast(Auswahl.Controls.Find("Layer", True)(0), EvteRio.Windows.iGridLib.iGrid)
+                        ' The tree: main group, group, then its layers.
+                        Assert.Equal({"Architektur", "Bauteile", "AR_WAND"}, Enumerable.Range(0, 3).Select(Function(i) Baum.Cells(i, "Layer").Text))
+                        Dim Stuetze = Enumerable.Range(0, Baum.Rows.Count).Single(Function(i) Baum.Cells(i, "LayerAbbreviation").Text = "AR_STUETZE")
+                        Auswahl.GetType().GetMethod("Layer_CellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Auswahl, {Nothing, New EvteRio.Windows.iGridLib.iGCellDoubleClickEventArgs(Stuetze, 0, EvteRio.Windows.iGridLib.iGKeys.None, 1, 0, 0)})
+                    End Sub)
+                Dialog.GetType().GetMethod("Attribute_CellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dialog, {Attribute, New DataGridViewCellEventArgs(Attribute.Columns("aValue").Index, Layer.Index)})
+                Assert.Equal("AR_STUETZE", Layer.Cells("aValue").Value)
+                Assert.Equal("Stützen", Modul_Allgemein.TempLayerName)
+                FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
+            End Sub)
+
+        Dim Wand = E.Zeile("0012HWA0000016806")
+        Assert.Equal("AR_STUETZE", Wand(Modul_Allgemein.ColLayerShort))
+        Assert.Equal("Stützen", Wand(Modul_Allgemein.ColLayerName))
+        Assert.Equal("Wände", E.Zeile("0012HWA0000016807")(Modul_Allgemein.ColLayerName))
     End Sub
 
 End Class
