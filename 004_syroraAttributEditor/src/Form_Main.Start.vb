@@ -40,6 +40,8 @@ Partial Public Class Form_Main
         LicenseCheck()
         AllplanAttributeLaden()
         AllplanLayerLaden()
+        AutoFillName = SprachInfo(411)
+        MultieditName = SprachInfo(560)
 
         AllplanExportDatei(FormSplash.Info)
         FormSplash.Info.Text = SprachInfo(32) & " ..."
