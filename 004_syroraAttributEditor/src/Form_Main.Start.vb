@@ -39,6 +39,9 @@ Partial Public Class Form_Main
         ProgramFolders2()
         LicenseCheck()
         AllplanAttributeLaden()
+        AllplanLayerLaden()
+        AutoFillName = SprachInfo(411)
+        MultieditName = SprachInfo(560)
 
         AllplanExportDatei(FormSplash.Info)
         FormSplash.Info.Text = SprachInfo(32) & " ..."
