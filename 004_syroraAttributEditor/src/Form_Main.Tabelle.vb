@@ -59,6 +59,9 @@ Partial Public Class Form_Main
         MenueEintrag(SprachInfo("FilterSave"), "DialogFilter|save|" & nCol).Enabled = FilterEintrag(nCol) <> ""
         MenueEintrag(SprachInfo("FilterDelete"), "DialogFilter|delete|" & nCol).Enabled = FilterEintrag(nCol) <> ""
         SubMenu.Items.Add("-")
+        MenueEintrag(AutoFillName, "DialogFilter|autofill|" & nCol)
+        MenueEintrag(MultieditName, "DialogFilter|multiedit|" & nCol)
+        SubMenu.Items.Add("-")
         For Each Sonder As String() In {({"I", "a1"}), ({"P", "a2"}), ({"S", "a7"}), ({"R", "a5"}), ({"W", "a6"})}
             If Not DatagridViewAuswertung.Columns.Contains(Sonder(1)) Then Continue For
             Dim Eintrag As ToolStripMenuItem = MenueEintrag(Sonder(0) & ": " & DatagridViewAuswertung.Columns(Sonder(1)).HeaderText, "Sonderspalte|" & Sonder(0))

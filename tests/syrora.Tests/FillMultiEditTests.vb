@@ -4,7 +4,7 @@ Imports Xunit
 Imports syrora.AttributEditor
 
 ' AutoFill (Form_FillEdit), the layer picker (Form_Layer) and MultiEdit (Form_MultiEdit) on the
-' sample, each started as the filter row's menu starts it: SubMenu_Click with the item's tag
+' sample, each started from the column header's menu (KopfMenue): SubMenu_Click with the item's tag
 ' "DialogFilter|<action>|<column>". The modal dialogs are driven from a timer on the test's thread.
 Public Class FillEditorStart
     Implements IDisposable
@@ -75,11 +75,14 @@ Public Class FillEditorStart
         Uhr.Start()
     End Sub
 
-    ''' <summary>Clicks the filter row's menu item "DialogFilter|nAction|column of nHeader"; while
+    ''' <summary>Clicks the column header menu's item "DialogFilter|nAction|column of nHeader"; while
     ''' its dialog of type T is open, nDialog runs on it.</summary>
     Public Sub Menue(Of T As Form)(nAction As String, nHeader As String, nDialog As Action(Of T))
         Bei(nDialog)
-        Dim Item As New ToolStripMenuItem With {.Tag = "DialogFilter|" & nAction & "|" & Spalte(nHeader).Index}
+        Dim Art = GetType(Form_Main)
+        Art.GetMethod("KopfMenue", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Fenster, {Spalte(nHeader).Index})
+        Dim Menue = CType(Art.GetField("SubMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fenster), ContextMenuStrip)
+        Dim Item = Menue.Items.OfType(Of ToolStripMenuItem).Single(Function(m) m.Tag.ToString = "DialogFilter|" & nAction & "|" & Spalte(nHeader).Index)
         GetType(Form_Main).GetMethod("SubMenu_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Fenster, {Item, EventArgs.Empty})
     End Sub
 
