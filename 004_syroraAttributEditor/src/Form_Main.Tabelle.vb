@@ -23,12 +23,21 @@ Partial Public Class Form_Main
         Dim Treffer As DataGridView.HitTestInfo = DatagridViewAuswertung.HitTest(e.X, e.Y)
         If Treffer.ColumnIndex < 0 Then Exit Sub
         If Treffer.Type = DataGridViewHitTestType.Cell Then
-            If Not DatagridViewAuswertung.Rows(Treffer.RowIndex).Selected Then
+            ' A click into the selected cells keeps them selected for the cell entries below.
+            If Not DatagridViewAuswertung.Rows(Treffer.RowIndex).Selected AndAlso Not DatagridViewAuswertung(Treffer.ColumnIndex, Treffer.RowIndex).Selected Then
                 DatagridViewAuswertung.ClearSelection()
                 DatagridViewAuswertung.CurrentCell = DatagridViewAuswertung(Treffer.ColumnIndex, Treffer.RowIndex)
                 DatagridViewAuswertung.Rows(Treffer.RowIndex).Selected = True
             End If
             ZellMenue(Treffer.RowIndex, Treffer.ColumnIndex)
+            ' Mono's grid selects the clicked cell alone after this event, whatever the button: the
+            ' selection the menu was built for is given back after it, as Windows keeps it.
+            Dim Zellen As DataGridViewCell() = DatagridViewAuswertung.SelectedCells.Cast(Of DataGridViewCell).ToArray
+            Dim Zeilen As DataGridViewRow() = DatagridViewAuswertung.SelectedRows.Cast(Of DataGridViewRow).ToArray
+            BeginInvoke(Sub()
+                            For Each Zelle In Zellen : Zelle.Selected = True : Next
+                            For Each Zeile In Zeilen : Zeile.Selected = True : Next
+                        End Sub)
         ElseIf Treffer.Type = DataGridViewHitTestType.ColumnHeader Then
             KopfMenue(Treffer.ColumnIndex)
         Else
@@ -43,6 +52,35 @@ Partial Public Class Form_Main
         MenueEintrag(SprachInfo("FilterValueAdd"), "FilterMenu|addNormalx|" & nRow & "|" & nCol)
         SubMenu.Items.Add("-")
         MenueEintrag(SprachInfo("FilterDelete"), "DialogFilter|delete|" & nCol).Enabled = FilterEintrag(nCol) <> ""
+        ZellMenueAllplan(nRow, nCol)
+    End Sub
+
+    ' Cells selected (not whole rows) in columns whose values Allplan takes: delete their values in
+    ' Allplan (ClearCells) or mark them to be sent again (RestoreCells). A cell of a parent's value
+    ' column (RefCol, ParentCode & attribute, read from the parent element): take its value into the
+    ' attribute's own column of the selected rows (CellCopy).
+    Private Sub ZellMenueAllplan(nRow As Integer, nCol As Integer)
+        Dim Spalten As New List(Of Integer), IDs As New List(Of String)
+        For Each Zelle As DataGridViewCell In DatagridViewAuswertung.SelectedCells
+            Dim ID As String = If(DatagridViewAuswertung.Item("a1", Zelle.RowIndex).Value, "").ToString
+            If ID <> "" AndAlso Not IDs.Contains(ID) Then IDs.Add(ID)
+            If DatagridViewAuswertung.SelectedRows.Count > 0 OrElse Spalten.Contains(Zelle.ColumnIndex) OrElse Not Zelle.OwningColumn.Visible Then Continue For
+            If SpalteBearbeitbar(Zelle.ColumnIndex) AndAlso Zelle.OwningColumn.Name <> ColLayerShort Then Spalten.Add(Zelle.ColumnIndex)
+        Next
+        If Spalten.Count > 0 Then
+            SubMenu.Items.Add("-")
+            MenueEintrag(SprachInfo("ClearCells"), "ClearCells|" & String.Join(",", Spalten)).Image = My.Resources.Res_Images.AllplanDelete
+            MenueEintrag(SprachInfo("RestoreCells"), "RestoreCells|" & String.Join(",", Spalten))
+        End If
+
+        Dim Kopf As String = DatagridViewAuswertung.Columns(nCol).HeaderText
+        If InStr("|" & RefCol & "|", "|" & DatagridViewAuswertung.Columns(nCol).Name & "|") = 0 OrElse Not Kopf.StartsWith(ParentCode) Then Exit Sub
+        For Each Ziel As DataGridViewColumn In DatagridViewAuswertung.Columns
+            If Ziel.HeaderText <> Kopf.Substring(ParentCode.Length) OrElse Not SpalteBearbeitbar(Ziel.Index) Then Continue For
+            SubMenu.Items.Add("-")
+            MenueEintrag(SprachInfo("CellCopy", "", Ziel.HeaderText), "CellCopy|" & nRow & "|" & nCol & "|" & Ziel.Index & "|" & String.Join(",", IDs))
+            Exit For
+        Next
     End Sub
 
     Private Sub KopfMenue(nCol As Integer)
