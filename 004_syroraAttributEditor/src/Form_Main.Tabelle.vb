@@ -56,21 +56,22 @@ Partial Public Class Form_Main
     End Sub
 
     ' Cells selected (not whole rows) in columns whose values Allplan takes: delete their values in
-    ' Allplan (ClearCells) or mark them to be sent again (RestoreCells). A cell of a parent's value
+    ' Allplan (ClearCells) or mark them to be sent again (RestoreCells, which marks every selected
+    ' cell, so only when no other column's cell is selected). A cell of a parent's value
     ' column (RefCol, ParentCode & attribute, read from the parent element): take its value into the
     ' attribute's own column of the selected rows (CellCopy).
     Private Sub ZellMenueAllplan(nRow As Integer, nCol As Integer)
-        Dim Spalten As New List(Of Integer), IDs As New List(Of String)
+        Dim Spalten As New List(Of Integer), IDs As New List(Of String), Andere As Boolean = False
         For Each Zelle As DataGridViewCell In DatagridViewAuswertung.SelectedCells
             Dim ID As String = If(DatagridViewAuswertung.Item("a1", Zelle.RowIndex).Value, "").ToString
             If ID <> "" AndAlso Not IDs.Contains(ID) Then IDs.Add(ID)
             If DatagridViewAuswertung.SelectedRows.Count > 0 OrElse Spalten.Contains(Zelle.ColumnIndex) OrElse Not Zelle.OwningColumn.Visible Then Continue For
-            If SpalteBearbeitbar(Zelle.ColumnIndex) AndAlso Zelle.OwningColumn.Name <> ColLayerShort Then Spalten.Add(Zelle.ColumnIndex)
+            If SpalteBearbeitbar(Zelle.ColumnIndex) AndAlso Zelle.OwningColumn.Name <> ColLayerShort Then Spalten.Add(Zelle.ColumnIndex) Else Andere = True
         Next
         If Spalten.Count > 0 Then
             SubMenu.Items.Add("-")
             MenueEintrag(SprachInfo("ClearCells"), "ClearCells|" & String.Join(",", Spalten)).Image = My.Resources.Res_Images.AllplanDelete
-            MenueEintrag(SprachInfo("RestoreCells"), "RestoreCells|" & String.Join(",", Spalten))
+            MenueEintrag(SprachInfo("RestoreCells"), "RestoreCells|" & String.Join(",", Spalten)).Enabled = Not Andere
         End If
 
         Dim Kopf As String = DatagridViewAuswertung.Columns(nCol).HeaderText

@@ -39,6 +39,8 @@ Public Class AllplanCellTests
         Markieren("0012TUE0000016813|Bezeichnung", "0012TUE0000016814|Bezeichnung", "0012TUE0000016815|Brandschutz", "0012TUE0000016815|Objektname")
         Dim Tag = RechtsKlick("0012TUE0000016814", "Bezeichnung", "ClearCells")
         Assert.Equal({b.Index, s.Index}.OrderBy(Function(i) i), Tag.Split("|"c)(1).Split(","c).Select(Function(i) CInt(i)).OrderBy(Function(i) i))
+        ' Restoring marks every selected cell, so not with a locked column's cell among them.
+        Assert.False(Menue().Cast(Of ToolStripItem).Single(Function(i) If(i.Tag, "").ToString.StartsWith("RestoreCells|")).Enabled)
         MenueKlicken(Tag)
         Dim Dateien = Importe().OrderBy(Function(f) f(0)).ToArray
         Assert.Equal({"Allright_Bauteil_ID" & vbTab & "Bezeichnung", "0012TUE0000016813" & vbTab & "<delete>", "0012TUE0000016814" & vbTab & "<delete>"}, Dateien(0).Take(1).Concat(Dateien(0).Skip(1).OrderBy(Function(z) z)))
