@@ -29,6 +29,14 @@ Partial Public Class Form_Main
                 MsgBox(SprachInfo(141, "", "", "", "", "", "", ""), MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
                 Exit Sub
         End Select
+        ExcelImportNachLizenz()
+    End Sub
+
+    ''' <summary>
+    ''' The Excel import past the licence gate of But_Excel_imp_MouseDown.
+    ''' </summary>
+    Private Sub ExcelImportNachLizenz()
+        On Error Resume Next
 
         ' The stored folder is used only if it still exists. It is updated after each chosen file.
         If System.IO.Directory.Exists(Ini_USER.WertLesen("Settings", "ExcelImportPath", "", 1024)) Then

@@ -20,7 +20,7 @@ Partial Public Class Form_Main
     ''' to the next one, so results are checked explicitly, as with xlApp being Nothing or
     ''' report.xml still being present.
     ''' </summary>
-    Private Sub G32_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub G32_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles G32.MouseDown
         On Error Resume Next
         Fokus.Focus() 'Focus auf nicht sichtbares Feld um Markierungen wegzubekommen
 

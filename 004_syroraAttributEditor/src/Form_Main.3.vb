@@ -24,6 +24,14 @@ Partial Public Class Form_Main
                 MsgBox(SprachInfo(141, "", "", "", "", "", "", ""), MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
                 Exit Sub
         End Select
+        ListenGeneratorNachLizenz()
+    End Sub
+
+    ''' <summary>
+    ''' The list generator report past the licence gate of But_Excel_lg_MouseDown.
+    ''' </summary>
+    Private Sub ListenGeneratorNachLizenz()
+        On Error Resume Next
 
         If System.IO.Directory.Exists(LGservPfad) = False Then
             MsgBox(SprachInfo(155, "", "", "", "", "", "", "") & vbNewLine & LGservPfad, MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
