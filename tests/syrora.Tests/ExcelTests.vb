@@ -194,3 +194,103 @@ Public Class ExcelSpreadsheetMLTests
 
 
 End Class
+
+<Collection("Editor")>
+Public Class ListGenTests
+    Inherits ExcelEditorFixture
+
+    Private ReadOnly CspIni As String = Modul_Allgemein.Folder_CSPini & "\csp.ini"
+    Private ReadOnly CspIniAlt As Boolean = File.Exists(CspIni.Replace("\", "/"))
+
+    Public Overrides Sub Dispose()
+        If Not CspIniAlt Then File.Delete(CspIni.Replace("\", "/"))
+        MyBase.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A list generator folder with the template Vorlagen\Liste.xltx whose "Def" sheet holds
+    ''' nDef (rows of cells from A1) or, with nDef Nothing, a workbook without a "Def" sheet; then
+    ''' the job past the licence gate, with the template picked in Form_LG and the address nAdresse.
+    ''' </summary>
+    Private Sub ListeErstellen(nDef As String()(), nAdresse As String)
+        Modul_Allgemein.LGservPfad = Path.Combine(Root, "LG")
+        Directory.CreateDirectory(Path.Combine(Root, "LG", "Vorlagen"))
+        Using wb As New XLWorkbook
+            wb.Worksheets.Add("Liste")
+            If nDef IsNot Nothing Then
+                Dim ws = wb.Worksheets.Add("Def")
+                For z As Integer = 0 To nDef.Length - 1
+                    For s As Integer = 0 To nDef(z).Length - 1
+                        If nDef(z)(s) <> "" Then ws.Cell(z + 1, s + 1).Value = nDef(z)(s)
+                    Next
+                Next
+            End If
+            wb.SaveAs(Path.Combine(Root, "LG", "Vorlagen", "Liste.xltx"))
+        End Using
+        For Each Datei In {"report.xml", "Attributes.xml"}
+            File.Delete(Path.Combine(Modul_Allgemein.Folder_Temp, Datei))
+        Next
+        Dialog = Sub(f)
+                     Dim LG = TryCast(f, Form_LG)
+                     If LG Is Nothing Then Exit Sub
+                     LG.Address1.Text = nAdresse
+                     LG.Vorlagen.SelectedIndex = LG.Vorlagen.Items.IndexOf("Liste")
+                     GetType(Form_LG).GetMethod("Vorlagen_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(LG, {LG.Vorlagen, EventArgs.Empty})
+                 End Sub
+        MyBase.Ausfuehren("ListenGeneratorNachLizenz")
+    End Sub
+
+    Private Function Csp(nKey As String) As String
+        Return INIansiDirect.DirectRead(CspIni, "ListenGenerator", nKey, "-", 1024)
+    End Function
+
+    <Fact>
+    Public Sub ReportCspIniAndAttributesAreWrittenForTheListGenerator()
+        ListeErstellen({({"", "Bezeichnung", "P_Bezeichnung", "Bauteil"}), ({"AttributNachkommastellen", "1"})}, "Planungsbüro Muster")
+
+        Dim Bericht = Path.Combine(Modul_Allgemein.Folder_Temp, "report.xml")
+        Dim Tabelle = Zeilen(Bericht)
+        ' The grid's columns first, then the P_ columns.
+        Assert.Equal({"Allright_Bauteil_ID", "Bezeichnung", "Bauteil", "P_Bezeichnung"}, Tabelle(0).Select(Function(c) c.InnerText))
+        Assert.Equal(26, Tabelle.Count)
+        ' A door's P_ cell is its wall's; the room's "Bauteil" (39.806) is rounded to the sheet's one decimal.
+        Assert.Equal("Innenwand", Tabelle.Single(Function(z) z(0).InnerText = "0012TUE0000016813")(3).InnerText)
+        Assert.Equal("39.8", Tabelle.Single(Function(z) z(0).InnerText = "0012RAU0000016802")(2).InnerText)
+
+        Assert.Equal("", Csp("Runtime"))
+        Assert.Equal(Bericht.Replace("/", "\"), Csp("autorun").Replace("/", "\"))
+        Assert.EndsWith("Liste.xltx", Csp("autovorlage"))
+        Assert.Equal(Modul_Allgemein.Folder_Temp & "\Attributes.xml", Csp("autoprj"))
+        Assert.Equal(Modul_Allgemein.Folder_Temp & "\LG_Referenz", Csp("autoref"))
+        Assert.Equal("1", Csp("syroraMenu"))
+        Assert.Equal("-", Csp("autoimport"))
+        Dim Attribute = File.ReadAllText(Path.Combine(Modul_Allgemein.Folder_Temp, "Attributes.xml"))
+        Assert.Contains("<name>HeaderName</name>" & vbCrLf & "   <value>Planungsbüro Muster</value>", Attribute.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+    End Sub
+
+    <Fact>
+    Public Sub DefSheetFilterRowAggregateAndLogNameRule()
+        ListeErstellen({({"", "Bezeichnung", "csp-formel", "COUNT||a1||[a2] = '#Allright_Bauteil_ID#'"}),
+                    ({"AttributFilter", "Innenwand"}),
+                    ({"LogName", ""})}, "")
+
+        Dim Tabelle = Zeilen(Path.Combine(Modul_Allgemein.Folder_Temp, "report.xml"))
+        ' The filter row leaves the three inner walls; the formula column is not reported; the
+        ' count is that of the elements whose parent is the row's element.
+        Assert.Equal(3, Fenster.DatagridViewAuswertung.Rows.Count)
+        Dim Zahlen = Tabelle.Skip(1).ToDictionary(Function(z) z(0).InnerText, Function(z) z(2).InnerText)
+        Assert.Equal(New Dictionary(Of String, String) From {{"0012WAN0000016810", "1"}, {"0012WAN0000016811", "1"}, {"0012WAN0000016812", "2"}}, Zahlen)
+        Assert.Equal(3, Tabelle(0).Count)
+        Assert.Equal("1", Csp("autoimport"))
+        Assert.Equal("-", Csp("autoPruef"))
+    End Sub
+
+    <Fact>
+    Public Sub TemplateWithoutDefSheetStopsWithItsMessage()
+        ListeErstellen(Nothing, "")
+
+        Assert.Equal("Das Tabellenblatt ""DEF"" wurde in der Vorlage nicht gefunden.", Meldungen.Last)
+        Assert.False(File.Exists(Path.Combine(Modul_Allgemein.Folder_Temp, "report.xml")))
+    End Sub
+
+End Class
