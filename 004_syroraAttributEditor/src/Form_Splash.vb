@@ -18,7 +18,7 @@ Public Class Form_Splash
         ShowInTaskbar = False
         BackColor = Color.White
         Size = New Size(420, 120)
-        Titel.Font = New Font(Font.FontFamily, 14, FontStyle.Bold)
+        Titel.Font = New Font(Font.Name, 14, FontStyle.Bold)
         Titel.SetBounds(16, 16, 388, 32)
         Info.SetBounds(16, 70, 388, 32)
         Controls.Add(Titel)
