@@ -9,8 +9,8 @@ Imports System.Text
 Partial Public Class Form_Main
     Inherits System.Windows.Forms.Form
 
-    Public AVAattribute() As String
-    Public EXPOini As INIunicode
+    Public AVAattribute(40) As String
+    Public EXPOini As New INIunicode("")
     Private AVAfillNull As String
     Private KnotenAnz As Long
     Private KnotenAnzText As Long

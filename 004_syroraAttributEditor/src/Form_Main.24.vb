@@ -491,7 +491,7 @@ Partial Public Class Form_Main
     Private expZeile As Integer
     Private expBuchstabe As Integer
     Private expSprung As Integer
-    Private expFields() As String
+    Private expFields(9) As String
 
 #End Region
 

@@ -32,7 +32,7 @@ Partial Public Class Form_Main
     ''' </summary>
     Private Sub AVAtoDoAktion()
         If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."
-        If AVAtrennerIndex Is Nothing Then AVAtrennerIndex = ""
+        If AVAtrennerIndex Is Nothing OrElse AVAtrennerIndex = "" Then AVAtrennerIndex = "-"
         Dim Schritte() As Boolean = CType(AVAtoDo.Clone, Boolean())
         For i As Integer = 0 To AVAtoDo.Length - 1
             AVAtoDo(i) = False
@@ -86,6 +86,19 @@ Partial Public Class Form_Main
                 AVAattribute(2) = "ONORM " & Wurzel.Name
                 AVAattribute(1) = _XML.XML_getAttributString(Wurzel, "version", "")
                 Ok = ONORMimp(Wurzel, Lv)
+                ' The ÖNORM export (ONORM_EXPdaUpdate) writes the quantities into this file: it is
+                ' kept as ONORMwrite.xml in ONORM.zip, with its root (23) and the bill's path (24).
+                AVAattribute(23) = Wurzel.Name
+                Dim Pfad As New List(Of String)
+                Dim Teil As XmlNode = Lv
+                Do While Teil IsNot Nothing AndAlso Teil IsNot Wurzel
+                    Pfad.Insert(0, Teil.Name) : Teil = Teil.ParentNode
+                Loop
+                AVAattribute(24) = String.Join("", Pfad)
+                If File.Exists(AVAaktordner & "\ONORM.zip") Then File.Delete(AVAaktordner & "\ONORM.zip")
+                Using Archiv As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(AVAaktordner & "\ONORM.zip", IO.Compression.ZipArchiveMode.Create)
+                    IO.Compression.ZipFileExtensions.CreateEntryFromFile(Archiv, nFile, "ONORMwrite.xml")
+                End Using
             End If
             If Not Ok Then Return False
             With AVAdb
@@ -116,7 +129,7 @@ Partial Public Class Form_Main
     ''' </summary>
     Private Sub InitAVAdb()
         If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."
-        If AVAtrennerIndex Is Nothing Then AVAtrennerIndex = ""
+        If AVAtrennerIndex Is Nothing OrElse AVAtrennerIndex = "" Then AVAtrennerIndex = "-"
         AVAdb = New DataTable(AVAbereich)
         AVAdb.Columns.Add("ID", GetType(Integer))
         For Each Name As String In {"KEY", "Type", "SubType", "Structure", "WBS", "FullWBS", "WBSzeroFalse", "FullWBSzeroFalse", "WBSzeroTrue", "FullWBSzeroTrue",
@@ -561,22 +574,23 @@ Partial Public Class Form_Main
     End Sub
 
     ''' <summary>
-    ''' The number of the quantity sheet line for a GAEB quantity take-off: sheet (5 digits),
-    ''' line (2 digits) and letter. nStep 0 continues on the current sheet, a step moves to the
-    ''' sheet that many numbers further on; a full sheet (99 lines) continues with the next letter.
+    ''' The sheet and line number that closes each line of a GAEB quantity take-off (REB 23.003):
+    ''' sheet (4 digits) and line (2 digits). The first line of an export is line 1 of the sheet
+    ''' the export starts on (expZeile); each further line is the next one, and nStep (the sheet
+    ''' step of EXPORT.ini, given when the item changes) moves that many lines on, so that lines
+    ''' can be added later. Past line 99 the count goes on with line 1 of the next sheet.
     ''' </summary>
     Private Function GAEB_BlattNr(nStep As Integer) As String
-        If nStep > 0 AndAlso expIndex > -1 Then
-            expZeile += nStep
-            expIndex = -1
-            expBuchstabe = 65
-        End If
-        expIndex += 1
-        If expIndex > 99 Then
+        If expIndex < 0 Then
             expIndex = 1
-            expBuchstabe += 1
+        Else
+            expIndex += Math.Max(1, nStep)
         End If
-        Return Format(expZeile, "00000") & Format(expIndex, "00") & Chr(expBuchstabe)
+        Do While expIndex > 99
+            expIndex -= 99
+            expZeile += 1
+        Loop
+        Return Format(expZeile, "0000") & Format(expIndex, "00")
     End Function
 
     ''' <summary>
@@ -607,31 +621,26 @@ Partial Public Class Form_Main
     End Function
 
     ''' <summary>
-    ''' The quantity lines of an item for the GAEB X31 export: for row nRow of the AVA tree, its
-    ''' quantity details (one per element) as QtyDetermItem elements, written before the item
-    ''' (nBefore) as comment or after it as quantity list; "" when the item has none. nAll also
-    ''' lists details without quantity.
+    ''' The Itemlist element around the items of a chapter in the GAEB X31 export (AVAexport
+    ''' rows): before an item (nBefore) the opening tag when the row written before it is no item,
+    ''' after it the closing tag when the row written after it is no item; "" otherwise. Only
+    ''' visible rows are written, so only they count as neighbours unless nAll is given.
     ''' </summary>
     Private Function GAEB_getItemList(nBefore As Boolean, nRow As Integer, nAll As Boolean) As String
-        If tabMenge Is Nothing OrElse Not tabMenge.Columns.Contains("b6") Then Return ""
-        Dim Wbs As String = AVAgrid.Cells(nRow, "WBSzeroFalse").Text
-        Dim Zeilen() As DataRow = tabMenge.Select("[b6] = '" & Wbs.Replace("'", "''") & "'")
-        If Zeilen.Length = 0 Then Return ""
-        Dim sb As New System.Text.StringBuilder
-        If nBefore Then
-            sb.Append("<!-- " & StringSonderZeichen(AVAgrid.Cells(nRow, "TextShortTXT").Text).Replace("--", "-") & ": " & Zeilen.Length & " -->")
-            Return sb.ToString
-        End If
-        sb.AppendLine("<QtyDeterm>")
-        For Each Zeile As DataRow In Zeilen
-            Dim Menge As Double = If(tabMenge.Columns.Contains("b13"), Val(Zeile("b13").ToString.Replace(",", ".")), 0)
-            If Menge = 0 AndAlso Not nAll Then Continue For
-            sb.AppendLine("<QtyDetermItem><ID>" & StringSonderZeichen(If(tabMenge.Columns.Contains("b4"), Zeile("b4").ToString, "")) & "</ID><Qty>" & Menge.ToString("0.000", Globalization.CultureInfo.InvariantCulture) & "</Qty></QtyDetermItem>")
-        Next
-        sb.Append("</QtyDeterm>")
-        Return sb.ToString
+        Dim Schritt As Integer = If(nBefore, -1, 1)
+        Dim r As Integer = nRow + Schritt
+        Do While r >= 0 AndAlso r < AVAexport.Rows.Count
+            If nAll OrElse AVAexport.Rows(r).Visible Then Exit Do
+            r += Schritt
+        Loop
+        If r >= 0 AndAlso r < AVAexport.Rows.Count AndAlso AVAexport.Cells(r, "Type").Text.ToLower = "item" Then Return ""
+        Return If(nBefore, "<Itemlist>", "</Itemlist>")
     End Function
 
+    ''' <summary>
+    ''' The entries of the export menus (cmGAEB, cmEXCEL, cmONORM): the entry's Name is the export
+    ''' type.
+    ''' </summary>
     Private Sub G_GAEB_Click(sender As Object, e As EventArgs)
         AVAexportieren(CType(sender, ToolStripItem).Name)
     End Sub
@@ -646,58 +655,103 @@ Partial Public Class Form_Main
 
     ''' <summary>
     ''' An export of the open bill of quantities: the export type's options (Form_GAEBexport, which
-    ''' writes them to EXPORT.ini), the file to write, then the exporter of the type.
+    ''' writes them to EXPORT.ini, and its OK button's mode: 0 only save, 1 open the file, 2 open
+    ''' the folder, 3 open it in the editor), then the file to write (in the folder of the last
+    ''' export of the type), then AVAexportStarten. The ÖNORM bill (onlv) and the code list (xcax)
+    ''' have no options; a code list that is already there can be added to.
     ''' </summary>
     Private Sub AVAexportieren(nTyp As String)
         Fokus.Focus()
-        Using Optionen As New Form_GAEBexport
-            If Not Optionen.Initialize(EXPOini.Pfad, nTyp, AVAattribute, AVAprj, AVAlv) Then Exit Sub
-            If Optionen.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            Dim Modus As Integer = CInt(Val("" & Optionen.ButOk.Tag))
-
-            Dim Endung As String
-            Select Case nTyp
-                Case "DA11" : Endung = "d11"
-                Case "DA11S" : Endung = "d11s"
-                Case "DA12" : Endung = "d12"
-                Case "X31" : Endung = "x31"
-                Case "NEVARIS" : Endung = "xlsx"
-                Case "XLSxml" : Endung = "xml"
-                Case "CSV" : Endung = "csv"
-                Case "ONupdate" : Endung = "onlv"
-                Case Else : Endung = "xml"
-            End Select
-            Dim Datei As String
-            Using Dialog As New SaveFileDialog
-                Dialog.Filter = nTyp & " (*." & Endung & ")|*." & Endung
-                Dialog.FileName = AVAlv & "." & Endung
-                If Directory.Exists(AVAaktordner) Then Dialog.InitialDirectory = AVAaktordner
-                If Dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-                Datei = Dialog.FileName
+        Dim Modus As Integer = 0
+        If nTyp <> "ONupdate" AndAlso nTyp <> "ONava" Then
+            Using Optionen As New Form_GAEBexport
+                If Not Optionen.Initialize(EXPOini.Pfad, nTyp, AVAattribute, AVAprj, AVAlv) Then Exit Sub
+                If Optionen.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                Modus = CInt(Val("" & Optionen.ButOk.Tag))
             End Using
+        End If
 
-            Dim Schluessel() As String = {"", "SheetNumber", "OnlyTotals", "NameProject", "NameBOQ", "NameFilter", "FunctionFilter", "FunctionFormula", "ValueFormula", "Comment", "CommentRow", "DelimiterPoint", "DelimiterSeparator", "", "", "FillEmptyTitle", "ZeroQuantities"}
-            Dim Check(Schluessel.Length - 1) As Boolean
-            Dim Infos(Schluessel.Length - 1) As String
-            For i As Integer = 0 To Schluessel.Length - 1
-                Infos(i) = ""
-                If Schluessel(i) = "" Then Continue For
+        Dim Endung As String = AVAexportEndung(nTyp)
+        Dim Datei As String
+        Using Dialog As New SaveFileDialog
+            Dialog.Filter = nTyp & " (*." & Endung & ")|*." & Endung
+            Dialog.FileName = AVAlv & "." & Endung
+            Dialog.OverwritePrompt = nTyp <> "ONava"
+            Dim Ordner As String = EXPOini.WertLesen(nTyp, "Path", AVAaktordner, 1024)
+            If Directory.Exists(Ordner) Then Dialog.InitialDirectory = Ordner
+            If Dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Datei = Dialog.FileName
+        End Using
+        Dim Anhaengen As Boolean = False
+        If nTyp = "ONava" AndAlso File.Exists(Datei) Then
+            Select Case MsgBox(SprachInfo("ExportAppend") & vbNewLine & Datei, MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, App_Title)
+                Case MsgBoxResult.Yes : Anhaengen = True
+                Case MsgBoxResult.Cancel : Exit Sub
+            End Select
+        End If
+        AVAexportStarten(nTyp, Datei, Modus, Anhaengen)
+    End Sub
+
+    ''' <summary>
+    ''' The file extension of an export type.
+    ''' </summary>
+    Private Function AVAexportEndung(nTyp As String) As String
+        Select Case nTyp
+            Case "DA11" : Return "d11"
+            Case "DA11S" : Return "d11s"
+            Case "DA12" : Return "d12"
+            Case "X31" : Return "x31"
+            Case "NEVARIS" : Return "xlsx"
+            Case "CSV" : Return "csv"
+            Case "ONupdate" : Return "onlv"
+            Case "ONava" : Return "xcax"
+            Case Else : Return "xml"
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Writes the export of type nTyp to nFile with the options Form_GAEBexport left in EXPORT.ini
+    ''' [nTyp], handed to the exporters as flags and texts by number: 1 sheet number, 2 only totals
+    ''' (its text the quantity formula), 3 project name, 4 bill name, 5 mapping name, 6 filter,
+    ''' 7 formula, 8 value formula, 9 comment (each with its text put in front), 10 comment as
+    ''' formula, 11 point or 12 comma as decimal sign, 13 fill empty titles, 14 tab or 15 semicolon
+    ''' as column separator, 16 zero quantities too. nMode is what is opened afterwards.
+    ''' </summary>
+    Friend Sub AVAexportStarten(nTyp As String, nFile As String, nMode As Integer, Optional nAppend As Boolean = False)
+        If dm Is Nothing Then dm = tabMenge
+        Dim Schluessel() As String = {"", "SheetNumber", "OnlyTotals", "NameProject", "NameBOQ", "NameFilter", "FunctionFilter", "FunctionFormula", "ValueFormula", "Comment", "CommentRow"}
+        Dim Check(16) As Boolean
+        Dim Infos(16) As String
+        For i As Integer = 0 To 16
+            Infos(i) = ""
+            If i < Schluessel.Length AndAlso Schluessel(i) <> "" Then
                 Check(i) = EXPOini.WertLesen(nTyp, Schluessel(i), "0", 1024) = "1"
                 Infos(i) = EXPOini.WertLesen(nTyp, Schluessel(i) & "_Text", "", 1024)
-            Next
-            Check(1) = True
+            End If
+        Next
+        Check(1) = True
+        Infos(1) = EXPOini.WertLesen(nTyp, "SheetNumber_Text", "1", 1024)
+        Check(11) = EXPOini.WertLesen(nTyp, "DelimiterPoint", "1", 1024) = "1"
+        Check(12) = Not Check(11)
+        Check(13) = EXPOini.WertLesen(nTyp, "FillEmptyTitle", "0", 1024) = "1"
+        Check(14) = EXPOini.WertLesen(nTyp, "DelimiterSeparator", "TAB", 1024).ToUpper = "TAB"
+        Check(15) = Not Check(14)
+        Check(16) = EXPOini.WertLesen(nTyp, "ZeroQuantities", "0", 1024) = "1"
+        ' The rows of a GAEB X31 quantity take-off stand in an XML attribute.
+        nConvertFrom = {"&", """", "<", ">"}
+        nConvertTo = {"&amp;", "&quot;", "&lt;", "&gt;"}
 
-            Select Case nTyp
-                Case "DA11", "DA11S" : GAEB_EXPda11(Datei, Endung, nTyp, Check, Infos, "", Modus)
-                Case "DA12" : GAEB_EXPda12(Datei, Endung, nTyp, Check, Infos, "", Modus)
-                Case "X31" : GAEB_EXPx31(Datei, Endung, nTyp, Check, Infos, "", Modus)
-                Case "NEVARIS" : GAEB_EXPnevaris(Datei, Endung, nTyp, Check, Infos, "", Modus)
-                Case "XLSxml" : EXP_xlsxml(Datei, Endung, nTyp, Check, Infos, "", Modus)
-                Case "CSV" : EXP_csv(Datei, Endung, nTyp, Check, Infos, "", Modus)
-                Case "ONupdate" : ONORM_EXPdaUpdate(Datei, Endung, nTyp)
-                Case Else : ONORM_EXPava(Datei, False, "")
-            End Select
-        End Using
+        Dim Endung As String = AVAexportEndung(nTyp)
+        Select Case nTyp
+            Case "DA11", "DA11S" : GAEB_EXPda11(nFile, Endung, nTyp, Check, Infos, "", nMode)
+            Case "DA12" : GAEB_EXPda12(nFile, Endung, nTyp, Check, Infos, "", nMode)
+            Case "X31" : GAEB_EXPx31(nFile, Endung, nTyp, Check, Infos, "", nMode)
+            Case "NEVARIS" : GAEB_EXPnevaris(nFile, Endung, nTyp, Check, Infos, "", nMode)
+            Case "XLSxml" : EXP_xlsxml(nFile, Endung, nTyp, Check, Infos, "", nMode)
+            Case "CSV" : EXP_csv(nFile, Endung, nTyp, Check, Infos, "", nMode)
+            Case "ONupdate" : ONORM_EXPdaUpdate(nFile, Endung, nTyp)
+            Case "ONava" : ONORM_EXPava(nFile, nAppend, "")
+        End Select
     End Sub
 
     ''' <summary>

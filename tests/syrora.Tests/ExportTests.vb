@@ -1,0 +1,150 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Xml
+Imports Xunit
+Imports EvteRio.Windows.iGridLib
+Imports syrora.AttributEditor
+
+' Job 28, the AVA exports, run through the program's own code on the editor started as Allplan starts
+' it (the sample Allplan folder). The bill of quantities is put into the AVA tree and the quantity
+' details the way the import, LVload and FilterCalc leave them: a root, chapter 01 with the items
+' 01.0010 (two walls, 12.5 and 3 m2) and 01.0020 (no quantity), and chapter 02 with item 02.0010
+' (one door). The tests start behind the licence gate of the export menus, at the export itself
+' (AVAexportStarten, what the menu entry runs after its options and file dialogs).
+<Collection("Editor")>
+Public Class ExportTests
+    Implements IDisposable
+
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "export-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Lv As String
+    Private ReadOnly Fenster As Form_Main
+
+    Public Sub New()
+        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
+        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
+            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
+            File.Copy(Datei, Ziel)
+        Next
+        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
+        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
+        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
+        Fenster = New Form_Main
+        Fenster.Show()
+
+        Lv = Path.Combine(Root, "AVA", "Bau", "Rohbau")
+        Directory.CreateDirectory(Lv)
+        Modul_Allgemein.AVAbereich = "GAEB"
+        Modul_Allgemein.AVAaktordner = Lv
+        Modul_Allgemein.AVAprj = "Bau"
+        Modul_Allgemein.AVAlv = "Rohbau"
+        Fenster.InitBasic()
+        ' The separators of the numbering, as the import sets them.
+        Feld("AVAtrennerNormal").SetValue(Fenster, ".")
+        Feld("AVAtrennerIndex").SetValue(Fenster, "-")
+
+        Zeile("Root", "", "", 0, 0, "")
+        Zeile("Title", "01", "Rohbau", 1, 0, "")
+        Zeile("Item", "01.0010", "Mauerwerk", 2, 15.5, "m2")
+        Zeile("Item", "01.0020", "Schalung", 2, 0, "m2")
+        Zeile("Title", "02", "Ausbau", 1, 0, "")
+        Zeile("Item", "02.0010", "Tür", 2, 1, "St")
+        Menge("0012WAN0000016810", "01.0010", 12.5, "Wand A & B")
+        Menge("0012WAN0000016811", "01.0010", 3, "")
+        Menge("0012TUE0000016813", "02.0010", 1, "")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Fenster.Dispose()
+        Directory.Delete(Root, True)
+    End Sub
+
+    Private ReadOnly Property AVAgrid As iGrid
+        Get
+            Return CType(GetType(Form_Main).GetProperty("AVAgrid", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fenster), iGrid)
+        End Get
+    End Property
+
+    Private Shared Function Feld(nName As String) As FieldInfo
+        Return GetType(Form_Main).GetField(nName, BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
+    Private Sub Zeile(nTyp As String, nNr As String, nText As String, nEbene As Integer, nMenge As Double, nEinheit As String)
+        Dim r As iGRow = AVAgrid.Rows.Add()
+        r.Level = nEbene
+        r.TreeButton = If(nTyp = "Item", iGTreeButtonState.Hidden, iGTreeButtonState.Minus)
+        r.Cells("ID").Value = r.Index.ToString
+        r.Cells("KEY").Value = "ID" & r.Index
+        r.Cells("Type").Value = nTyp
+        r.Cells("Structure").Value = nNr
+        r.Cells("StructureZeroFalse").Value = If(nNr.Contains("."), nNr.Substring(nNr.IndexOf("."c) + 1), nNr)
+        r.Cells("StructureZeroTrue").Value = r.Cells("StructureZeroFalse").Value
+        r.Cells("WBSzeroFalse").Value = If(nTyp = "Item", nNr, "")
+        r.Cells("WBSzeroTrue").Value = If(nTyp = "Item", nNr, "")
+        r.Cells("OutlineText").Value = nText
+        r.Cells("UnitType").Value = nEinheit
+        r.Cells("UnitQuantityRevit").Value = CDec(nMenge)
+        r.Cells("Info").Value = If(nMenge = 0, 0, 1)
+    End Sub
+
+    Private Sub Menge(nElement As String, nNr As String, nMenge As Double, nKommentar As String)
+        Dim z As DataRow = Modul_Allgemein.tabMenge.NewRow()
+        z("b4") = nElement
+        z("b6") = nNr
+        z("b7") = "Text " & nNr
+        z("b8") = "m2"
+        z("b13") = nMenge
+        z("b14") = nKommentar
+        Modul_Allgemein.tabMenge.Rows.Add(z)
+    End Sub
+
+    Private Function Exportieren(nTyp As String, nDatei As String) As String
+        Dim Datei = Path.Combine(Lv, nDatei)
+        Fenster.AVAexportStarten(nTyp, Datei, 0)
+        Return Datei
+    End Function
+
+    <Fact>
+    Public Sub Da11WritesOneQuantityLinePerElementWithItsNotes()
+        ' Form_GAEBexport's options: the project name as note, sheet 12.
+        Fenster.EXPOini.WertSchreiben("DA11", "NameProject", "1")
+        Fenster.EXPOini.WertSchreiben("DA11", "SheetNumber_Text", "12")
+
+        Dim Zeilen = File.ReadAllLines(Exportieren("DA11", "rohbau.d11"))
+
+        Dim Blank9 = New String(" "c, 9)
+        Assert.Equal({
+            "11010010   " & " *" & "Bau".PadRight(56) & "001201" & "     ",
+            "11010010   " & "  " & Blank9 & " " & New String(" "c, 6) & "91" & "12.500=".PadRight(38) & "001202" & "     ",
+            "11010010   " & " *" & "Bau".PadRight(56) & "001203" & "     ",
+            "11010010   " & "  " & Blank9 & " " & New String(" "c, 6) & "91" & "3.000=".PadRight(38) & "001204" & "     ",
+            "11020010   " & " *" & "Bau".PadRight(56) & "001214" & "     ",
+            "11020010   " & "  " & Blank9 & " " & New String(" "c, 6) & "91" & "1.000=".PadRight(38) & "001215" & "     "}, Zeilen)
+        Assert.All(Zeilen, Sub(z) Assert.Equal(80, z.Length))
+    End Sub
+
+    <Fact>
+    Public Sub X31WritesTheChaptersItemsAndQuantityRowsAsGaebXml()
+        Fenster.AVAattribute(31) = "11"
+        Fenster.AVAattribute(32) = "PPPP"
+        Fenster.EXPOini.WertSchreiben("X31", "Comment", "1")
+
+        Dim Doc As New XmlDocument
+        Doc.Load(Exportieren("X31", "rohbau.x31"))
+        Dim Ns As New XmlNamespaceManager(Doc.NameTable)
+        Ns.AddNamespace("g", "http://www.gaeb.de/GAEB_DA_XML/DA31/3.2")
+
+        Dim Laengen = Doc.SelectNodes("//g:BoQ/g:BoQBkdn/g:Length", Ns).Cast(Of XmlNode).Select(Function(n) n.InnerText)
+        Assert.Equal({"2", "4"}, Laengen)
+        ' Item 01.0020 has no quantity and stays out; each chapter's items stand in an Itemlist.
+        Dim Items = Doc.SelectNodes("//g:BoQCtgy/g:BoQBody/g:Itemlist/g:Item", Ns).Cast(Of XmlElement).ToList()
+        Assert.Equal({"01/0010", "02/0010"}, Items.Select(Function(i) CType(i.ParentNode.ParentNode.ParentNode, XmlElement).GetAttribute("RNoPart") & "/" & i.GetAttribute("RNoPart")))
+
+        ' The comment goes before its element's quantity, in the row's fixed columns.
+        Dim Reihen = Items(0).SelectNodes("g:QtyDeterm/g:QDetermItem/g:QTakeoff/@Row", Ns).Cast(Of XmlNode).Select(Function(a) a.Value).ToList()
+        Assert.Equal({
+            "            *" & "Wand A & B".PadRight(56) & "000101" & "     ",
+            "  " & New String(" "c, 9) & "  " & New String(" "c, 9) & " " & New String(" "c, 6) & "91" & "12.500=".PadRight(38) & "000102" & "     ",
+            "  " & New String(" "c, 9) & "  " & New String(" "c, 9) & " " & New String(" "c, 6) & "91" & "3.000=".PadRight(38) & "000103" & "     "}, Reihen)
+    End Sub
+End Class
