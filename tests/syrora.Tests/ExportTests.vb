@@ -147,4 +147,44 @@ Public Class ExportTests
             "  " & New String(" "c, 9) & "  " & New String(" "c, 9) & " " & New String(" "c, 6) & "91" & "12.500=".PadRight(38) & "000102" & "     ",
             "  " & New String(" "c, 9) & "  " & New String(" "c, 9) & " " & New String(" "c, 6) & "91" & "3.000=".PadRight(38) & "000103" & "     "}, Reihen)
     End Sub
+
+    <Fact>
+    Public Sub OnlvTakesTheQuantitiesOfTheTreeIntoTheImportedBill()
+        ' The ÖNORM bill as its import keeps it; positions are numbered lg.ulg.grundtext+folgeposition.
+        Modul_Allgemein.AVAbereich = "ONORM"
+        Fenster.AVAattribute(23) = "onlv"
+        Fenster.AVAattribute(24) = "ausschreibungs-lv"
+        Dim Onlv = Path.Combine(Lv, "ONORMwrite.xml")
+        File.WriteAllText(Onlv, "<?xml version=""1.0"" encoding=""utf-8""?><onlv xmlns=""http://www.oenorm.at/schema/A2063/2015-07-15"" version=""2015-07-15""><metadaten><dateiname>alt.onlv</dateiname></metadaten><ausschreibungs-lv><gliederung-lg><lg nr=""01""><ulg-liste><ulg nr=""02""><positionen>" &
+            "<grundtextnr nr=""01""><folgeposition ftnr=""A""><pos-eigenschaften><lvmenge>7.00</lvmenge></pos-eigenschaften></folgeposition><folgeposition ftnr=""B""><pos-eigenschaften><lvmenge>9.00</lvmenge></pos-eigenschaften></folgeposition></grundtextnr>" &
+            "</positionen></ulg></ulg-liste></lg></gliederung-lg></ausschreibungs-lv></onlv>")
+        Using Archiv = IO.Compression.ZipFile.Open(Path.Combine(Lv, "ONORM.zip"), IO.Compression.ZipArchiveMode.Create)
+            IO.Compression.ZipFileExtensions.CreateEntryFromFile(Archiv, Onlv, "ONORMwrite.xml")
+        End Using
+        AVAgrid.Cells(2, "WBSzeroFalse").Value = "01.02.01A"
+        AVAgrid.Cells(2, "UnitQuantityRevit").Value = 12.345D
+
+        Dim Doc As New XmlDocument
+        Doc.Load(Exportieren("ONupdate", "rohbau.onlv"))
+
+        Dim Ns As New XmlNamespaceManager(Doc.NameTable)
+        Ns.AddNamespace("o", "http://www.oenorm.at/schema/A2063/2015-07-15")
+        Assert.Equal("rohbau.onlv", Doc.SelectSingleNode("/o:onlv/o:metadaten/o:dateiname", Ns).InnerText)
+        ' A takes the tree's quantity with two places; B has no row in the tree and gets 0.
+        Dim Mengen = Doc.SelectNodes("//o:folgeposition/o:pos-eigenschaften/o:lvmenge", Ns).Cast(Of XmlNode).Select(Function(n) n.InnerText)
+        Assert.Equal({"12.35", "0.00"}, Mengen)
+    End Sub
+
+    <Fact>
+    Public Sub CsvTakesSeparatorAndDecimalCommaFromTheOptions()
+        Fenster.EXPOini.WertSchreiben("CSV", "DelimiterSeparator", "Semicolon")
+        Fenster.EXPOini.WertSchreiben("CSV", "DelimiterPoint", "0")
+
+        Dim Zeilen = File.ReadAllLines(Exportieren("CSV", "rohbau.csv"), Text.Encoding.GetEncoding(1252))
+
+        Assert.Equal(4, Zeilen.Length)
+        Assert.Equal(5, Zeilen(0).Split(";"c).Length)
+        Assert.Equal("01.0010;Mauerwerk;m2;0012WAN0000016810;12,500", Zeilen(1))
+        Assert.Equal("02.0010;Tür;St;0012TUE0000016813;1,000", Zeilen(3))
+    End Sub
 End Class
