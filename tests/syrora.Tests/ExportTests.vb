@@ -176,9 +176,14 @@ Public Class ExportTests
     End Sub
 
     <Fact>
-    Public Sub CsvTakesSeparatorAndDecimalCommaFromTheOptions()
-        Fenster.EXPOini.WertSchreiben("CSV", "DelimiterSeparator", "Semicolon")
-        Fenster.EXPOini.WertSchreiben("CSV", "DelimiterPoint", "0")
+    Public Sub CsvTakesSeparatorAndDecimalCommaFromTheOptionsDialog()
+        ' Semicolon and decimal comma chosen in the export's options, which keep them in EXPORT.ini.
+        Using Optionen As New Form_GAEBexport
+            Assert.True(Optionen.Initialize(Fenster.EXPOini.Pfad, "CSV", Fenster.AVAattribute, "Bau", "Rohbau"))
+            Optionen.Show()
+            Optionen.L115.Checked = True
+            Optionen.L112.Checked = True
+        End Using
 
         Dim Zeilen = File.ReadAllLines(Exportieren("CSV", "rohbau.csv"), Text.Encoding.GetEncoding(1252))
 
