@@ -192,4 +192,22 @@ Public Class ExportTests
         Assert.Equal("01.0010;Mauerwerk;m2;0012WAN0000016810;12,500", Zeilen(1))
         Assert.Equal("02.0010;Tür;St;0012TUE0000016813;1,000", Zeilen(3))
     End Sub
+
+    <Fact>
+    Public Sub WithoutInterfaceLicenceOnlyTheSpreadsheetExportsAreOffered()
+        ' The starter version: the GAEB tab of the module strip, then the export button's menu.
+        Fenster.tab_TABgaeb.PerformClick()
+        Dim Knopf = CType(GetType(Form_Main).GetProperty("G_GAEB", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Fenster), Button)
+        GetType(Form_Main).GetMethod("G_GAEB_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Fenster, {Knopf, New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)})
+        Dim Menue = CType(Feld("cmGAEB").GetValue(Fenster), ContextMenuStrip)
+        Menue.Close()
+        Assert.All(Menue.Items.Cast(Of ToolStripItem).Where(Function(m) m.Name <> ""), Sub(m) Assert.False(m.Enabled))
+
+        Fenster.tab_TABexcel.PerformClick()
+        GetType(Form_Main).GetMethod("G_EXCEL_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Fenster, {Knopf, New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)})
+        Menue = CType(Feld("cmEXCEL").GetValue(Fenster), ContextMenuStrip)
+        Menue.Close()
+        Assert.Equal("Excel", Modul_Allgemein.AVAbereich)
+        Assert.All(Menue.Items.Cast(Of ToolStripItem), Sub(m) Assert.True(m.Enabled))
+    End Sub
 End Class
