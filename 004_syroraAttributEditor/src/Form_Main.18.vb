@@ -13,7 +13,7 @@ Partial Public Class Form_Main
     Dim AVAlongText() As String
     Dim AVAme() As String
 
-    Dim calc As syroraCalc
+    Dim calc As New syroraCalc
 
     ' Dictionary with identifiers for attributes
 

@@ -28,24 +28,30 @@ Partial Public Class Form_Main
     ''' Runs the steps flagged in AVAtoDo, in order, and clears the flags: 0 lays out the AVA tabs
     ''' (InitBasic), 1 imports AVAimport_File into the bill of quantities, 2 loads the bill of
     ''' quantities into the tree (LVload), 3 loads the mapping (FilterLoad), 4 calculates the
-    ''' quantities (FilterCalc). An import is followed by steps 2 to 4.
+    ''' quantities (FilterCalc). A successful import is followed by steps 2 to 4; a failed one
+    ''' names the file and why, and stops.
     ''' </summary>
     Private Sub AVAtoDoAktion()
-        If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."
-        If AVAtrennerIndex Is Nothing Then AVAtrennerIndex = ""
+        AVAgrundwerte()
         Dim Schritte() As Boolean = CType(AVAtoDo.Clone, Boolean())
         For i As Integer = 0 To AVAtoDo.Length - 1
             AVAtoDo(i) = False
         Next
+        If Schritte(0) Then
+            InitBasic()
+            ' The results of the mapping (NodeCalc) are the rows of the quantities' table.
+            dm = tabMenge
+        End If
         If Schritte(1) Then
-            If AVAimportieren(AVAimport_File) Then
+            Dim Fehler As String = AVAimportieren(AVAimport_File)
+            FormFrei()
+            If Fehler = "" Then
                 Schritte(2) = True : Schritte(3) = True : Schritte(4) = True
             Else
-                MsgBox(SprachInfo(157) & vbNewLine & AVAimport_File, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground, App_Title)
-                Schritte(2) = False : Schritte(3) = False : Schritte(4) = False
+                MsgBox(SprachInfo("AVAimportError", "", AVAbereich) & vbNewLine & AVAimport_File & vbNewLine & vbNewLine & Fehler, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                Exit Sub
             End If
         End If
-        If Schritte(0) Then InitBasic()
         If Schritte(2) Then LVload()
         If Schritte(3) Then FilterLoad(AVAaktordner, AVAimportUpdate)
         If Schritte(4) Then FilterCalc()
@@ -53,61 +59,154 @@ Partial Public Class Form_Main
 
     ''' <summary>
     ''' Imports a GAEB XML, an ÖNORM XML or an Excel bill of quantities (by AVAbereich) into AVAdb
-    ''' and writes it as AVAbereich.xml into the project's folder, with the file's details in the
-    ''' bill of quantities' INI. False when the file cannot be read.
+    ''' and writes it as AVAbereich.xml into the bill of quantities' folder, its details into the
+    ''' settings (AVAbereich.ini, FileSetting and FileInfo) and, for ÖNORM, the file as template of
+    ''' the ÖNORM export (ONORM.zip with ONORMwrite.xml). "" when done, else why not.
     ''' </summary>
-    Private Function AVAimportieren(nFile As String) As Boolean
-        If nFile = "" OrElse Not File.Exists(nFile) Then Return False
-        If AVAbereich.ToUpper = "EXCEL" Then Return EXCEL_Attribute(nFile) = 1
+    Private Function AVAimportieren(nFile As String) As String
+        If nFile = "" OrElse Not File.Exists(nFile) Then Return SprachInfo(296, "", AVAbereich)
+        AVAheader = "<table>" &
+            "<tr><td>%171%&nbsp;&nbsp;</td><td width=""100%"">" & StringSonderZeichen(Path.GetFileName(nFile)) & "</td></tr>" &
+            "<tr><td>%103%&nbsp;&nbsp;</td><td>" & File.GetLastWriteTime(nFile).ToString & "</td></tr>" &
+            "<tr><td>%442%&nbsp;&nbsp;</td><td>" & StringSonderZeichen(Path.GetDirectoryName(nFile)) & "</td></tr></table>"
+        If AVAbereich.ToUpper = "EXCEL" Then
+            Dim Erg As Integer = EXCEL_Attribute(nFile)
+            Return If(Erg = 1, "", "EXCEL " & Erg.ToString)
+        End If
+        Dim Doc As New XmlDocument
         Try
-            Dim Doc As New XmlDocument
             Doc.Load(nFile)
-            Doc = New NamespaceStripper("http://www.w3.org/2000/xmlns/", "xmlns|xsi|schemaLocation").StripNamespace(Doc)
-            InitAVAdb()
-            KnotenAkt = 0
-            Info.Tag = SprachInfo(295, "", AVAbereich)
-            Dim Ok As Boolean
-            If AVAbereich.ToUpper = "GAEB" Then
-                Dim Koerper As XmlNode = Doc.SelectSingleNode("//BoQ/BoQBody")
-                If Koerper Is Nothing Then Return False
-                KnotenAnz = Math.Max(1, Doc.SelectNodes("//BoQCtgy|//Item|//Remark|//PerfDescr|//MarkupItem|//AddText").Count)
-                AVAattribute(2) = "GAEB " & _XML.XML_getValueString(Doc.DocumentElement, "GAEBInfo\Version", _XML.XML_Attribut.InnerText, "")
-                AVAattribute(1) = _XML.XML_getValueString(Doc.SelectSingleNode("//BoQ/BoQInfo"), "Name", _XML.XML_Attribut.InnerText, Path.GetFileNameWithoutExtension(nFile))
-                AVAattribute(29) = GAEB_OZMaske(Doc)
-                Ok = GAEBimp(Koerper)
-                GAEBnachlauf(Koerper)
-            Else
-                Dim Wurzel As XmlNode = Doc.DocumentElement
-                Dim Lv As XmlNode = Doc.SelectSingleNode("//ausschreibungs-lv") : If Lv Is Nothing Then Lv = Wurzel
-                Dim Anzahl As Integer = 0
-                KnotenAnz = 0
-                KnotenZaehlenONORM(Lv, False, Anzahl)
-                KnotenAnz = Math.Max(1, Anzahl)
-                AVAattribute(2) = "ONORM " & Wurzel.Name
-                AVAattribute(1) = _XML.XML_getAttributString(Wurzel, "version", "")
-                Ok = ONORMimp(Wurzel, Lv)
-            End If
-            If Not Ok Then Return False
-            With AVAdb
-                .TableName = AVAbereich
-                .Columns("ID").ColumnName = "ID" & AVAversion
-                .WriteXml(AVAaktordner & "\" & AVAbereich & ".xml", XmlWriteMode.WriteSchema, True)
-                .Columns("ID" & AVAversion).ColumnName = "ID"
-            End With
-            For n As Integer = 0 To UBound(AVAattribute)
-                AVAiniLV.WertSchreiben("FileSetting", n.ToString, "" & AVAattribute(n))
-            Next
-            AVAiniLV.WertSchreiben("FileInfo", "FullPath", nFile)
-            AVAiniLV.WertSchreiben("FileInfo", "Name", Path.GetFileNameWithoutExtension(nFile))
-            AVAiniLV.WertSchreiben("FileInfo", "Date", File.GetLastWriteTime(nFile).ToString)
-            AVAiniLV.WertSchreiben("FileInfo", "ExportDate", Format(File.GetLastWriteTime(nFile), "yyyy-MM-dd"))
-            AVAiniLV.WertSchreiben("FileInfo", "ExportTime", Format(File.GetLastWriteTime(nFile), "HH:mm:ss"))
-            Return True
         Catch ex As Exception
-            Debug.Print("AVAimportieren: " & ex.Message)
-            Return False
+            Return ex.Message
         End Try
+        Doc = New NamespaceStripper("http://www.w3.org/2000/xmlns/", "xmlns|xsi|schemaLocation").StripNamespace(Doc)
+        For n As Integer = 0 To UBound(AVAattribute)
+            AVAattribute(n) = ""
+        Next
+        InitAVAdb()
+        ImportFehlerNr = 0
+        KnotenAnz = 0 : KnotenAnzText = 0 : KnotenAnzTitel = 0 : KnotenAnzPos = 0 : KnotenAnzMenge = 0
+        KnotenAkt = 0
+        UniqueWBS = "" : UniqueKEY = ""
+        list_UniqueWBS = New List(Of String)
+        list_UniqueKEY = New List(Of String)
+        Info.Tag = SprachInfo(295, "", AVAbereich)
+        FormSperren(Info.Tag.ToString & " ...", Nothing, False, False)
+        Dim Wurzel As XmlNode = Doc.DocumentElement
+        Dim Ok As Boolean
+        Dim LvNr, LvText As String
+        If AVAbereich.ToUpper = "GAEB" Then
+            Dim Koerper As XmlNode = Doc.SelectSingleNode("/*/Award/BoQ/BoQBody")
+            If Koerper Is Nothing Then Return "GAEB: Award\BoQ\BoQBody"
+            KnotenAnz = Math.Max(1, Koerper.SelectNodes(".//BoQCtgy|.//Item|.//Remark|.//PerfDescr|.//PerfDescr/Description|.//MarkupItem").Count + Koerper.SelectNodes("AddText").Count)
+            Dim BoQInfo As XmlNode = Doc.SelectSingleNode("/*/Award/BoQ/BoQInfo")
+            LvNr = _XML.XML_getValueString(BoQInfo, "Name", _XML.XML_Attribut.InnerText, Path.GetFileNameWithoutExtension(nFile))
+            LvText = _XML.XML_getValueString(BoQInfo, "LblTx", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(0) = _XML.XML_getValueString(Wurzel, "GAEBInfo\Version", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(1) = Path.GetFileNameWithoutExtension(nFile)
+            AVAattribute(2) = "GAEB X" & _XML.XML_getValueString(Wurzel, "Award\DP", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(3) = Wurzel.Name
+            AVAattribute(6) = _XML.XML_getValueString(Wurzel, "GAEBInfo\ProgSystem", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(7) = _XML.XML_getValueString(Wurzel, "GAEBInfo\ProgName", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(8) = _XML.XML_getValueString(Wurzel, "Award\Cur", _XML.XML_Attribut.InnerText, "EUR")
+            AVAattribute(9) = _XML.XML_getValueString(Wurzel, "Award\CurLbl", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(17) = _XML.XML_getValueString(Wurzel, "GAEBInfo\Date", _XML.XML_Attribut.InnerText, "")
+            AVARootZeile(LvNr, LvText)
+            Ok = GAEBimp(Koerper)
+            GAEBnachlauf(Koerper)
+            GAEB_OZMaske(Doc)
+        Else
+            Dim Lv As XmlNode = Doc.SelectSingleNode("//ausschreibungs-lv")
+            If Lv Is Nothing Then Return "ONORM: ausschreibungs-lv"
+            Dim Anzahl As Integer = 0
+            KnotenZaehlenONORM(Lv, False, Anzahl)
+            KnotenAnz = Math.Max(1, KnotenAnz)
+            LvNr = _XML.XML_getValueString(Lv, "kenndaten\lv-code", _XML.XML_Attribut.InnerText, Path.GetFileNameWithoutExtension(nFile))
+            LvText = _XML.XML_getValueString(Lv, "kenndaten\lv-bezeichnung", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(0) = _XML.XML_getAttributString(Wurzel, "version", "")
+            AVAattribute(1) = AVAattribute(0)
+            AVAattribute(2) = "ONORM " & Wurzel.Name
+            AVAattribute(3) = Path.GetFileNameWithoutExtension(nFile)
+            AVAattribute(6) = _XML.XML_getValueString(Wurzel, "metadaten\programmsystem", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(7) = _XML.XML_getValueString(Wurzel, "metadaten\programmversion", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(8) = _XML.XML_getValueString(Lv, "kenndaten\waehrung", _XML.XML_Attribut.InnerText, "EUR")
+            AVAattribute(17) = _XML.XML_getValueString(Wurzel, "metadaten\erstelltam", _XML.XML_Attribut.InnerText, "")
+            AVAattribute(23) = Wurzel.Name
+            Dim Weg As String = ""
+            Dim Knoten As XmlNode = Lv
+            Do While Knoten IsNot Wurzel
+                Weg = If(Weg = "", Knoten.Name, Knoten.Name & "\" & Weg)
+                Knoten = Knoten.ParentNode
+            Loop
+            AVAattribute(24) = Weg
+            AVARootZeile(LvNr, LvText)
+            Ok = ONORMimp(Wurzel, Lv)
+        End If
+        AVAattribute(4) = LvNr
+        AVAattribute(5) = LvText
+        If Not Ok Then Return AVAbereich & ": " & ImportFehlerNr.ToString
+        If UniqueWBS <> "" Then Return SprachInfo("AVAdoubleWBS") & vbNewLine & UniqueWBS
+        AVAattribute(18) = KnotenAkt.ToString
+        AVAattribute(19) = AVAdb.Select("Type LIKE 'Text*'").Length.ToString
+        AVAattribute(20) = AVAdb.Select("Type = 'Title'").Length.ToString
+        AVAattribute(21) = AVAdb.Select("Type IN ('Item', 'MarkupItem', 'EmptyItem', 'BasicItem')").Length.ToString
+        If AVAattribute(30) = "" Then AVAOZMaskeAusNummern()
+        With AVAdb
+            .TableName = AVAbereich
+            .Columns("ID").ColumnName = "ID" & AVAversion
+            .WriteXml(AVAaktordner & "\" & AVAbereich & ".xml", XmlWriteMode.WriteSchema, True)
+            .Columns("ID" & AVAversion).ColumnName = "ID"
+        End With
+        If AVAbereich.ToUpper = "ONORM" Then
+            Dim Zip As String = AVAaktordner & "\ONORM.zip"
+            If File.Exists(Zip) Then File.Delete(Zip)
+            Using Archiv As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(Zip, IO.Compression.ZipArchiveMode.Create)
+                IO.Compression.ZipFileExtensions.CreateEntryFromFile(Archiv, nFile, "ONORMwrite.xml")
+            End Using
+        End If
+        For n As Integer = 0 To UBound(AVAattribute)
+            AVAiniLV.WertSchreiben("FileSetting", n.ToString, "" & AVAattribute(n))
+        Next
+        AVAiniLV.WertSchreiben("FileInfo", "FullPath", nFile)
+        AVAiniLV.WertSchreiben("FileInfo", "Name", Path.GetFileNameWithoutExtension(nFile))
+        AVAiniLV.WertSchreiben("FileInfo", "Date", File.GetLastWriteTime(nFile).ToString)
+        AVAiniLV.WertSchreiben("FileInfo", "ExportDate", Format(File.GetLastWriteTime(nFile), "yyyy-MM-dd"))
+        AVAiniLV.WertSchreiben("FileInfo", "ExportTime", Format(File.GetLastWriteTime(nFile), "HH:mm:ss"))
+        Return ""
     End Function
+
+    ''' <summary>
+    ''' The first row of an imported bill of quantities: its root, with the number and text of the
+    ''' bill of quantities and the file's details (AVAheader) as long text.
+    ''' </summary>
+    Private Sub AVARootZeile(nNr As String, nText As String)
+        Dim Zeile As DataRow = AVAdb.NewRow
+        Zeile("ID") = 0
+        Zeile("Type") = "Root"
+        Zeile("Structure") = AVAbereich
+        Zeile("WBSzeroFalse") = nNr
+        Zeile("WBSzeroTrue") = nNr
+        Zeile("TextShortTXT") = If(nText = "", nNr, nText)
+        Zeile("TextLongXML") = AVAheader
+        AVAdb.Rows.Add(Zeile)
+    End Sub
+
+    ''' <summary>
+    ''' The numbering mask (AVAattribute 30, and 29 the same) read from the numbers of the first
+    ''' item: each chapter level as its level digit, the position as "P", once per character
+    ''' (e.g. "01.02.0010" gives "11.22.PPPP").
+    ''' </summary>
+    Private Sub AVAOZMaskeAusNummern()
+        Dim Zeilen() As DataRow = AVAdb.Select("Type = 'Item'")
+        If Zeilen.Length = 0 Then Exit Sub
+        Dim Teile() As String = Split(Zeilen(0)("FullWBSzeroTrue").ToString, AVAtrennerNormal)
+        Dim Maske As New List(Of String)
+        For i As Integer = 0 To Teile.Length - 1
+            Maske.Add(New String(If(i = Teile.Length - 1, "P"c, CChar((i + 1).ToString)), Math.Max(1, Teile(i).Length)))
+        Next
+        AVAattribute(30) = String.Join(AVAtrennerNormal, Maske)
+        AVAattribute(29) = AVAattribute(30)
+    End Sub
 
     ''' <summary>
     ''' Creates the empty AVAdb with the columns the imports write: the row's number, key, type,
@@ -211,28 +310,36 @@ Partial Public Class Form_Main
     End Function
 
     ''' <summary>
-    ''' The numbering mask of a GAEB bill of quantities from its breakdown, e.g. "2.2.4" for two
-    ''' chapter levels of 2 and positions of 4 digits.
+    ''' The numbering mask of a GAEB bill of quantities from its breakdown (BoQInfo/BoQBkdn), one
+    ''' character per digit: each chapter level as its level digit, the position as "P", the
+    ''' index as "I", the parts joined by AVAtrennerNormal (e.g. "11.22.PPPP" for two chapter
+    ''' levels of 2 and positions of 4 digits). AVAattribute 30 gets it without, 29 with the index.
     ''' </summary>
-    Private Function GAEB_OZMaske(nDoc As XmlDocument) As String
+    Private Sub GAEB_OZMaske(nDoc As XmlDocument)
         Dim Teile As New List(Of String)
+        Dim Index As String = ""
         For Each Teil As XmlNode In nDoc.SelectNodes("//BoQInfo/BoQBkdn")
             Dim Art As String = _XML.XML_getValueString(Teil, "Type", _XML.XML_Attribut.InnerText, "")
-            If Art = "BoQLevel" OrElse Art = "Lot" OrElse Art = "Item" Then Teile.Add(_XML.XML_getValueString(Teil, "Length", _XML.XML_Attribut.InnerText, ""))
+            Dim Laenge As Integer = Math.Max(1, CInt(Val(_XML.XML_getValueString(Teil, "Length", _XML.XML_Attribut.InnerText, "1"))))
+            If Art = "BoQLevel" OrElse Art = "Lot" Then Teile.Add(New String(CChar(((Teile.Count + 1) Mod 10).ToString), Laenge))
+            If Art = "Item" Then Teile.Add(New String("P"c, Laenge))
+            If Art = "Index" Then Index = New String("I"c, Laenge)
         Next
-        Return String.Join(AVAtrennerNormal, Teile)
-    End Function
+        AVAattribute(30) = String.Join(AVAtrennerNormal, Teile)
+        AVAattribute(29) = AVAattribute(30) & If(Index <> "" AndAlso Teile.Count > 0, AVAtrennerNormal & Index, "")
+    End Sub
 
     ''' <summary>
-    ''' The numbering of an ÖNORM element's parents (the nr attribute of each element above it
-    ''' that has one, outermost first), joined by AVAtrennerNormal, followed by nOwn when given.
+    ''' The numbering of an ÖNORM element's chapters (the nr of each hg, og, lg and ulg above it,
+    ''' outermost first), joined by AVAtrennerNormal, followed by nOwn when given. The number of
+    ''' a basic text (grundtextnr) is part of nOwn already.
     ''' </summary>
     Private Function ONORM_ParentNode(nNode As XmlNode, nOwn As String) As String
         Dim Teile As New List(Of String)
         Dim Knoten As XmlNode = nNode.ParentNode
         Do While Knoten IsNot Nothing AndAlso Knoten.NodeType = XmlNodeType.Element
             Dim Nr As String = _XML.XML_getAttributString(Knoten, "nr", "")
-            If Nr <> "" Then Teile.Insert(0, Nr)
+            If Nr <> "" AndAlso "|hg|og|lg|ulg|".Contains("|" & Knoten.Name.ToLower & "|") Then Teile.Insert(0, Nr)
             Knoten = Knoten.ParentNode
         Loop
         If nOwn <> "" Then Teile.Add(nOwn)
@@ -271,13 +378,14 @@ Partial Public Class Form_Main
     End Function
 
     ''' <summary>
-    ''' A number part of an Excel bill of quantities filled with leading zeros to the length its
-    ''' column gives (the column's code from CheckOZstructure, e.g. "1:2" or "P:4").
+    ''' A number part of an Excel bill of quantities filled with leading zeros to the length of
+    ''' its column's mask (from CheckOZstructure, e.g. "22" or "PPPP"); text that is not a number
+    ''' stays as it is.
     ''' </summary>
     Private Function WBSNullenAdd(nText As String, nCode As String) As String
         Dim Text As String = If(nText, "").Trim
-        Dim Laenge As Integer = CodeLaenge(nCode)
-        If Laenge > Text.Length AndAlso (Text = "" OrElse IsNumeric(Text)) Then Text = New String("0"c, Laenge - Text.Length) & Text
+        Dim Laenge As Integer = If(nCode, "").Length
+        If Laenge > Text.Length AndAlso IsNumeric(Text) Then Text = New String("0"c, Laenge - Text.Length) & Text
         Return Text
     End Function
 
@@ -291,38 +399,17 @@ Partial Public Class Form_Main
         Return If(Ohne = "", "0", Ohne)
     End Function
 
-    Private Function CodeLaenge(nCode As String) As Integer
-        Dim Teile() As String = Split(If(nCode, ""), ":")
-        If Teile.Length < 2 OrElse Not IsNumeric(Teile(1)) Then Return 0
-        Return CInt(Teile(1))
-    End Function
 
     ''' <summary>
-    ''' Reads what a header of an Excel bill of quantities says about its column: "1" to "9" a
-    ''' chapter level ("Ebene 1", "Level 1", "1" ...), "P" the position ("Position", "Pos", "OZ"),
-    ''' "I" the index; followed by ":" and the number of digits when the header gives it after a
-    ''' "|" (e.g. "Ebene 1|2" gives "1:2"). "" for other headers.
+    ''' Reads a header of an Excel bill of quantities as part of the numbering mask: one character
+    ''' per digit, a level digit 1 to 9 for a chapter level ("1", "22"), "P" for the position
+    ''' ("PPPP"), "I" for the index. "" for other headers.
     ''' </summary>
     Private Function CheckOZstructure(nHeader As String) As String
-        Dim Kopf As String = If(nHeader, "").Trim
-        Dim Laenge As String = ""
-        If Kopf.Contains("|") Then
-            Laenge = Kopf.Substring(Kopf.IndexOf("|"c) + 1).Trim
-            Kopf = Kopf.Substring(0, Kopf.IndexOf("|"c)).Trim
-        End If
-        Dim Klein As String = Kopf.ToLower
-        Dim Code As String = ""
-        Dim Ziffer As String = System.Text.RegularExpressions.Regex.Match(Klein, "[1-9]").Value
-        If (Klein.StartsWith("ebene") OrElse Klein.StartsWith("level") OrElse Klein.StartsWith("lv") OrElse Klein.StartsWith("stufe") OrElse Klein Like "#") AndAlso Ziffer <> "" Then
-            Code = Ziffer
-        ElseIf Klein = "position" OrElse Klein = "pos" OrElse Klein = "oz" OrElse Klein = "item" Then
-            Code = "P"
-        ElseIf Klein = "index" OrElse Klein = "idx" Then
-            Code = "I"
-        End If
-        If Code = "" Then Return ""
-        If IsNumeric(Laenge) Then Code &= ":" & CInt(Laenge)
-        Return Code
+        Dim Kopf As String = If(nHeader, "").Trim.ToUpper
+        If Kopf = "" OrElse Not "123456789PI".Contains(Kopf(0)) Then Return ""
+        If Kopf.Trim(Kopf(0)) <> "" Then Return ""
+        Return Kopf
     End Function
 
 #End Region
@@ -489,14 +576,19 @@ Partial Public Class Form_Main
     End Sub
 
     ''' <summary>
-    ''' Shows the long text (TextLongXML) of the grid's current row in the browser, with the
-    ''' search term (htmlReplace) marked.
+    ''' Shows the short text and the long text (TextLongXML of the row in AVAdb, else the grid's
+    ''' TextInfo) of the grid's current row in the browser, with the search term (htmlReplace)
+    ''' marked.
     ''' </summary>
     Private Sub LangtextShow(nGrid As iGrid, nBrowser As WebBrowser)
         Dim Html As String = ""
         If nGrid.CurRow IsNot Nothing Then
             Dim r As Integer = nGrid.CurRow.Index
-            Html = "<b>" & StringSonderZeichen(nGrid.Cells(r, "TextShortTXT").Text) & "</b><br/>" & nGrid.Cells(r, "TextLongXML").Text
+            Dim Zeile As DataRow() = If(AVAdb Is Nothing OrElse Not AVAdb.Columns.Contains("ID"), {}, AVAdb.Select("ID = " & CInt(Val(nGrid.Cells(r, "ID").Text))))
+            Dim Lang As String = If(Zeile.Length > 0, Zeile(0)("TextLongXML").ToString, StringSonderZeichen(nGrid.Cells(r, "TextInfo").Text))
+            ' The root's file details name their labels as %key% of the language file.
+            Lang = System.Text.RegularExpressions.Regex.Replace(Lang, "%(\d+)%", Function(m) StringSonderZeichen(SprachInfo(CInt(m.Groups(1).Value))))
+            Html = "<b>" & StringSonderZeichen(nGrid.Cells(r, "OutlineText").Text) & "</b><br/>" & Lang
             If htmlReplace IsNot Nothing AndAlso htmlReplace.Trim <> "" Then
                 Html = System.Text.RegularExpressions.Regex.Replace(Html, "(?<=>[^<]*)(" & System.Text.RegularExpressions.Regex.Escape(htmlReplace.Trim) & ")", "<span style=""background:yellow"">$1</span>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
@@ -514,11 +606,11 @@ Partial Public Class Form_Main
         Dim Nummer As String = If(nColumn.ToLower = "structurezerotrue", "WBSzeroTrue", "WBSzeroFalse")
         Dim Zeilen As New List(Of String)
         Dim Ebene As Integer = nGrid.Rows(nRow).Level
-        Zeilen.Add(nGrid.Cells(nRow, Nummer).Text & "  " & nGrid.Cells(nRow, "TextShortTXT").Text)
+        Zeilen.Add(nGrid.Cells(nRow, Nummer).Text & "  " & nGrid.Cells(nRow, "OutlineText").Text)
         For r As Integer = nRow - 1 To 0 Step -1
             If nGrid.Rows(r).Level < Ebene Then
                 Ebene = nGrid.Rows(r).Level
-                Zeilen.Insert(0, nGrid.Cells(r, Nummer).Text & "  " & nGrid.Cells(r, "TextShortTXT").Text)
+                Zeilen.Insert(0, nGrid.Cells(r, Nummer).Text & "  " & nGrid.Cells(r, "OutlineText").Text)
             End If
         Next
         Return String.Join(vbNewLine, Zeilen).Trim
