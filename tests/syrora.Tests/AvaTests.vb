@@ -1,0 +1,244 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Reflection
+Imports Xunit
+Imports EvteRio.Windows.iGridLib
+Imports syrora.AttributEditor
+
+' 004's AVA part on a copy of the sample Allplan folder (stubs/Allplan): the editor started as
+' Allplan starts it, the AVA area opened on a project and bill of quantities the Allplan project
+' is mapped to, and the sample bills of quantities (stubs/Allplan/AVA) imported as G01 does
+' after its file dialog. Without a licence the mapping calculates nothing (NodeCalc's gate).
+Public MustInherit Class AvaFixture
+    Implements IDisposable
+
+    Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "ava-" & Guid.NewGuid().ToString("N"))
+    Protected Fenster As Form_Main
+
+    Public Sub New()
+        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
+        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
+            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
+            File.Copy(Datei, Ziel)
+        Next
+        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
+        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
+        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
+        Fenster = New Form_Main
+        Fenster.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Fenster.Dispose()
+        Directory.Delete(Root, True)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the area on project Musterhaus, bill of quantities Rohbau (mapped to the Allplan
+    ''' project, so no dialog asks), with a mapping in its MAPPING.ini when given.
+    ''' </summary>
+    Protected Sub Oeffnen(nBereich As String, Optional nMapping As String = "")
+        Dim Lv = Modul_Allgemein.Folder_Data & "\" & nBereich & "\Musterhaus\Rohbau"
+        Directory.CreateDirectory(Lv)
+        If nMapping <> "" Then File.WriteAllText(Lv & "\MAPPING.ini", nMapping, System.Text.Encoding.Unicode)
+        File.WriteAllText(Modul_Allgemein.Folder_Data & "\" & nBereich & "\Mapping.ini",
+                          "[Mapping]" & vbCrLf & Modul_Allgemein.Allpl_PrjName & ".PRJ=Musterhaus" & vbCrLf & Modul_Allgemein.Allpl_PrjName & ".BOQ=Rohbau" & vbCrLf, System.Text.Encoding.Unicode)
+        Fenster.AVAbereichOeffnen(nBereich)
+    End Sub
+
+    ''' <summary>
+    ''' Imports the sample file as G01 does once the file is chosen: G01_ToDo reloads the file the
+    ''' settings name (FileInfo FullPath) without its dialog.
+    ''' </summary>
+    Protected Sub Importieren(nDatei As String)
+        Modul_Allgemein.AVAiniLV.WertSchreiben("FileInfo", "FullPath", nDatei)
+        Rufe("G01_ToDo", "Update", False)
+    End Sub
+
+    Protected Function Rufe(nName As String, ParamArray nArgs() As Object) As Object
+        Return GetType(Form_Main).GetMethod(nName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Fenster, nArgs)
+    End Function
+
+    Protected Function Feld(Of T)(nName As String) As T
+        Return CType(GetType(Form_Main).GetField(nName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(Fenster), T)
+    End Function
+
+    Protected ReadOnly Property Baum As iGrid
+        Get
+            Return Feld(Of iGrid)("_AVAgrid")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The tree's row whose number without leading zeros is nWbs.
+    ''' </summary>
+    Protected Function Zeile(nWbs As String) As Integer
+        For r As Integer = 0 To Baum.Rows.Count - 1
+            If Baum.Cells(r, "WBSzeroFalse").Text = nWbs Then Return r
+        Next
+        Return -1
+    End Function
+
+    Protected Function Text(nRow As Integer, nCol As String) As String
+        Return Baum.Cells(nRow, nCol).Text
+    End Function
+
+    Protected Function Wert(nRow As Integer, nCol As String) As Decimal
+        Return CDec(Baum.Cells(nRow, nCol).Value)
+    End Function
+
+    ''' <summary>
+    ''' A slot of the imported bill of quantities' settings (AVAbereich.ini, FileSetting).
+    ''' </summary>
+    Protected Function Einstellung(nSlot As String) As String
+        Return Modul_Allgemein.AVAiniLV.WertLesen("FileSetting", nSlot, "", 1024)
+    End Function
+
+    Protected ReadOnly Property Beispiel(nName As String) As String
+        Get
+            Return Path.Combine(Root, "AVA", nName)
+        End Get
+    End Property
+End Class
+
+<Collection("Editor")>
+Public Class AvaImportTests
+    Inherits AvaFixture
+
+    <Fact>
+    Public Sub GaebImportFromG01FillsTheTreeAndTheProjectFolder()
+        Oeffnen("GAEB")
+        Dim Lv = Modul_Allgemein.AVAaktordner
+        Assert.True(File.Exists(Lv & ".lck"))
+        Importieren(Beispiel("Beispiel.x83"))
+
+        ' Root, 4 chapters, a remark, 5 items and the closing text.
+        Assert.Equal(12, Baum.Rows.Count)
+        Assert.Equal("Root", Text(0, "Type"))
+        Assert.Equal("Rohbau Musterhaus", Text(0, "OutlineText"))
+        Dim Aushub = Zeile("1.1.10")
+        Assert.Equal("01.01.0010", Text(Aushub, "WBSzeroTrue"))
+        Assert.Equal("Baugrube ausheben", Text(Aushub, "OutlineText"))
+        Assert.Equal(3, Baum.Rows(Aushub).Level)
+        Assert.Equal(1, Baum.Rows(Zeile("1")).Level)
+        Assert.Equal(12.5D, Wert(Aushub, "UnitQuantityLV"))
+        Assert.Equal(250D, Wert(Aushub, "PriceLV"))
+        Assert.Equal("1.1.20A", Text(Zeile("1.1.20A"), "WBSzeroFalse"))
+
+        ' Written for the exports and the next start: the table, the settings and the mask.
+        Assert.True(File.Exists(Lv & "\GAEB.xml"))
+        Assert.Equal("11.22.PPPP.I", Einstellung("29"))
+        Assert.Equal("5", Einstellung("21"))
+        Assert.Equal("EUR", Einstellung("8"))
+
+        ' The tree's outline tooltip names the chapters above an item.
+        Dim Tipp = CStr(Rufe("AVAGrid_TooltipText", Baum, Aushub, "StructureZeroFalse"))
+        Assert.Contains("Erdarbeiten", Tipp)
+        Assert.Contains("Aushub", Tipp)
+    End Sub
+
+    <Fact>
+    Public Sub GaebProvisionalItemsAndTextsFollowTheirRules()
+        Oeffnen("GAEB")
+        Importieren(Beispiel("Beispiel.x83"))
+        ' Without total: quantity and price kept, no total.
+        Dim Bedarf = Zeile("1.1.30")
+        Assert.Equal("1", Text(Bedarf, "ItemProvis"))
+        Assert.Equal(0D, Wert(Bedarf, "PriceLV"))
+        Assert.Equal("h", Text(Bedarf, "UnitType"))
+        ' Remark in its chapter, closing text at the end; the long text holds the remark's text.
+        Dim Hinweis As Integer = Enumerable.Range(0, Baum.Rows.Count).Single(Function(r) Text(r, "Type") = "TextRemark")
+        Assert.Equal("Hinweis Boden", Text(Hinweis, "OutlineText"))
+        Assert.Contains("Bodenklasse 3", Text(Hinweis, "TextInfo"))
+        Assert.Equal("TextEND", Text(Baum.Rows.Count - 1, "Type"))
+    End Sub
+
+    <Fact>
+    Public Sub OnormImportNumbersPositionsAndKeepsTheTemplate()
+        Oeffnen("ONORM")
+        Importieren(Beispiel("Beispiel.onlv"))
+        ' Chapter numbers with the basic text's number and the position's letter.
+        Dim Aushub = Zeile("01.01.01A")
+        Assert.True(Aushub > 0)
+        Assert.Equal("Aushub Bodenklasse 3", Text(Aushub, "OutlineText"))
+        Assert.Equal(250D, Wert(Aushub, "PriceLV"))
+        Assert.Equal("BasicItem", Text(Zeile("01.01.01"), "Type"))
+        ' An eventual position has no total; an undivided one gets the filler as letter.
+        Assert.Equal(0D, Wert(Zeile("01.01.01B"), "PriceLV"))
+        Assert.Equal(127.5D, Wert(Zeile("01.01.020"), "PriceLV"))
+        Assert.Equal("TextStart", Text(1, "Type"))
+        ' The ÖNORM export writes into the imported file, kept as ONORMwrite.xml in ONORM.zip.
+        Using Zip = ZipFile.OpenRead(Modul_Allgemein.AVAaktordner & "\ONORM.zip")
+            Assert.Equal("ONORMwrite.xml", Zip.Entries.Single().Name)
+        End Using
+        Assert.Equal("onlv", Einstellung("23"))
+        Assert.Equal("ausschreibungs-lv", Einstellung("24"))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelImportPadsNumbersAndReadsUnitsAndQuantities()
+        Oeffnen("EXCEL")
+        Importieren(Beispiel("Beispiel.xlsx"))
+        Dim Aushub = Zeile("1.10")
+        Assert.Equal("01.0010", Text(Aushub, "WBSzeroTrue"))
+        Assert.Equal("m3", Text(Aushub, "UnitType"))
+        Assert.Equal(12.5D, Wert(Aushub, "UnitQuantityLV"))
+        Assert.Equal(250D, Wert(Aushub, "PriceLV"))
+        ' The index follows the position; a row without unit is an empty item.
+        Assert.True(Zeile("1.20A") > 0)
+        Assert.Equal("EmptyItem", Text(Zeile("2.20"), "Type"))
+        Assert.Equal("11.PPPP.I", Einstellung("29"))
+        Assert.Equal("EUR", Einstellung("8"))
+    End Sub
+
+    <Fact>
+    Public Sub MalformedFileLeavesTheImportedBillOfQuantities()
+        Oeffnen("GAEB")
+        Importieren(Beispiel("Beispiel.x83"))
+        Dim Tabelle = Modul_Allgemein.AVAaktordner & "\GAEB.xml"
+        Dim Vorher = File.ReadAllText(Tabelle)
+        Dim Kaputt = Path.Combine(Root, "AVA", "Kaputt.x83")
+        File.WriteAllText(Kaputt, File.ReadAllText(Beispiel("Beispiel.x83")).Substring(0, 900))
+        Assert.NotEqual("", CStr(Rufe("AVAimportieren", Kaputt)))
+        ' Without a bill of quantities body it is no GAEB file either.
+        File.WriteAllText(Kaputt, "<GAEB><Award><BoQ/></Award></GAEB>")
+        Assert.NotEqual("", CStr(Rufe("AVAimportieren", Kaputt)))
+        Assert.Equal(Vorher, File.ReadAllText(Tabelle))
+    End Sub
+
+End Class
+
+<Collection("Editor")>
+Public Class AvaMappingTests
+    Inherits AvaFixture
+
+    Private Const Zuordnung As String = "[MAPPING]" & vbCrLf &
+        "1.0.Name=Wände\Außenwand" & vbCrLf & "1.0.Filter=[Objektname] Wand" & vbCrLf &
+        "1.1.Formula=#VOB_Fläche#" & vbCrLf & "1.1.WBS=2.1.10" & vbCrLf &
+        "2.0.Name=Erde" & vbCrLf & "2.0.Filter=[Objektname] Raum" & vbCrLf &
+        "2.1.Formula=#VOB_Fläche#*0,5" & vbCrLf & "2.1.WBS=1.1.10" & vbCrLf
+
+    <Fact>
+    Public Sub MappingLoadsIntoTheFilterListWithUndo()
+        Oeffnen("GAEB", Zuordnung)
+        Importieren(Beispiel("Beispiel.x83"))
+        Dim Liste = Feld(Of TreeView)("_FilterList")
+        Assert.Equal({"Erde", "Wände"}, Liste.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Dim Wand = Liste.Nodes(1).Nodes(0)
+        Assert.Equal({"[Objektname] Wand", "#VOB_Fläche#", "2.1.10"}, CType(Wand.Tag, String()).Take(3).ToArray())
+
+        ' A change is a new undo step; undo brings back the tree before it, redo the change.
+        Liste.Nodes(0).Remove()
+        Fenster.UndoToDo()
+        Rufe("X_Undo_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(2, Liste.Nodes.Count)
+        Rufe("X_Redo_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, Liste.Nodes.Count)
+
+        ' Without the AVA licence the mapping calculates no quantity.
+        Assert.Equal(0, Modul_Allgemein.tabMenge.Rows.Count)
+        Assert.Equal(0D, Wert(Zeile("1.1.10"), "UnitQuantityRevit"))
+    End Sub
+
+End Class
