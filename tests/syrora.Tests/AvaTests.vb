@@ -185,8 +185,9 @@ Public Class AvaImportTests
         Assert.Equal("m3", Text(Aushub, "UnitType"))
         Assert.Equal(12.5D, Wert(Aushub, "UnitQuantityLV"))
         Assert.Equal(250D, Wert(Aushub, "PriceLV"))
-        ' The index follows the position; a row without unit is an empty item.
-        Assert.True(Zeile("1.20A") > 0)
+        ' The index follows the position in the number with zeros only; a row without unit is an
+        ' empty item.
+        Assert.Equal("01.0020A", Text(Zeile("1.20"), "WBSzeroTrue"))
         Assert.Equal("EmptyItem", Text(Zeile("2.20"), "Type"))
         Assert.Equal("11.PPPP.I", Einstellung("29"))
         Assert.Equal("EUR", Einstellung("8"))
