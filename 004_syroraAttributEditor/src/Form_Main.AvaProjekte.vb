@@ -44,12 +44,17 @@ Partial Public Class Form_Main
 #Region "Projekte"
 
     ''' <summary>
-    ''' Opens the AVA area nBereich (GAEB, ONORM or EXCEL): its projects folder in the data folder,
+    ''' Opens the AVA area nBereich (GAEB, ONORM or Excel): its projects folder in the data folder,
     ''' the tabs "BillOfQuantity" and "Assignment", and the project and bill of quantities the
     ''' Allplan project was last mapped to; without one, the choice of Form_AVAprj.
     ''' </summary>
     Public Sub AVAbereichOeffnen(nBereich As String)
         AVAgrundwerte()
+        If AVApfad <> Folder_Data & "\" & nBereich Then
+            If AVAprj <> "" AndAlso SaveFile Then FilterSave() : SaveFile = False
+            AVAsperrenFrei()
+            AVAprj = "" : AVAlv = "" : AVAaktordner = ""
+        End If
         AVAbereich = nBereich
         AVApfad = Folder_Data & "\" & nBereich
         If Not Directory.Exists(AVApfad) Then Directory.CreateDirectory(AVApfad)
@@ -111,7 +116,8 @@ Partial Public Class Form_Main
         AVAname.Text = AVAiniLV.WertLesen("FileInfo", "Name", "", 1024)
         AVAtoDo(0) = True : AVAtoDo(2) = True : AVAtoDo(3) = True : AVAtoDo(4) = True
         AVAtoDoAktion()
-        tab_TAB2_MouseDown(tab_TAB2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        AVAseiteZeigen(pan_Tab2, tab_TAB2)
+        GButton()
     End Sub
 
     ''' <summary>
@@ -155,46 +161,48 @@ Partial Public Class Form_Main
 #Region "Tabs"
 
     ''' <summary>
-    ''' Shows one of the main window's pages (pan_Tab1 to 3) and marks its tab.
+    ''' Shows one of the module pages (pan_Tab1 to 3) and marks its tab in the module strip: the
+    ''' chosen tab is white and opens into the page, the others are grey.
     ''' </summary>
     Private Sub AVAseiteZeigen(nSeite As Panel, nTab As Button)
         For Each Seite As Panel In {pan_Tab1, pan_Tab2, pan_Tab3}
             Seite.Visible = Seite Is nSeite
         Next
-        nSeite.Dock = DockStyle.Fill
         nSeite.BringToFront()
-        For Each Knopf As Button In {tab_TAB1, tab_TAB2, tab_TAB3}
-            Knopf.BackColor = If(Knopf Is nTab, Color.White, SystemColors.Control)
-            Knopf.Invalidate()
+        pan_Modul.Tag = nTab.Name
+        For Each Knopf As Control In pan_Modul.Controls
+            If TypeOf Knopf Is Button AndAlso Knopf.Text <> "" Then Knopf.BackColor = If(Knopf Is nTab, Color.White, Color.Gainsboro)
         Next
+        pan_Modul.Invalidate(True)
     End Sub
 
+    ''' <summary>
+    ''' The bill of quantities of the chosen AVA area: opened first (the one the Allplan project is
+    ''' mapped to, else picked in Form_AVAprj) when none of the area is open.
+    ''' </summary>
     Private Sub tab_TAB2_MouseDown(sender As Object, e As MouseEventArgs) Handles tab_TAB2.MouseDown
-        If AVAprj = "" OrElse AVAlv = "" Then AVAprojektWahl()
-        If AVAprj = "" OrElse AVAlv = "" Then Exit Sub
+        If AVAbereich = "" Then Exit Sub
+        If AVApfad <> Folder_Data & "\" & AVAbereich OrElse AVAprj = "" OrElse AVAlv = "" Then
+            AVAbereichOeffnen(AVAbereich)
+            Exit Sub
+        End If
         AVAseiteZeigen(pan_Tab2, tab_TAB2)
         GButton()
     End Sub
 
     Private Sub tab_TAB3_Click(sender As Object, e As EventArgs) Handles tab_TAB3.Click
-        If AVAprj = "" OrElse AVAlv = "" Then Exit Sub
+        If AVAprj = "" OrElse AVAlv = "" OrElse AVApfad <> Folder_Data & "\" & AVAbereich Then Exit Sub
         Ausblenden()
         AVAseiteZeigen(pan_Tab3, tab_TAB3)
     End Sub
 
-    ''' <summary>
-    ''' The page tabs stand on end in the left strip: their text is drawn turned by 90 degrees.
-    ''' </summary>
+    ' The tab of the shown page is drawn without its right edge, so it opens into the page.
     Private Sub tab_TAB23_Paint(sender As Object, e As PaintEventArgs) Handles tab_TAB2.Paint, tab_TAB3.Paint
         Dim Knopf As Button = CType(sender, Button)
-        If Knopf.Height <= Knopf.Width Then Exit Sub
-        e.Graphics.Clear(Knopf.BackColor)
-        e.Graphics.TranslateTransform(Knopf.Width, 0)
-        e.Graphics.RotateTransform(90)
-        Dim Rahmen As New Rectangle(0, 0, Knopf.Height, Knopf.Width)
-        TextRenderer.DrawText(e.Graphics, "" & Knopf.Tag, Knopf.Font, Rahmen, Knopf.ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
-        e.Graphics.ResetTransform()
-        ControlPaint.DrawBorder(e.Graphics, Knopf.ClientRectangle, Color.Silver, ButtonBorderStyle.Solid)
+        If Not If(Knopf Is tab_TAB2, pan_Tab2, pan_Tab3).Visible Then Exit Sub
+        Using Stift As New Pen(Color.White)
+            e.Graphics.DrawLine(Stift, Knopf.Width - 1, 1, Knopf.Width - 1, Knopf.Height - 2)
+        End Using
     End Sub
 
     ''' <summary>

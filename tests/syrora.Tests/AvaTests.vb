@@ -178,7 +178,7 @@ Public Class AvaImportTests
 
     <Fact>
     Public Sub ExcelImportPadsNumbersAndReadsUnitsAndQuantities()
-        Oeffnen("EXCEL")
+        Oeffnen("Excel")
         Importieren(Beispiel("Beispiel.xlsx"))
         Dim Aushub = Zeile("1.10")
         Assert.Equal("01.0010", Text(Aushub, "WBSzeroTrue"))
