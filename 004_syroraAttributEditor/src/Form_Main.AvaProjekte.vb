@@ -17,11 +17,12 @@ Partial Public Class Form_Main
 
     ''' <summary>
     ''' The values the AVA files read and nothing else sets: the settings slots, the INI files of
-    ''' the bill of quantities, the numbering separators, the file version of AVAbereich.xml, the
+    ''' the bill of quantities, its (empty) table AVAdb, the numbering separators, the file version of AVAbereich.xml, the
     ''' number of mappings, formula rows (Allg_Formel1 to 9) and undo slots (Undo1 to 9).
     ''' </summary>
     Private Sub AVAgrundwerte()
         If AVAattribute Is Nothing Then ReDim AVAattribute(45)
+        If AVAdb Is Nothing Then InitAVAdb()
         If MAPPini Is Nothing Then MAPPini = New INIunicode("")
         If EXPOini Is Nothing Then EXPOini = New INIunicode("")
         If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."

@@ -139,7 +139,7 @@ Public Class AvaImportTests
     End Sub
 
     <Fact>
-    Public Sub GaebProvisionalItemsAndTextsFollowTheirRules()
+    Public Sub GaebTreeKeepsProvisionalItemsTextsAndFindsBySearch()
         Oeffnen("GAEB")
         Importieren(Beispiel("Beispiel.x83"))
         ' Without total: quantity and price kept, no total.
@@ -152,6 +152,20 @@ Public Class AvaImportTests
         Assert.Equal("Hinweis Boden", Text(Hinweis, "OutlineText"))
         Assert.Contains("Bodenklasse 3", Text(Hinweis, "TextInfo"))
         Assert.Equal("TextEND", Text(Baum.Rows.Count - 1, "Type"))
+
+        ' Search (G21): Enter selects the next hit below the last one and opens its chapters; a
+        ' hit in a long text switches the lower panel to the long text.
+        Dim Suche = Feld(Of TextBox)("_G21text")
+        Suche.Text = "Bodenklasse"
+        ' The layout leaves the box at row -1: the first Enter only sets it to row 0.
+        Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
+        Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
+        Assert.True(Baum.Rows(Hinweis).Selected)
+        Assert.True(Feld(Of WebBrowser)("_AVALangtext").Visible)
+        Suche.Text = "Außenwand"
+        Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
+        Assert.True(Baum.Rows(Zeile("2.1.10")).Selected)
+        Assert.True(Baum.Rows(Zeile("2.1")).Expanded)
     End Sub
 
     <Fact>
