@@ -70,7 +70,19 @@ Partial Public Class Form_Main
             "<tr><td>%103%&nbsp;&nbsp;</td><td>" & File.GetLastWriteTime(nFile).ToString & "</td></tr>" &
             "<tr><td>%442%&nbsp;&nbsp;</td><td>" & StringSonderZeichen(Path.GetDirectoryName(nFile)) & "</td></tr></table>"
         If AVAbereich.ToUpper = "EXCEL" Then
+            ' EXCEL_Attribute hands the earlier table to Windows' recycle bin; where there is none
+            ' (Mono), the table is moved aside instead and comes back when the import fails.
+            Dim Tabelle As String = AVAaktordner & "\" & AVAbereich & ".xml"
+            Dim Beiseite As String = Tabelle & ".bak"
+            Dim OhneKorb As Boolean = Environment.OSVersion.Platform <> PlatformID.Win32NT AndAlso File.Exists(Tabelle)
+            If OhneKorb Then
+                If File.Exists(Beiseite) Then File.Delete(Beiseite)
+                File.Move(Tabelle, Beiseite)
+            End If
             Dim Erg As Integer = EXCEL_Attribute(nFile)
+            If OhneKorb Then
+                If Erg <> 1 AndAlso Not File.Exists(Tabelle) Then File.Move(Beiseite, Tabelle) Else File.Delete(Beiseite)
+            End If
             Return If(Erg = 1, "", "EXCEL " & Erg.ToString)
         End If
         Dim Doc As New XmlDocument

@@ -194,6 +194,8 @@ Public Class AvaImportTests
     Public Sub ExcelImportPadsNumbersAndReadsUnitsAndQuantities()
         Oeffnen("Excel")
         Importieren(Beispiel("Beispiel.xlsx"))
+        ' Imported again, the earlier table gives way.
+        Importieren(Beispiel("Beispiel.xlsx"))
         Dim Aushub = Zeile("1.10")
         Assert.Equal("01.0010", Text(Aushub, "WBSzeroTrue"))
         Assert.Equal("m3", Text(Aushub, "UnitType"))
