@@ -13,6 +13,11 @@ Partial Public Class Form_Main
     Private AVAgrid2QTOall As Boolean = True
 
     ''' <summary>
+    ''' Why the last import failed ("" when it did not).
+    ''' </summary>
+    Private AVAimportFehler As String = ""
+
+    ''' <summary>
     ''' The quantity details behind the quantity grids (one row per element and position, the
     ''' position in b6), in the column order of MengeRevit.
     ''' </summary>
@@ -29,7 +34,7 @@ Partial Public Class Form_Main
     ''' (InitBasic), 1 imports AVAimport_File into the bill of quantities, 2 loads the bill of
     ''' quantities into the tree (LVload), 3 loads the mapping (FilterLoad), 4 calculates the
     ''' quantities (FilterCalc). A successful import is followed by steps 2 to 4; a failed one
-    ''' names the file and why, and stops.
+    ''' names the file and why, reloads the bill of quantities it had, and stops.
     ''' </summary>
     Private Sub AVAtoDoAktion()
         AVAgrundwerte()
@@ -43,12 +48,13 @@ Partial Public Class Form_Main
             dm = tabMenge
         End If
         If Schritte(1) Then
-            Dim Fehler As String = AVAimportieren(AVAimport_File)
-            FormFrei()
-            If Fehler = "" Then
+            Dim Ok As Boolean = AVAimportieren(AVAimport_File)
+            If Ok Then
                 Schritte(2) = True : Schritte(3) = True : Schritte(4) = True
             Else
-                MsgBox(SprachInfo("AVAimportError", "", AVAbereich) & vbNewLine & AVAimport_File & vbNewLine & vbNewLine & Fehler, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                MsgBox(SprachInfo("AVAimportError", "", AVAbereich) & vbNewLine & AVAimport_File & vbNewLine & vbNewLine & AVAimportFehler, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                ' The part read is dropped: the tree goes on with the bill of quantities it had.
+                LVload()
                 Exit Sub
             End If
         End If
@@ -61,9 +67,16 @@ Partial Public Class Form_Main
     ''' Imports a GAEB XML, an ÖNORM XML or an Excel bill of quantities (by AVAbereich) into AVAdb
     ''' and writes it as AVAbereich.xml into the bill of quantities' folder, its details into the
     ''' settings (AVAbereich.ini, FileSetting and FileInfo) and, for ÖNORM, the file as template of
-    ''' the ÖNORM export (ONORM.zip with ONORMwrite.xml). "" when done, else why not.
+    ''' the ÖNORM export (ONORM.zip with ONORMwrite.xml). False when the file cannot be read; why
+    ''' is then in AVAimportFehler.
     ''' </summary>
-    Private Function AVAimportieren(nFile As String) As String
+    Private Function AVAimportieren(nFile As String) As Boolean
+        AVAimportFehler = AVAimportLesen(nFile)
+        FormFrei()
+        Return AVAimportFehler = ""
+    End Function
+
+    Private Function AVAimportLesen(nFile As String) As String
         If nFile = "" OrElse Not File.Exists(nFile) Then Return SprachInfo(296, "", AVAbereich)
         AVAheader = "<table>" &
             "<tr><td>%171%&nbsp;&nbsp;</td><td width=""100%"">" & StringSonderZeichen(Path.GetFileName(nFile)) & "</td></tr>" &

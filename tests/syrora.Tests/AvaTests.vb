@@ -217,10 +217,10 @@ Public Class AvaImportTests
         Dim Vorher = File.ReadAllText(Tabelle)
         Dim Kaputt = Path.Combine(Root, "AVA", "Kaputt.x83")
         File.WriteAllText(Kaputt, File.ReadAllText(Beispiel("Beispiel.x83")).Substring(0, 900))
-        Assert.NotEqual("", CStr(Rufe("AVAimportieren", Kaputt)))
+        Assert.False(CBool(Rufe("AVAimportieren", Kaputt)))
         ' Without a bill of quantities body it is no GAEB file either.
         File.WriteAllText(Kaputt, "<GAEB><Award><BoQ/></Award></GAEB>")
-        Assert.NotEqual("", CStr(Rufe("AVAimportieren", Kaputt)))
+        Assert.False(CBool(Rufe("AVAimportieren", Kaputt)))
         Assert.Equal(Vorher, File.ReadAllText(Tabelle))
     End Sub
 
