@@ -139,6 +139,7 @@ Partial Public Class Form_Main
             AVARootZeile(LvNr, LvText)
             Ok = GAEBimp(Koerper)
             GAEBnachlauf(Koerper)
+            AVACalcTotal(True, "PriceLV")
             GAEB_OZMaske(Doc)
         Else
             Dim Lv As XmlNode = Doc.SelectSingleNode("//ausschreibungs-lv")
@@ -166,6 +167,7 @@ Partial Public Class Form_Main
             AVAattribute(24) = Weg
             AVARootZeile(LvNr, LvText)
             Ok = ONORMimp(Wurzel, Lv)
+            AVACalcTotal(True, "PriceLV")
         End If
         AVAattribute(4) = LvNr
         AVAattribute(5) = LvText
@@ -499,13 +501,14 @@ Partial Public Class Form_Main
     End Sub
 
     ''' <summary>
-    ''' Sums the prices in column nColumn up the AVA tree: each item's price is its unit price
-    ''' times its quantity (LV quantity with nLV, else the quantity from Allplan), rounded to two
-    ''' places; each chapter and the root get the sum of the items below them.
+    ''' Sums the prices in column nColumn up the AVA tree: each chapter and the root get the sum of
+    ''' the items below them. With nLV (at an import) the bill of quantities just read (AVAdb),
+    ''' whose items carry their prices already; else the tree, where each item's price is its unit
+    ''' price times its quantity from Allplan, rounded to two places (none for items without total).
     ''' </summary>
     Private Sub AVACalcTotal(nLV As Boolean, nColumn As String)
         Dim Menge As String = If(nLV, "UnitQuantityLV", "UnitQuantityRevit")
-        If AVAgrid.Rows.Count > 0 AndAlso AVAgrid.Cols.Count > 0 Then
+        If Not nLV AndAlso AVAgrid.Rows.Count > 0 AndAlso AVAgrid.Cols.Count > 0 Then
             With AVAgrid
                 .BeginUpdate()
                 Dim Summen As New Dictionary(Of Integer, Decimal)
@@ -533,10 +536,7 @@ Partial Public Class Form_Main
             Dim Gesamt As Double = 0
             For Each Zeile As DataRow In AVAdb.Rows
                 Dim Typ As String = Zeile("Type").ToString.ToLower
-                If Typ = "item" OrElse Typ = "markupitem" Then
-                    Zeile(nColumn) = Math.Round(CDbl(Zeile("UnitPrice")) * CDbl(Zeile(Menge)), 2, MidpointRounding.AwayFromZero)
-                    Gesamt += CDbl(Zeile(nColumn))
-                End If
+                If Typ = "item" OrElse Typ = "markupitem" Then Gesamt += CDbl(Zeile(nColumn))
             Next
             For Each Zeile As DataRow In AVAdb.Rows
                 Dim Typ As String = Zeile("Type").ToString.ToLower

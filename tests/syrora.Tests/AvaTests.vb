@@ -124,6 +124,9 @@ Public Class AvaImportTests
         Assert.Equal(1, Baum.Rows(Zeile("1")).Level)
         Assert.Equal(12.5D, Wert(Aushub, "UnitQuantityLV"))
         Assert.Equal(250D, Wert(Aushub, "PriceLV"))
+        ' Chapters and the root total their items (the provisional one without total).
+        Assert.Equal(377.5D, Wert(Zeile("1"), "PriceLV"))
+        Assert.Equal(3506.8D, Wert(0, "PriceLV"))
         Assert.Equal("1.1.20A", Text(Zeile("1.1.20A"), "WBSzeroFalse"))
 
         ' Written for the exports and the next start: the table, the settings and the mask.
