@@ -24,9 +24,8 @@ Partial Public Class Form_Main
         If AVAattribute Is Nothing Then ReDim AVAattribute(45)
         If AVAdb Is Nothing Then InitAVAdb()
         If MAPPini Is Nothing Then MAPPini = New INIunicode("")
-        If EXPOini Is Nothing Then EXPOini = New INIunicode("")
         If AVAtrennerNormal Is Nothing OrElse AVAtrennerNormal = "" Then AVAtrennerNormal = "."
-        If AVAtrennerIndex Is Nothing Then AVAtrennerIndex = ""
+        If AVAtrennerIndex Is Nothing OrElse AVAtrennerIndex = "" Then AVAtrennerIndex = "-"
         If AVAfillNull Is Nothing Then AVAfillNull = "0"
         If AVAversion < 2 Then AVAversion = 3
         If expFields Is Nothing Then ReDim expFields(9)

@@ -127,7 +127,7 @@ Public Class AvaImportTests
         ' Chapters and the root total their items (the provisional one without total).
         Assert.Equal(377.5D, Wert(Zeile("1"), "PriceLV"))
         Assert.Equal(3506.8D, Wert(0, "PriceLV"))
-        Assert.Equal("1.1.20A", Text(Zeile("1.1.20A"), "WBSzeroFalse"))
+        Assert.Equal("1.1.20-A", Text(Zeile("1.1.20-A"), "WBSzeroFalse"))
 
         ' Written for the exports and the next start: the table, the settings and the mask.
         Assert.True(File.Exists(Lv & "\GAEB.xml"))
@@ -206,7 +206,7 @@ Public Class AvaImportTests
         Assert.Equal(250D, Wert(Aushub, "PriceLV"))
         ' The index follows the position in the number with zeros only; a row without unit is an
         ' empty item.
-        Assert.Equal("01.0020A", Text(Zeile("1.20"), "WBSzeroTrue"))
+        Assert.Equal("01.0020-A", Text(Zeile("1.20"), "WBSzeroTrue"))
         Assert.Equal("EmptyItem", Text(Zeile("2.20"), "Type"))
         Assert.Equal("11.PPPP.I", Einstellung("29"))
         Assert.Equal("EUR", Einstellung("8"))
