@@ -20,12 +20,7 @@ Public MustInherit Class AllplanUmgebung
     Private Antwort As DialogResult = DialogResult.OK
 
     Public Sub New()
-        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
-        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
-            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
-            File.Copy(Datei, Ziel)
-        Next
+        Beispiel.AllplanKopieren(Root)
         Directory.CreateDirectory(Temp)
         Dim Elemente = File.ReadAllLines(Path.Combine(Root, "Export", "Beispiel.obj")).Skip(1).Where(Function(z) z.Length > 17 AndAlso Char.IsDigit(z(0))).
             Select(Function(z) <element id=<%= z.Substring(0, 17) %> file=<%= CInt(z.Substring(0, 4)) %> nr=<%= CInt(z.Substring(10, 7)) %>/>)
@@ -35,9 +30,6 @@ Public MustInherit Class AllplanUmgebung
                     </project></allplan>
         Daten.Save(DataFile)
         Environment.SetEnvironmentVariable("ALLPLAN_STANDIN", DataFile)
-        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
-        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
-        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
         Fenster = New Form_Main
         Fenster.Show()
         Modul_Allgemein.Folder_Temp = Temp

@@ -13,14 +13,7 @@ Public Class EditorStartTests
     Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "editor-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
-        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
-        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
-            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
-            File.Copy(Datei, Ziel)
-        Next
-        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
-        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
+        Beispiel.AllplanKopieren(Root)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

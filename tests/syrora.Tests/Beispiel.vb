@@ -1,0 +1,18 @@
+Imports System.IO
+Imports syrora.AttributEditor
+
+' The sample Allplan folder (stubs/Allplan) copied to a fresh folder for a test, Allplan's folders
+' pointed at it and its export file made the editor's start argument, as Allplan starts the editor.
+Public Module Beispiel
+    Public Sub AllplanKopieren(nRoot As String)
+        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
+        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
+            Dim Ziel = Path.Combine(nRoot, Datei.Substring(Quelle.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
+            File.Copy(Datei, Ziel)
+        Next
+        Environment.SetEnvironmentVariable("Allplan_Path_Net", nRoot)
+        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", nRoot)
+        Modul_Allgemein.StartArgumente = {Path.Combine(nRoot, "Export", "Beispiel.obj")}
+    End Sub
+End Module
