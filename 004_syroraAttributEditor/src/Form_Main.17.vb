@@ -67,7 +67,7 @@ Partial Public Class Form_Main
 
             Dim parentNode As TreeNode = Nothing
             Dim parentPath As String = ""
-            Dim mappings() As String = MAPPini.SektionArray("MAPPING")
+            Dim mappings() As String = If(IO.File.Exists(nPath), New INIunicode(nPath), MAPPini).SektionArray("MAPPING")
             Dim dataIndex As Integer
             Dim newNode As TreeNode
             Dim nameParts() As String

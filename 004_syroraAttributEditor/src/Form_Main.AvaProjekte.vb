@@ -89,7 +89,9 @@ Partial Public Class Form_Main
                 CommentCol = Wahl.x_Comment.Text.Trim
                 AVAprojektOeffnen(Wahl.x_Prj.Text.Trim, Wahl.x_Lv.Text.Trim)
             ElseIf AVAprj <> "" AndAlso AVAlv <> "" Then
-                AVAsperrenSetzen()
+                ' An open bill of quantities renamed or deleted in the dialog is let go, so that
+                ' nothing locks or writes its old folder.
+                If Directory.Exists(AVAaktordner) Then AVAsperrenSetzen() Else AVAprj = "" : AVAlv = "" : AVAaktordner = "" : MAPPini.Pfad = ""
             End If
             TempString = ""
         End Using
