@@ -80,8 +80,8 @@ Partial Public Class Form_Main
 		'Projektbezeichnung 18.
 		Dim AVAprojekt As String = Strings.Left(AVAprj, 63)
 		' The project name is cut to 63 and padded, so the header always has the same width.
-		txt_WriteAll(nFileName, "00" & Space(9) & "23.004" & Space(6) & AVAprojekt & Space(63 - AVAprojekt.Length) & vbNewLine, True)
-		txt_WriteAll(nFileName, "1201" & Space(14) & Space(14) & "  N" & xKennung & Space(14 - xKennung.Length) & vbNewLine, True)
+		txt_WriteAll(nFileName, "00" & Space(9) & "23.004" & Space(6) & AVAprojekt & Space(63 - AVAprojekt.Length) & vbNewLine, True, False)
+		txt_WriteAll(nFileName, "1201" & Space(14) & Space(14) & "  N" & xKennung & Space(14 - xKennung.Length) & vbNewLine, True, False)
 
 
 		indexWBSzeroTrue = 0
@@ -190,7 +190,7 @@ Partial Public Class Form_Main
 
 								iZeile &= "0"
 
-								txt_WriteAll(nFileName, iZeile & vbNewLine, True)
+								txt_WriteAll(nFileName, iZeile & vbNewLine, True, False)
 								ExportMengenRows += 1
 							End If
 						Else
@@ -281,7 +281,7 @@ Partial Public Class Form_Main
 
 										iZeile &= "0"
 
-										txt_WriteAll(nFileName, iZeile & vbNewLine, True)
+										txt_WriteAll(nFileName, iZeile & vbNewLine, True, False)
 										ExportMengenRows += 1
 
 									Else
@@ -359,7 +359,7 @@ Partial Public Class Form_Main
 																	iZeile &= "0"
 
 																	' Info lines are not counted in ExportMengenRows.
-																	txt_WriteAll(nFileName, iZeile & vbNewLine, True)
+																	txt_WriteAll(nFileName, iZeile & vbNewLine, True, False)
 
 																Next
 
@@ -440,7 +440,7 @@ Partial Public Class Form_Main
 
 													iZeile &= "0"
 
-													txt_WriteAll(nFileName, iZeile & vbNewLine, True)
+													txt_WriteAll(nFileName, iZeile & vbNewLine, True, False)
 													ExportMengenRows += 1
 
 												End If
@@ -468,7 +468,7 @@ Partial Public Class Form_Main
 
 		' The "99" closing line is written even when the export turns out empty; the file is then
 		' deleted.
-		txt_WriteAll(nFileName, "99" & vbNewLine, True)
+		txt_WriteAll(nFileName, "99" & vbNewLine, True, False)
 		If ExportMengenRows = 0 Then
 			FormFrei()
 			MsgBox(SprachInfo(365), MsgBoxStyle.Information, App_Title)

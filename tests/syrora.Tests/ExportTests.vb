@@ -211,3 +211,59 @@ Public Class ExportTests
         Assert.All(Menue.Items.Cast(Of ToolStripItem), Sub(m) Assert.True(m.Enabled))
     End Sub
 End Class
+
+' Job 28 as the program joins it: the GAEB area opened on the project its Allplan project is mapped
+' to, the sample bill imported through G01's path, the quantities of two items as the mapping (behind
+' its licence gate) leaves them, then the export menu's d11 entry (behind the menu's licence gate)
+' with its options and file dialogs answered.
+<Collection("Editor")>
+Public Class ExportChainTests
+    Inherits AvaFixture
+
+    Private Ziel As String
+    Private WithEvents Uhr As New Timer With {.Interval = 200}
+
+    ' OK in the export options; in the save dialog the target file, then its Save button.
+    Private Sub Uhr_Tick(sender As Object, e As EventArgs) Handles Uhr.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If TypeOf f Is Form_GAEBexport Then
+                f.DialogResult = DialogResult.OK
+            ElseIf f IsNot Fenster AndAlso f.Modal AndAlso f.AcceptButton IsNot Nothing Then
+                f.Controls.OfType(Of ComboBox).Single(Function(c) c.Text.EndsWith(".d11")).Text = Ziel
+                CType(f.AcceptButton, Button).PerformClick()
+            End If
+        Next
+    End Sub
+
+    Private Sub Menge(nWbs As String, nElement As String, nMenge As Double)
+        Dim r = Zeile(nWbs)
+        Baum.Cells(r, "UnitQuantityRevit").Value = CDec(nMenge)
+        Baum.Cells(r, "Info").Value = 1
+        Dim z As DataRow = Modul_Allgemein.tabMenge.NewRow()
+        z("b4") = nElement
+        z("b6") = nWbs
+        z("b13") = nMenge
+        Modul_Allgemein.tabMenge.Rows.Add(z)
+    End Sub
+
+    <Fact>
+    Public Sub Da11FromTheMenuOnTheImportedSampleBill()
+        Fenster.tab_TABgaeb.PerformClick()
+        Oeffnen("GAEB")
+        Importieren(Beispiel("Beispiel.x83"))
+        Menge("1.1.10", "0012RAU0000016802", 19.905)
+        Menge("2.1.10", "0012HWA0000016806", 12.5)
+        Ziel = Path.Combine(Root, "rohbau.d11")
+
+        Uhr.Start()
+        Rufe("G_GAEB_Click", Feld(Of ContextMenuStrip)("cmGAEB").Items("DA11"), EventArgs.Empty)
+        Uhr.Stop()
+
+        ' Item 01.01.0010 and 02.01.0010 as the sample numbers them, sheet 1 in steps of 10 lines.
+        Dim Zeilen = File.ReadAllLines(Ziel, System.Text.Encoding.ASCII)
+        Dim Luecke = New String(" "c, 19)
+        Assert.Equal({
+            "1101010010" & Luecke & "91" & "19.905=".PadRight(38) & "000101" & "     ",
+            "1102010010" & Luecke & "91" & "12.500=".PadRight(38) & "000111" & "     "}, Zeilen)
+    End Sub
+End Class
