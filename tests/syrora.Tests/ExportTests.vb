@@ -255,9 +255,21 @@ Public Class ExportChainTests
         Menge("2.1.10", "0012HWA0000016806", 12.5)
         Ziel = Path.Combine(Root, "rohbau.d11")
 
+        ' Mono's file dialogs remember the folder they were last in (MWFConfig); the save dialog's
+        ' folder goes with the test's, so later dialogs of the run get the folder they had before.
+        Dim Gedaechtnis = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+        Dim Ordner = Gedaechtnis.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
         Uhr.Start()
-        Rufe("G_GAEB_Click", Feld(Of ContextMenuStrip)("cmGAEB").Items("DA11"), EventArgs.Empty)
-        Uhr.Stop()
+        Try
+            Rufe("G_GAEB_Click", Feld(Of ContextMenuStrip)("cmGAEB").Items("DA11"), EventArgs.Empty)
+        Finally
+            Uhr.Stop()
+            If Ordner Is Nothing Then
+                Gedaechtnis.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+            Else
+                Gedaechtnis.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", Ordner})
+            End If
+        End Try
 
         ' Item 01.01.0010 and 02.01.0010 as the sample numbers them, sheet 1 in steps of 10 lines.
         Dim Zeilen = File.ReadAllLines(Ziel, System.Text.Encoding.ASCII)
