@@ -16,15 +16,7 @@ Public MustInherit Class AvaFixture
     Protected Fenster As Form_Main
 
     Public Sub New()
-        Dim Quelle As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Allplan"))
-        For Each Datei In Directory.GetFiles(Quelle, "*", SearchOption.AllDirectories)
-            Dim Ziel = Path.Combine(Root, Datei.Substring(Quelle.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(Ziel))
-            File.Copy(Datei, Ziel)
-        Next
-        Environment.SetEnvironmentVariable("Allplan_Path_Net", Root)
-        Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", Root)
-        Modul_Allgemein.StartArgumente = {Path.Combine(Root, "Export", "Beispiel.obj")}
+        Global.syrora.Tests.Beispiel.AllplanKopieren(Root)
         Fenster = New Form_Main
         Fenster.Show()
     End Sub
