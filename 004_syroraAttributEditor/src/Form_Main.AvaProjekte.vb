@@ -118,7 +118,7 @@ Partial Public Class Form_Main
         AVAname.Text = AVAiniLV.WertLesen("FileInfo", "Name", "", 1024)
         AVAtoDo(0) = True : AVAtoDo(2) = True : AVAtoDo(3) = True : AVAtoDo(4) = True
         AVAtoDoAktion()
-        AVAseiteZeigen(pan_Tab2, tab_TAB2)
+        ModulZeigen(tab_TAB2, pan_Tab2)
         GButton()
     End Sub
 
@@ -163,22 +163,6 @@ Partial Public Class Form_Main
 #Region "Tabs"
 
     ''' <summary>
-    ''' Shows one of the module pages (pan_Tab1 to 3) and marks its tab in the module strip: the
-    ''' chosen tab is white and opens into the page, the others are grey.
-    ''' </summary>
-    Private Sub AVAseiteZeigen(nSeite As Panel, nTab As Button)
-        For Each Seite As Panel In {pan_Tab1, pan_Tab2, pan_Tab3}
-            Seite.Visible = Seite Is nSeite
-        Next
-        nSeite.BringToFront()
-        pan_Modul.Tag = nTab.Name
-        For Each Knopf As Control In pan_Modul.Controls
-            If TypeOf Knopf Is Button AndAlso Knopf.Text <> "" Then Knopf.BackColor = If(Knopf Is nTab, Color.White, Color.Gainsboro)
-        Next
-        pan_Modul.Invalidate(True)
-    End Sub
-
-    ''' <summary>
     ''' The bill of quantities of the chosen AVA area: opened first (the one the Allplan project is
     ''' mapped to, else picked in Form_AVAprj) when none of the area is open.
     ''' </summary>
@@ -188,14 +172,14 @@ Partial Public Class Form_Main
             AVAbereichOeffnen(AVAbereich)
             Exit Sub
         End If
-        AVAseiteZeigen(pan_Tab2, tab_TAB2)
+        ModulZeigen(tab_TAB2, pan_Tab2)
         GButton()
     End Sub
 
     Private Sub tab_TAB3_Click(sender As Object, e As EventArgs) Handles tab_TAB3.Click
         If AVAprj = "" OrElse AVAlv = "" OrElse AVApfad <> Folder_Data & "\" & AVAbereich Then Exit Sub
         Ausblenden()
-        AVAseiteZeigen(pan_Tab3, tab_TAB3)
+        ModulZeigen(tab_TAB3, pan_Tab3)
     End Sub
 
     ' The tab of the shown page is drawn without its right edge, so it opens into the page.
