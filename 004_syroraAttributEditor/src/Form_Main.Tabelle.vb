@@ -345,28 +345,9 @@ Partial Public Class Form_Main
 
 #Region "Spaltenlisten und Objektauswahl"
 
-    Private Sub SpaltenAktH_MouseDown(sender As Object, e As MouseEventArgs) Handles SpaltenAktH.MouseDown
-        HeaderDef(SpaltenAktH)
-    End Sub
-
-    Private Sub SpaltenPasH_MouseDown(sender As Object, e As MouseEventArgs) Handles SpaltenPasH.MouseDown
-        HeaderDef(SpaltenPasH)
-    End Sub
-
-    Private Sub SpaltenAllH_MouseDown(sender As Object, e As MouseEventArgs) Handles SpaltenAllH.MouseDown
-        HeaderDef(SpaltenAllH)
-    End Sub
-
-    Private Sub SpaltenMatH_MouseDown(sender As Object, e As MouseEventArgs) Handles SpaltenMatH.MouseDown
-        HeaderDef(SpaltenMatH)
-    End Sub
-
-    Private Sub GliederungenH_MouseDown(sender As Object, e As MouseEventArgs) Handles GliederungenH.MouseDown
-        HeaderDef(GliederungenH)
-    End Sub
-
-    Private Sub TreeH_MouseDown(sender As Object, e As MouseEventArgs) Handles TreeH.MouseDown
-        HeaderDef(TreeH)
+    ' The header buttons of the column lists, the outlines and the outline tree.
+    Private Sub ListenKopf_MouseDown(sender As Object, e As MouseEventArgs) Handles SpaltenAktH.MouseDown, SpaltenPasH.MouseDown, SpaltenAllH.MouseDown, SpaltenMatH.MouseDown, GliederungenH.MouseDown, TreeH.MouseDown
+        HeaderDef(CType(sender, Button))
     End Sub
 
     ' The list of all Allplan attributes: a double click (or a right click) adds the attribute

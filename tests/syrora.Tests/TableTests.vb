@@ -120,7 +120,7 @@ Public Class TableJobTests
     <Fact>
     Public Sub AnOutlineTreeFiltersByItsNode()
         Dim Gliederungen = Fenster.Gliederungen
-        Aufruf("GliederungenH_MouseDown", Fenster.GliederungenH, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Aufruf("ListenKopf_MouseDown", Fenster.GliederungenH, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         Dim Feld = Gliederungen.Nodes(0).Bounds
         For Each Kopf In {"Gewerk", "Objekttyp"}
             Aufruf("Gliederungen_MouseDown", Gliederungen, New MouseEventArgs(MouseButtons.Right, 1, Feld.X + 2, Feld.Y + 2, 0))
