@@ -569,14 +569,7 @@ Partial Public Class Form_Main
             If Eintrag.ToUpper.StartsWith(Wort) Then Return "(" & Spalte & " " & Eintrag & ")"
         Next
 
-        Dim Op As String = ""
-        For Each Zeichen As String In {"<=", ">=", "<>", "=", "<", ">"}
-            If Eintrag.StartsWith(Zeichen) Then
-                Op = Zeichen
-                Eintrag = Eintrag.Substring(Zeichen.Length).Trim
-                Exit For
-            End If
-        Next
+        Dim Op As String = OperatorAbtrennen(Eintrag)
         If Eintrag = "''" Then Eintrag = ""
         If Eintrag = "" AndAlso (Op = "=" OrElse Op = "<>") Then Return If(Op = "=", Leer, "(NOT " & Leer & ")")
 

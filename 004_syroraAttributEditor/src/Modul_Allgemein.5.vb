@@ -517,6 +517,20 @@ Partial Module Modul_Allgemein
     End Function
 
     ''' <summary>
+    ''' The comparison (&lt;&gt;, &lt;=, &gt;=, =, &lt; or &gt;) that nText starts with, "" for none; it is
+    ''' cut off nText and the rest trimmed.
+    ''' </summary>
+    Public Function OperatorAbtrennen(ByRef nText As String) As String
+        For Each Zeichen As String In {"<>", "<=", ">=", "=", "<", ">"}
+            If nText.StartsWith(Zeichen) Then
+                nText = nText.Substring(Zeichen.Length).Trim
+                Return Zeichen
+            End If
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
     ''' Splits one criterion of a mapping filter for column type nType into the criterion, the
     ''' operator and the value as DataTable.Select reads it: a leading =, &lt;&gt;, &lt;=, &gt;=, &lt; or &gt;
     ''' is the operator (else "=" for numbers and "like" for text, with * as wildcard); "NULL" or
@@ -525,14 +539,7 @@ Partial Module Modul_Allgemein
     Public Function FilterSub(nCriterion As String, nType As String) As String()
         Dim Kriterium As String = If(nCriterion, "").Trim
         If Kriterium = "" OrElse Kriterium.ToUpper = "NULL" Then Return {nCriterion, "is null", ""}
-        Dim Op As String = ""
-        For Each Zeichen As String In {"<>", "<=", ">=", "=", "<", ">"}
-            If Kriterium.StartsWith(Zeichen) Then
-                Op = Zeichen
-                Kriterium = Kriterium.Substring(Zeichen.Length).Trim
-                Exit For
-            End If
-        Next
+        Dim Op As String = OperatorAbtrennen(Kriterium)
         Dim Zahl As Boolean = InStr("|Int32|Int64|Integer|Long|Decimal|Double|", "|" & nType & "|", CompareMethod.Text) > 0
         If Zahl AndAlso IsNumeric(Kriterium) Then
             Return {nCriterion, If(Op = "", "=", Op), CDec(Kriterium).ToString(Globalization.CultureInfo.InvariantCulture)}
