@@ -33,8 +33,8 @@ Partial Public Class Form_Main
     ''' Runs the steps flagged in AVAtoDo, in order, and clears the flags: 0 lays out the AVA tabs
     ''' (InitBasic), 1 imports AVAimport_File into the bill of quantities, 2 loads the bill of
     ''' quantities into the tree (LVload), 3 loads the mapping (FilterLoad), 4 calculates the
-    ''' quantities (FilterCalc). A successful import is followed by steps 2 to 4; a failed one
-    ''' names the file and why, reloads the bill of quantities it had, and stops.
+    ''' quantities (FilterCalc). An import is followed by steps 2 to 4; a failed one first names
+    ''' the file and why, so the bill of quantities and the mappings it had come back.
     ''' </summary>
     Private Sub AVAtoDoAktion()
         AVAgrundwerte()
@@ -49,14 +49,11 @@ Partial Public Class Form_Main
         End If
         If Schritte(1) Then
             Dim Ok As Boolean = AVAimportieren(AVAimport_File)
-            If Ok Then
-                Schritte(2) = True : Schritte(3) = True : Schritte(4) = True
-            Else
+            If Not Ok Then
                 MsgBox(SprachInfo("AVAimportError", "", AVAbereich) & vbNewLine & AVAimport_File & vbNewLine & vbNewLine & AVAimportFehler, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground, App_Title)
-                ' The part read is dropped: the tree goes on with the bill of quantities it had.
-                LVload()
-                Exit Sub
+                ' The part read is dropped: the tree and the mappings go on with what they had.
             End If
+            Schritte(2) = True : Schritte(3) = True : Schritte(4) = True
         End If
         If Schritte(2) Then LVload()
         If Schritte(3) Then FilterLoad(AVAaktordner, AVAimportUpdate)
