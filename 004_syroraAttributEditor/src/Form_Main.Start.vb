@@ -209,6 +209,14 @@ Partial Public Class Form_Main
         FormRefresh(True, 1)
     End Sub
 
+    ''' <summary>
+    ''' Closing keeps the changed mappings and the window's place and panel sizes.
+    ''' </summary>
+    Private Sub Form_Main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If AVAprj <> "" AndAlso SaveFile Then FilterSave() : SaveFile = False
+        FensterSpeichern()
+    End Sub
+
     Private Sub BlenderZeigen(nDeckkraft As Double)
         Blender.Left = 0
         Blender.Top = 0
