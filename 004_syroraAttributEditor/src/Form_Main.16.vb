@@ -640,6 +640,24 @@ Lesen:
             '-----------------------------------------------------------------------
 
         End With
+
+        ' The position picker (OZgrid, xOZ1 to xOZ9) lists the same rows, cells and tree.
+        With OZgrid
+            .BeginUpdate()
+            .Rows.Clear()
+            For x = 0 To AVAgrid.Rows.Count - 1
+                Dim row2 As iGRow = .Rows.Add()
+                row2.Level = AVAgrid.Rows(x).Level
+                row2.Visible = AVAgrid.Rows(x).Visible
+                row2.Expanded = AVAgrid.Rows(x).Expanded
+                For Spalte As Integer = 0 To AVAgrid.Cols.Count - 1
+                    row2.Cells(Spalte).Value = AVAgrid.Cells(x, Spalte).Value
+                    row2.Cells(Spalte).ImageIndex = AVAgrid.Cells(x, Spalte).ImageIndex
+                    row2.Cells(Spalte).ForeColor = AVAgrid.Cells(x, Spalte).ForeColor
+                Next
+            Next
+            .EndUpdate()
+        End With
         '======================================
 
         '--------------------------------------

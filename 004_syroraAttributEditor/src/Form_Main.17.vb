@@ -266,6 +266,11 @@ Partial Public Class Form_Main
                 ColDictionary.Add(DataGridViewFilter.Columns(col).HeaderText, DataGridViewFilter.Columns(col).Name & "|" & DataGridViewFilter.Columns(col).Tag.ToString)
             End If
         Next
+        ' The column picker (OZspalten, xSpalten1 to xSpalten9) offers these columns for #Header#.
+        OZspalten.Nodes.Clear()
+        For Each header As String In ColDictionary.Keys
+            OZspalten.Nodes.Add(header)
+        Next
 
         For Each node As TreeNode In FilterList.Nodes
             NodeCalc(node, counts, quantities, states)
