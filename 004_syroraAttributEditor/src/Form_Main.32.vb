@@ -294,6 +294,11 @@ Fehler:
     Private Sub FilterList_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FilterList.MouseDown
         On Error Resume Next
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            If NodesCMS Is Nothing Then
+                NodesCMS = New ContextMenuStrip
+                NodesCMS.Items.Add(SprachInfo(260), My.Resources.Res_Images.S1616_Gaeb_Tree1, AddressOf FilterListMenu_Click).Tag = "Expand"
+                NodesCMS.Items.Add(SprachInfo(261), My.Resources.Res_Images.S1616_Gaeb_Tree2, AddressOf FilterListMenu_Click).Tag = "Collapse"
+            End If
             NodesCMS.Show(FilterList, e.Location)
         End If
         ' Clicking empty space clears the selection, so a following add goes to the root.
