@@ -226,6 +226,22 @@ Public Class AvaProjectTests
         Assert.True(File.Exists(Bereich & "\Haus\LV2\MAPPING." & Date.Today.ToString("yyyyMMdd") & ".ini"))
     End Sub
 
+    ' Closing the window keeps the mappings changed since the bill was opened, and its place.
+    <Fact>
+    Public Sub ClosingKeepsTheChangedMappingsAndTheWindowsPlace()
+        Zugeordnet("[MAPPING]" & vbCrLf & Wand & "2.0.Name=Erde" & vbCrLf & "2.0.Filter=[Objektname] Raum" & vbCrLf & "2.1.Formula=#VOB_Fläche#" & vbCrLf & "2.1.WBS=1.1.10" & vbCrLf)
+        Ausloesen(Fenster.tab_TAB3, "OnClick", EventArgs.Empty)
+        Fenster.FilterList.SelectedNode = Fenster.FilterList.Nodes(0)
+        Loeschen(Fenster.X_Del)
+        Fenster.Location = New Point(37, 41)
+        Fenster.Close()
+
+        Dim Zuordnung = File.ReadAllText(Bereich & "\Haus\LV1\MAPPING.ini", System.Text.Encoding.Unicode)
+        Assert.Contains("Wände\Außenwand", Zuordnung)
+        Assert.DoesNotContain("Erde", Zuordnung)
+        Assert.Equal("37", Modul_Allgemein.Ini_USER.WertLesen("Program", "Left"))
+    End Sub
+
     ' X_DBReplace puts another bill of quantities' MAPPING.ini in place of the open one's (kept in
     ' Backup) and shows its mappings and display settings.
     <Fact>

@@ -253,4 +253,52 @@ Public Class AvaMappingTests
         Assert.Equal(0D, Wert(Zeile("1.1.10"), "UnitQuantityRevit"))
     End Sub
 
+    <Fact>
+    Public Sub FailedImportBringsBackTheMappings()
+        Oeffnen("GAEB", Zuordnung)
+        Importieren(Beispiel("Beispiel.x83"))
+        ' An ÖNORM file is no GAEB file: its message is answered, the bill and the mappings stay.
+        Dim Gemeldet As Boolean = False
+        Dim Uhr As New Timer With {.Interval = 50}
+        AddHandler Uhr.Tick, Sub()
+                                 Dim Box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm" AndAlso f.Visible)
+                                 If Box Is Nothing Then Return
+                                 Uhr.Dispose()
+                                 Gemeldet = True
+                                 Box.Close()
+                             End Sub
+        Uhr.Start()
+        Importieren(Beispiel("Beispiel.onlv"))
+        Assert.True(Gemeldet)
+        Assert.Equal(12, Baum.Rows.Count)
+        Assert.Equal({"Erde", "Wände"}, Fenster.FilterList.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub PickersListThePositionsAndTheColumns()
+        Oeffnen("GAEB")
+        Importieren(Beispiel("Beispiel.x83"))
+        ' The position picker holds the bill's rows, so a typed position shows its unit.
+        Assert.Equal(Baum.Rows.Count, Feld(Of iGrid)("_OZgrid").Rows.Count)
+        Fenster.Allg_OZ1.Text = "1.1.10"
+        Assert.Equal("m3", Fenster.Allg_UnitType1.Text)
+        ' The column picker offers the table's columns by their header.
+        Assert.Contains("VOB_Fläche", Fenster.OZspalten.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+    End Sub
+
+    <Fact>
+    Public Sub FunctionsOfTheFormulaListCompute()
+        Oeffnen("GAEB")
+        ' Every entry computes as NodeCalc computes a formula, ";" between the arguments.
+        Dim Rechner As New syroraCalc
+        Dim Rechne = Function(nFormel As String) Rechner.evaluate(nFormel, Modul_Allgemein.DecimalSeparator, ";")
+        For Each Eintrag In Fenster.OZfunctions.Nodes.Cast(Of TreeNode).Where(Function(n) n.Text <> "" AndAlso Char.IsLetter(n.Text(0)))
+            Rechne(Eintrag.Text)
+        Next
+        Assert.Equal(4.0, Rechne("Sqrt(16)"))
+        Assert.Equal(8.0, Rechne("Pow(2;3)"))
+        Assert.Equal(Math.PI * 2, Rechne("PI*2"))
+        Assert.Equal(2.5, Rechne("Round(2" & Modul_Allgemein.DecimalSeparator & "54;1)"))
+    End Sub
+
 End Class
