@@ -575,7 +575,8 @@ Partial Public Class Form_Main
         Next
 
         'Befehl zum Laden ausgeben
-        SaveFile = True
+        ' Unsaved mappings are written first: after the import, failed or not, they are read anew.
+        If SaveFile Then FilterSave() : SaveFile = False
         AVAtoDo(1) = True
 
         AVAtoDo(0) = True

@@ -257,7 +257,10 @@ Public Class AvaMappingTests
     Public Sub FailedImportBringsBackTheMappings()
         Oeffnen("GAEB", Zuordnung)
         Importieren(Beispiel("Beispiel.x83"))
-        ' An ÖNORM file is no GAEB file: its message is answered, the bill and the mappings stay.
+        ' A mapping deleted, not yet saved; then an ÖNORM file, which is no GAEB file: its message
+        ' is answered, and the bill and the mappings are as they were.
+        Fenster.FilterList.Nodes(0).Remove()
+        Fenster.UndoToDo()
         Dim Gemeldet As Boolean = False
         Dim Uhr As New Timer With {.Interval = 50}
         AddHandler Uhr.Tick, Sub()
@@ -271,7 +274,7 @@ Public Class AvaMappingTests
         Importieren(Beispiel("Beispiel.onlv"))
         Assert.True(Gemeldet)
         Assert.Equal(12, Baum.Rows.Count)
-        Assert.Equal({"Erde", "Wände"}, Fenster.FilterList.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"Wände"}, Fenster.FilterList.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
     End Sub
 
     <Fact>
