@@ -533,9 +533,9 @@ Partial Public Class Form_Main
     ''' menus and dialogs write them: "IN (a|b|...)" (Form_Filter: text values in quotes, an empty
     ''' value for empty cells) is any of the values; "=''" is an empty cell, "&lt;&gt;''" a filled
     ''' one; "=", "&lt;&gt;", "&lt;", "&gt;", "&lt;=", "&gt;=" followed by a value compare (numbers as
-    ''' numbers, text ignoring case, "=" and "&lt;&gt;" with * and ? as wildcards); an entry starting
+    ''' numbers, text ignoring case, "=" and "&lt;&gt;" with * as wildcard); an entry starting
     ''' with LIKE, NOT LIKE, IS or NOT IN is SQL for the column; a number alone in a number column
-    ''' is that number; any other text is contained in the cell (* and ? as wildcards).
+    ''' is that number; any other text is contained in the cell (* as wildcard).
     ''' </summary>
     Public Shared Function FilterBedingung(nSpalte As String, nTyp As String, nEintrag As String) As String
         Dim Spalte As String = "[" & nSpalte & "]"
@@ -577,11 +577,12 @@ Partial Public Class Form_Main
         If Zahl AndAlso FilterZahlLesen(Eintrag, Nummer) Then
             Return "(" & Spalte & " " & If(Op = "", "=", Op) & " " & Nummer.ToString(Globalization.CultureInfo.InvariantCulture) & ")"
         End If
-        Dim Muster As Boolean = Op = "" OrElse Eintrag.Contains("*") OrElse Eintrag.Contains("?")
+        Dim Muster As Boolean = Op = "" OrElse Eintrag.Contains("*")
         If Muster AndAlso (Op = "" OrElse Op = "=" OrElse Op = "<>") Then
-            Dim Maske As String = Eintrag.Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "%").Replace("?", "_")
+            ' A DataView takes wildcards only at a pattern's ends: an inner * splits it into two.
+            Dim Maske As String = Eintrag.Replace("'", "''").Replace("[", "[[]").Replace("%", "[%]").Replace("*", "%' AND " & Text & " LIKE '%")
             If Op = "" Then Maske = "%" & Maske & "%"
-            Return "(" & Text & If(Op = "<>", " NOT LIKE '", " LIKE '") & Maske & "')"
+            Return "(" & If(Op = "<>", "NOT ", "") & "(" & Text & " LIKE '" & Maske & "'))"
         End If
         Return "(" & Text & " " & Op & " '" & Eintrag.Replace("'", "''") & "')"
     End Function

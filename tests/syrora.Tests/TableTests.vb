@@ -201,6 +201,10 @@ Public Class TableFilterRuleTests
         Assert.Equal(1, Treffer("s", "hba"))
         Assert.Equal(3, Treffer("s", "<>Rohbau"))
         Assert.Equal(2, Treffer("s", "not like 'Aus*'"))
+        ' A * inside the text: the parts before and after it must both match.
+        Assert.Equal(2, Treffer("s", "us*ba"))
+        Assert.Equal(2, Treffer("s", "=A*bau"))
+        Assert.Equal(2, Treffer("s", "<>A*bau"))
     End Sub
 
     ' "=''" (the menu's filter for an empty cell) takes empty and missing values, "<>''" the rest.
