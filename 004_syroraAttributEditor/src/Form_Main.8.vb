@@ -209,7 +209,7 @@ Partial Public Class Form_Main
                 'Direkte Filterauswahl
                 'z.B. Filter für Textmarken ungleich 0, Attributindex = -2 ohne Attribute
                 DataGridViewFilter.Rows(0).Cells(tmpColIndex).Value = v1(1)
-                Filtern(SortRow, False, False)
+                Filtern(SortRow, True, False)
                 DatagridViewAuswertung.Focus()
                 SortRow = ""
             ElseIf v1(1) = "all" OrElse v1(1) = "filter" OrElse v1(1) = "show" OrElse v1(1) = "Globall" OrElse v1(1) = "Globmapping" Then

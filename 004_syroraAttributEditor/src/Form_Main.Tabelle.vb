@@ -12,6 +12,7 @@ Partial Public Class Form_Main
     Private xSuchStart As Integer = 0
     Private TreeSuchStart As Integer = 0
     Private SelNode_Gliederungen As TreeNode
+    Private SortID As String = ""
 
 #Region "Tabelle: Menüs"
 
@@ -19,6 +20,7 @@ Partial Public Class Form_Main
     ' filters set) and to clear the column's filter; on a column header it offers the filter
     ' dialog, the saved filters and the special columns.
     Private Sub DatagridViewAuswertung_MouseDown(sender As Object, e As MouseEventArgs) Handles DatagridViewAuswertung.MouseDown
+        If e.Button = MouseButtons.Left Then SortID = aktRowID
         If e.Button <> MouseButtons.Right Then Exit Sub
         Dim Treffer As DataGridView.HitTestInfo = DatagridViewAuswertung.HitTest(e.X, e.Y)
         If Treffer.ColumnIndex < 0 Then Exit Sub
@@ -216,12 +218,14 @@ Partial Public Class Form_Main
     End Sub
 
     ' A click on a column header sorts the table (the grid sorts its view); the sort is kept as
-    ' the table's sort and the current row is shown again.
+    ' the table's sort and the element current at the mouse press (SortID; the sort has moved
+    ' the current row onto another one) is shown again.
     Private Sub DatagridViewAuswertung_MouseUp(sender As Object, e As MouseEventArgs) Handles DatagridViewAuswertung.MouseUp
         If e.Button <> MouseButtons.Left OrElse dvGRID Is Nothing Then Exit Sub
         If DatagridViewAuswertung.HitTest(e.X, e.Y).Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
         If dvGRID.Sort = If(SortString, "") Then Exit Sub
         SortString = dvGRID.Sort
+        aktRowID = SortID
         GridRowChange(-1)
     End Sub
 

@@ -156,6 +156,32 @@ Public Class TableJobTests
         Assert.Equal(70D.ToString(Format), Fuss("Glasanteil"))
     End Sub
 
+    ' A click on a header sorts the table; the element current before stays current, with its
+    ' sub elements in the SUB grid.
+    <Fact>
+    Public Sub ASortKeepsTheCurrentElement()
+        Dim Wand As Integer = Zeile("Allright_Bauteil_ID", "0012HWA0000016806")
+        Tabelle.CurrentCell = Tabelle(Spalte("Bezeichnung").Index, Wand)
+        Assert.Equal(4, Fenster.DatagridViewSUB.Rows.Count)
+        Dim Kopf As Rectangle = Tabelle.GetCellDisplayRectangle(Spalte("Bezeichnung").Index, -1, False)
+        Dim Klick As New MouseEventArgs(MouseButtons.Left, 1, Kopf.X + 3, Kopf.Y + 3, 0)
+        For Each Schritt In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(Control).GetMethod(Schritt, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Tabelle, {Klick})
+        Next
+        Assert.Equal("Außenwand", Tabelle.Rows(0).Cells(Spalte("Bezeichnung").Name).Value)
+        Assert.Equal("0012HWA0000016806", Tabelle.CurrentRow.Cells("a1").Value)
+        Assert.Equal(4, Fenster.DatagridViewSUB.Rows.Count)
+    End Sub
+
+    ' The header's "> 0" filters the table at once.
+    <Fact>
+    Public Sub TheHeadersGreaterThanZeroFiltersAtOnce()
+        RechtsKlick(-1, Spalte("Glasanteil").Index)
+        MenueKlick("DialogFilter|>0|")
+        Assert.Equal(7, Tabelle.Rows.Count)
+        Assert.Equal("true", Fenster.FilterSym.Tag)
+    End Sub
+
 End Class
 
 ' The rules of the filter row's entries (Form_Main.FilterBedingung), as the menus and the filter
