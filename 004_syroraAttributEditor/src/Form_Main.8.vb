@@ -215,7 +215,7 @@ Partial Public Class Form_Main
             ElseIf v1(1) = "all" OrElse v1(1) = "filter" OrElse v1(1) = "show" OrElse v1(1) = "Globall" OrElse v1(1) = "Globmapping" Then
                 'Dialog Filter ausgeben
                 Using m As New Form_Filter
-                    If m.Initialize(DatagridViewAuswertung, DataGridViewFilter, tmpColIndex, v1(1), sWhere, objWhere) = True Then m.ShowDialog(Me)
+                    If m.Initialize(DatagridViewAuswertung, DataGridViewFilter, tmpColIndex, v1(1), dvGRID.RowFilter, objWhere) = True Then m.ShowDialog(Me)
                 End Using
             ElseIf v1(1) = "save" Then
                 'abspeichern

@@ -495,11 +495,13 @@ Partial Module Modul_Allgemein
     ''' </summary>
     Public Function FilterstringReplace(nColumn As String, nWhere As String) As String
         If nWhere Is Nothing OrElse nWhere.Trim = "" Then Return ""
-        Dim Rest As New List(Of String)
-        For Each Teil As String In Split(nWhere, " AND ", -1, CompareMethod.Text)
-            If Teil.Trim = "" Then Continue For
-            If InStr(Teil, "[" & nColumn & "]", CompareMethod.Text) > 0 Then Continue For
-            Rest.Add(Teil.Trim)
+        Dim Rest As New List(Of String), Teil As String = ""
+        For Each Stueck As String In Split(nWhere, " AND ", -1, CompareMethod.Text)
+            ' A condition in brackets that holds AND stays one condition.
+            Teil &= If(Teil = "", "", " AND ") & Stueck
+            If Teil.Count(Function(c) c = "("c) > Teil.Count(Function(c) c = ")"c) Then Continue For
+            If Teil.Trim <> "" AndAlso InStr(Teil, "[" & nColumn & "]", CompareMethod.Text) = 0 Then Rest.Add(Teil.Trim)
+            Teil = ""
         Next
         Return String.Join(" AND ", Rest)
     End Function
