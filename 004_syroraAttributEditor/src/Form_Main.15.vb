@@ -669,13 +669,13 @@ Partial Public Class Form_Main
       .Rows.Clear()
 
       ' Each grid gets its own DataView over the same tabMenge. Rows in the table appear in both
-      ' grids, each filtered on its own. After the Revit block, dvGRID refers to the Revit view.
-      dvGRID = New DataView(tabMenge)
+      ' grids, each filtered on its own; dvGRID stays the attribute table's view.
+      Dim dvMenge As New DataView(tabMenge)
 
       ' Automatic column generation is switched off before binding, so the only columns are the
       ' ones SpaltenCreate builds below.
       .AutoGenerateColumns = False
-      .DataSource = dvGRID
+      .DataSource = dvMenge
 
       Dim i As Integer
       For i = 0 To tabMenge.Columns.Count - 1
@@ -731,10 +731,10 @@ Partial Public Class Form_Main
       .Columns.Clear()
       .Rows.Clear()
 
-      dvGRID = New DataView(tabMenge)
+      Dim dvMenge As New DataView(tabMenge)
 
       .AutoGenerateColumns = False
-      .DataSource = dvGRID
+      .DataSource = dvMenge
 
       Dim i As Integer
       For i = 0 To tabMenge.Columns.Count - 1

@@ -253,4 +253,15 @@ Public Class AvaMappingTests
         Assert.Equal(0D, Wert(Zeile("1.1.10"), "UnitQuantityRevit"))
     End Sub
 
+    ' With a bill of quantities open, the filter row still filters the attribute table, and the
+    ' quantity grids keep their own views.
+    <Fact>
+    Public Sub FiltersReachTheTableWithABillOpen()
+        Oeffnen("GAEB", Zuordnung)
+        Dim Gewerk = Fenster.DatagridViewAuswertung.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = "Gewerk")
+        Fenster.DataGridViewFilter(Gewerk.Index, 0).Value = "=Rohbau"
+        Assert.Equal(7, Fenster.DatagridViewAuswertung.Rows.Count)
+        Assert.Same(Modul_Allgemein.tabMenge, CType(CType(Fenster.MengeRevit.DataSource, BindingSource).DataSource, DataView).Table)
+    End Sub
+
 End Class
