@@ -82,6 +82,12 @@ Partial Module Modul_Allgemein
             dt.Clear()
             Allpl_IDs.Clear()
 
+            'bei einer Exportdatei ohne Daten --> Cancel
+            If AllTextLines.Length < 2 Then
+                MsgBox("Allplan " & App_Version & ": " & SprachInfo(47), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                End
+            End If
+
             Dim ErrInfo As String = ""
             ' Header checks are case-insensitive substring tests on the whole first line, so a key
             ' that only appears inside a longer column name still passes. Missing keys are
@@ -188,12 +194,6 @@ Partial Module Modul_Allgemein
                 MsgBox("Allplan " & App_Version & ": " & SprachInfo(44) & vbNewLine & vbNewLine &
                        ErrInfo & vbNewLine & vbNewLine & SprachInfo(45) & vbNewLine & "%" & SprachInfo(46) & "%\" & App_Title & "\" & App_Title & App_Version & ".rdlc",
                        MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
-                End
-            End If
-
-            'bei einer Exportdatei ohne Daten --> Cancel
-            If AllTextLines.Length < 2 Then
-                MsgBox("Allplan " & App_Version & ": " & SprachInfo(47), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
                 End
             End If
 
