@@ -209,13 +209,13 @@ Partial Public Class Form_Main
                 'Direkte Filterauswahl
                 'z.B. Filter für Textmarken ungleich 0, Attributindex = -2 ohne Attribute
                 DataGridViewFilter.Rows(0).Cells(tmpColIndex).Value = v1(1)
-                Filtern(SortRow, False, False)
+                Filtern(SortRow, True, False)
                 DatagridViewAuswertung.Focus()
                 SortRow = ""
             ElseIf v1(1) = "all" OrElse v1(1) = "filter" OrElse v1(1) = "show" OrElse v1(1) = "Globall" OrElse v1(1) = "Globmapping" Then
                 'Dialog Filter ausgeben
                 Using m As New Form_Filter
-                    If m.Initialize(DatagridViewAuswertung, DataGridViewFilter, tmpColIndex, v1(1), sWhere, objWhere) = True Then m.ShowDialog(Me)
+                    If m.Initialize(DatagridViewAuswertung, DataGridViewFilter, tmpColIndex, v1(1), dvGRID.RowFilter, objWhere) = True Then m.ShowDialog(Me)
                 End Using
             ElseIf v1(1) = "save" Then
                 'abspeichern
