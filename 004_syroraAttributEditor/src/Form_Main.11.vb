@@ -421,13 +421,10 @@ Partial Public Class Form_Main
                 'https://www.codeproject.com/Articles/29135/Drag-and-Drop-Nodes-in-a-TreeView-Control
                 For x As Integer = 0 To .Nodes.Count - 1
                     ' Active columns are moved to the end of the grid in tree order. With 20 grid
-                    ' columns and 5 active nodes, node x gets DisplayIndex 15 + x, so the nodes
-                    ' take positions 15 to 19. Passive, fixed and unlisted columns keep the lower
-                    ' positions. Each node's Tag must hold the internal column name.
-                    If DatagridViewAuswertung.Columns(.Nodes(x).Tag.ToString).DisplayIndex <>
-                        DatagridViewAuswertung.Columns.Count - .Nodes.Count + x Then _
-                        DatagridViewAuswertung.Columns(.Nodes(x).Tag.ToString).DisplayIndex =
-                            DatagridViewAuswertung.Columns.Count - .Nodes.Count + x
+                    ' columns and 5 active nodes, the nodes take positions 15 to 19. Passive, fixed
+                    ' and unlisted columns keep the lower positions. Each node's Tag must hold the
+                    ' internal column name.
+                    SpalteAnsEnde(DatagridViewAuswertung.Columns(.Nodes(x).Tag.ToString))
                 Next
             End With
             '******************************

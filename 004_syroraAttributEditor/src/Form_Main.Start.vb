@@ -406,29 +406,22 @@ Partial Public Class Form_Main
     Public Sub SpaltenAktualisieren(nRefresh As Boolean, Optional nSpeichern As Boolean = True)
         With DatagridViewAuswertung
             If SpaltenAkt IsNot Nothing AndAlso SpaltenAkt.Nodes.Count > 0 Then
-                Dim Position As Integer = 0
-                For Each Spalte As DataGridViewColumn In .Columns
-                    If Spalte.Frozen OrElse Strings.Left(Spalte.Name, 1) = "a" OrElse Strings.Left(Spalte.Name, 1) = "g" Then
-                        Position = Math.Max(Position, Spalte.DisplayIndex + 1)
-                    End If
-                Next
                 For Each Knoten As TreeNode In SpaltenAkt.Nodes
                     If Knoten.Tag Is Nothing OrElse Not .Columns.Contains(Knoten.Tag.ToString) Then Continue For
                     Dim Spalte As DataGridViewColumn = .Columns(Knoten.Tag.ToString)
                     Spalte.Visible = Knoten.Checked
-                    If Position < .Columns.Count Then Spalte.DisplayIndex = Position
-                    Position += 1
+                    SpalteAnsEnde(Spalte)
                 Next
             End If
 
-            ' In the order shown, so that each position set moves no column set before it.
+            ' In the order shown, each column put behind the ones before it; the frozen ones stay in front.
             For Each Spalte As DataGridViewColumn In .Columns.Cast(Of DataGridViewColumn).OrderBy(Function(c) c.DisplayIndex).ToList
                 For Each Raster As DataGridView In {DataGridViewFilter, DataGridViewFuss, DatagridViewSUB}
                     If Not Raster.Columns.Contains(Spalte.Name) Then Continue For
                     Dim Gleich As DataGridViewColumn = Raster.Columns(Spalte.Name)
                     Gleich.Visible = Spalte.Visible
                     Gleich.Width = Spalte.Width
-                    Gleich.DisplayIndex = Spalte.DisplayIndex
+                    If Not Spalte.Frozen Then SpalteAnsEnde(Gleich)
                     Gleich.Frozen = Spalte.Frozen
                 Next
             Next
@@ -449,6 +442,16 @@ Partial Public Class Form_Main
             DataGridViewFilter.Refresh()
             DataGridViewFuss.Refresh()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts the column behind all others of its grid. .NET's grid shifts the others; Mono's only
+    ''' sorts by DisplayIndex, where the column may stay before the last one of the same index, so
+    ''' there it takes one past the end.
+    ''' </summary>
+    Private Shared Sub SpalteAnsEnde(nSpalte As DataGridViewColumn)
+        nSpalte.DisplayIndex = nSpalte.DataGridView.Columns.Count - 1
+        If nSpalte.DisplayIndex < nSpalte.DataGridView.Columns.Count - 1 Then nSpalte.DisplayIndex = nSpalte.DataGridView.Columns.Count
     End Sub
 
     ''' <summary>
@@ -613,6 +616,10 @@ Partial Public Class Form_Main
 
     Private Sub SpaltenAkt_DragDrop(sender As Object, e As DragEventArgs)
         TreeDrag.TreeDragDrop(SpaltenAkt, e)
+        ' The list's new order is the one SpaltenAnzeige sorts by when the list is built again.
+        For Each Knoten As TreeNode In SpaltenAkt.Nodes
+            ColActArray.Find(Function(s) s.ColName = Knoten.Tag.ToString).ColOrder = Format(Knoten.Index, "000000") & "|" & Knoten.Text
+        Next
         SpaltenAktualisieren(True, True)
     End Sub
 

@@ -99,6 +99,33 @@ Public Class TableJobTests
         Assert.False(Fenster.DatagridViewSUB.Columns("a1").Visible)
     End Sub
 
+    ' Job 12: the table shows the columns in the active list's order, the filter row, the footer
+    ' and the SUB grid in the table's; at the start and after the last column is dragged to the
+    ' top of the list and a column is made passive and active again.
+    <Fact>
+    Public Sub ColumnsFollowTheActiveList()
+        Dim Liste = Fenster.SpaltenAkt
+        Dim Reihe = Function(nRaster As DataGridView) nRaster.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.Name).ToList
+        Dim Pruefen = Sub()
+                          Assert.Equal(Liste.Nodes.Cast(Of TreeNode).Select(Function(n) n.Tag.ToString), Reihe(Tabelle).Skip(2))
+                          For Each Raster In {Fenster.DataGridViewFilter, Fenster.DataGridViewFuss, Fenster.DatagridViewSUB}
+                              Assert.Equal(Reihe(Tabelle), Reihe(Raster))
+                          Next
+                      End Sub
+        Pruefen()
+
+        Aufruf("But_PanelOnOff_MouseDown", Fenster.But_PanelOnOff, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Aufruf("ListenKopf_MouseDown", Fenster.SpaltenAktH, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Dim Ziel = Liste.PointToScreen(Liste.Nodes(0).Bounds.Location + New Size(2, 2))
+        Aufruf("SpaltenAkt_DragDrop", Liste, New DragEventArgs(New DataObject(Liste.Nodes(Liste.Nodes.Count - 1)), 0, Ziel.X, Ziel.Y, DragDropEffects.Move, DragDropEffects.Move))
+        Assert.Equal("Y_Koordinate", Liste.Nodes(0).Text)
+        Pruefen()
+
+        Fenster.SpaltenPasAkt(Liste.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Gewerk"), "0")
+        Fenster.SpaltenPasAkt(Fenster.SpaltenPas.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Gewerk"), "1")
+        Pruefen()
+    End Sub
+
     ' Job 13: filter by a cell's value from the cell's menu, then clear the filter with the filter
     ' symbol.
     <Fact>
