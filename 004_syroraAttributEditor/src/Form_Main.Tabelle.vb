@@ -351,10 +351,12 @@ Partial Public Class Form_Main
     End Sub
 
     ' The list of all Allplan attributes: a double click (or a right click) adds the attribute
-    ' as a new active column.
-    Private Sub SpaltenAll_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles SpaltenAll.NodeMouseClick
+    ' as a new active column, and the attribute leaves the list.
+    Private Sub SpaltenAll_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles SpaltenAll.NodeMouseClick, SpaltenAll.NodeMouseDoubleClick
         SpaltenAll.SelectedNode = e.Node
-        If e.Clicks = 2 OrElse e.Button = MouseButtons.Right Then SpaltenPasAkt(e.Node, "-1")
+        Dim Spalte As String = ""
+        If e.Clicks = 2 OrElse e.Button = MouseButtons.Right Then SpaltenPasAkt(e.Node, "-1", Spalte)
+        If Spalte <> "" Then e.Node.Remove()
     End Sub
 
     Private Sub SpaltenAll_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles SpaltenAll.AfterSelect
