@@ -184,7 +184,7 @@ Partial Public Class Form_Main
                         DataGridViewFilter.Columns(xCol.Name).DefaultCellStyle.Format = ""
                         ' The right padding equals the row height, e.g. a row height of 22 leaves
                         ' 22 pixels free at the right of each filter cell.
-                        Dim x As New Padding(0, 0, DataGridViewFilter.RowTemplate.Height, 2)
+                        Dim x As New Padding(0, 0, DataGridViewFilter.RowTemplate.Height, 0)
                         DataGridViewFilter.Columns(xCol.Name).DefaultCellStyle.Padding = x
 
                         Dim xColSum As New DataGridViewTextBoxColumn ' Summen

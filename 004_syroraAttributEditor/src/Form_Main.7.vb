@@ -256,9 +256,9 @@ Partial Public Class Form_Main
                 DataGridViewFilter.Columns(.Columns(i).Name).HeaderCell.Style.Alignment = .Columns(.Columns(i).Name).HeaderCell.Style.Alignment
                 DataGridViewFilter.Columns(.Columns(i).Name).DefaultCellStyle.Alignment = .Columns(.Columns(i).Name).DefaultCellStyle.Alignment
                 DataGridViewFilter.Columns(.Columns(i).Name).DefaultCellStyle.Format = ""
-                ' The right padding equals the row height, e.g. 22 px for a 22 px row, and the
-                ' bottom padding is 2 px. This keeps that strip of each filter cell free of text.
-                Dim nPadding As New Padding(0, 0, DataGridViewFilter.RowTemplate.Height, 2)
+                ' The right padding equals the row height, e.g. 22 px for a 22 px row. This keeps
+                ' that strip of each filter cell free of text.
+                Dim nPadding As New Padding(0, 0, DataGridViewFilter.RowTemplate.Height, 0)
                 DataGridViewFilter.Columns(.Columns(i).Name).DefaultCellStyle.Padding = nPadding
             Next
 
