@@ -272,9 +272,9 @@ Partial Public Class Form_Main
                             ' Only paths under Folder_Data, compared case-insensitively, are
                             ' added. The node path is the remainder after Folder_Data and the
                             ' backslash, for example C:\Data\X\Y with Folder_Data C:\Data gives
-                            ' X\Y.
+                            ' X\Y; the "/" Mono puts between subfolders counts as a backslash.
                             If Strings.Left(sa(i), Folder_Data.Length).ToLower = Folder_Data.ToLower Then
-                                rn = KonfigTree.AddTreeNodeFullPath(Strings.Right(sa(i), sa(i).Length - Folder_Data.Length - 1))
+                                rn = KonfigTree.AddTreeNodeFullPath(Strings.Right(sa(i), sa(i).Length - Folder_Data.Length - 1).Replace("/", "\"))
                                 ' AddTreeNodeFullPath may return Nothing, so the colour is set
                                 ' only on a returned node.
                                 If Not IsNothing(rn) Then rn.ForeColor = KonfigTree.ForeColor
@@ -289,7 +289,7 @@ Partial Public Class Form_Main
                         Array.Sort(sa)
                         For i = 0 To UBound(sa)
                             If Strings.Left(sa(i), Folder_Data.Length).ToLower = Folder_Data.ToLower Then
-                                rn = KonfigTree.AddTreeNodeFullPath(Strings.Right(sa(i), sa(i).Length - Folder_Data.Length - 1))
+                                rn = KonfigTree.AddTreeNodeFullPath(Strings.Right(sa(i), sa(i).Length - Folder_Data.Length - 1).Replace("/", "\"))
                                 If Not IsNothing(rn) Then rn.ForeColor = KonfigTree.ForeColor
                             End If
                         Next
