@@ -355,7 +355,7 @@ Partial Public Class Form_Main
     Private Sub SpaltenAll_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles SpaltenAll.NodeMouseClick, SpaltenAll.NodeMouseDoubleClick
         SpaltenAll.SelectedNode = e.Node
         Dim Spalte As String = ""
-        If e.Clicks = 2 OrElse e.Button = MouseButtons.Right Then SpaltenPasAkt(e.Node, "-1", Spalte)
+        If e.Button = If(e.Clicks = 2, MouseButtons.Left, MouseButtons.Right) Then SpaltenPasAkt(e.Node, "-1", Spalte)
         If Spalte <> "" Then e.Node.Remove()
     End Sub
 
