@@ -553,6 +553,9 @@ Lesen:
 
                 End If
 
+                ' The status icon's tooltip (ItemTooltip) says what the icon marks.
+                If row1.Cells("ItemInfo").ImageIndex >= 0 Then row1.Cells("ItemTooltip").Value = SprachInfo("AVAicon" & row1.Cells("ItemInfo").ImageIndex)
+
                 For Spalte As Integer = 0 To .Cols.Count - 1
                     row1.Cells(Spalte).ForeColor = itmColor
                 Next ' => Spalte

@@ -285,7 +285,7 @@ Partial Public Class Form_Main
             G21text.Top = 1
             G21text.Left = G21Lupe.Left + G21Lupe.Width
             G21text.Width = G21.Width - G21text.Left - 1
-            G21text.Tag = "-1"
+            G21text.Tag = "0"
         Else
             G21.Visible = False
         End If

@@ -98,6 +98,8 @@ Partial Public Class Form_Main
             G21text.Text = ""
             G21text.Tag = 0
             e.Handled = True
+        Else
+            G21text.Tag = 0
         End If
 
         Exit Sub

@@ -140,6 +140,10 @@ Public Class AvaImportTests
         ' Without total: quantity and price kept, no total.
         Dim Bedarf = Zeile("1.1.30")
         Assert.Equal("1", Text(Bedarf, "ItemProvis"))
+        ' The status icon's tooltip says what it marks.
+        Dim Tipp As New iGRequestCellToolTipTextEventArgs(Bedarf, Enumerable.Range(0, Baum.Cols.Count).Single(Function(c) Baum.Cols(c).Key = "ItemInfo"), "")
+        Rufe("AVAgrid_RequestCellToolTipText", Baum, Tipp)
+        Assert.Equal("Bedarfsposition ohne Gesamtbetrag", Tipp.Text)
         Assert.Equal(0D, Wert(Bedarf, "PriceLV"))
         Assert.Equal("h", Text(Bedarf, "UnitType"))
         ' Remark in its chapter, closing text at the end; the long text holds the remark's text.
@@ -152,8 +156,6 @@ Public Class AvaImportTests
         ' hit in a long text switches the lower panel to the long text.
         Dim Suche = Feld(Of TextBox)("_G21text")
         Suche.Text = "Bodenklasse"
-        ' The layout leaves the box at row -1: the first Enter only sets it to row 0.
-        Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
         Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
         Assert.True(Baum.Rows(Hinweis).Selected)
         Assert.True(Feld(Of WebBrowser)("_AVALangtext").Visible)
@@ -161,6 +163,11 @@ Public Class AvaImportTests
         Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
         Assert.True(Baum.Rows(Zeile("2.1.10")).Selected)
         Assert.True(Baum.Rows(Zeile("2.1")).Expanded)
+        ' A new term typed after a hit is searched from the top again.
+        Suche.Text = "Baugrube"
+        Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs("e"c))
+        Rufe("G21text_KeyPress", Suche, New KeyPressEventArgs(ChrW(13)))
+        Assert.True(Baum.Rows(Zeile("1.1.10")).Selected)
     End Sub
 
     <Fact>
