@@ -206,6 +206,7 @@ Partial Public Class Form_Main
         If einlesen OrElse e.RowIndex < 0 OrElse e.RowIndex >= DatagridViewAuswertung.Rows.Count Then Exit Sub
         aktRowID = If(DatagridViewAuswertung.Rows(e.RowIndex).Cells("a1").Value, "").ToString
         If dvSUB IsNot Nothing Then dvSUB.RowFilter = "a2 = '" & aktRowID.Replace("'", "''") & "'"
+        If MengeRevit.Visible Then A_TAB_ToDo("A_TAB2")
     End Sub
 
     ' The count of the rows shown names the rows selected when there are several.
