@@ -371,7 +371,10 @@ namespace EvteRio.Windows.iGridLib
       if (text.Length > 0)
       {
         Font font = (cell != null ? cell.Font : null) ?? Font;
+        Region clip = g.Clip;
+        g.IntersectClip(rect);
         TextRenderer.DrawText(g, text, font, content, fore, TextFlags(col.CellStyle.TextAlign));
+        g.Clip = clip;
       }
     }
 
