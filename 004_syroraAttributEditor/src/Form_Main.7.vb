@@ -87,6 +87,8 @@ Partial Public Class Form_Main
             ' There are two separate views on the same table, so the sum grid can sort and filter
             ' independently of the main grid.
             dvGRID = New DataView(dt)
+            ' The table's sort (SortString, as MultiEdit's dialogs show it) starts as the new view's: none.
+            SortString = dvGRID.Sort
 
             ' This must be false before DataSource is set, so that only the columns built below
             ' appear, not one per table column.

@@ -40,6 +40,9 @@ Partial Public Class Form_Main
                         End Sub)
         ElseIf Treffer.Type = DataGridViewHitTestType.ColumnHeader Then
             KopfMenue(Treffer.ColumnIndex)
+            ' Mono's grid sorts the column on the click of any button, which loses the selected rows
+            ' the menu is for: the column is not sorted by this click (MouseUp gives its sorting back).
+            DatagridViewAuswertung.Columns(Treffer.ColumnIndex).SortMode = DataGridViewColumnSortMode.Programmatic
         Else
             Exit Sub
         End If
@@ -216,8 +219,14 @@ Partial Public Class Form_Main
     End Sub
 
     ' A click on a column header sorts the table (the grid sorts its view); the sort is kept as
-    ' the table's sort and the current row is shown again.
+    ' the table's sort and the current row is shown again. After a right click the column held by
+    ' the header's menu (MouseDown) sorts again.
     Private Sub DatagridViewAuswertung_MouseUp(sender As Object, e As MouseEventArgs) Handles DatagridViewAuswertung.MouseUp
+        If e.Button = MouseButtons.Right Then
+            For Each Spalte As DataGridViewColumn In DatagridViewAuswertung.Columns
+                If Spalte.SortMode = DataGridViewColumnSortMode.Programmatic Then Spalte.SortMode = DataGridViewColumnSortMode.Automatic
+            Next
+        End If
         If e.Button <> MouseButtons.Left OrElse dvGRID Is Nothing Then Exit Sub
         If DatagridViewAuswertung.HitTest(e.X, e.Y).Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
         If dvGRID.Sort = If(SortString, "") Then Exit Sub

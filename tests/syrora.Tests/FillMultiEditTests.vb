@@ -113,6 +113,19 @@ Public Class FillEditTests
         Assert.Equal("Außenwand", E.Zeile("0012HWA0000016808")(Bezeichnung.DataPropertyName))
     End Sub
 
+    <Fact>
+    Public Sub RightClickOnAHeaderKeepsTheSelectedRowsAndTheSort()
+        E.Waehlen("0012HWA0000016806", "0012HWA0000016807")
+        Dim Grid = E.Fenster.DatagridViewAuswertung
+        Dim Kopf = Grid.GetCellDisplayRectangle(E.Spalte("Bezeichnung").Index, -1, False)
+        ' Press, click and release of the right button, in the order Mono's grid gets them.
+        For Each Ereignis In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(Ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Right, 1, Kopf.X + 5, Kopf.Y + 5, 0)})
+        Next
+        Assert.Equal(2, Grid.SelectedRows.Count)
+        Assert.Null(Grid.SortedColumn)
+    End Sub
+
     Private Shared Function Reihe(nDialog As Form, nName As String) As DataGridViewRow
         Dim Attribute = DirectCast(nDialog.Controls.Find("Attribute", True)(0), DataGridView)
         Return Attribute.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("aName").Value.ToString = nName)
@@ -213,11 +226,13 @@ Public Class MultiEditTests
 
     <Fact>
     Public Sub PresetIsSavedAndTakenBackThroughMultiUse()
+        Dim Ziel As Boolean
         E.Waehlen("0012RAU0000016802")
         E.Menue(Of Form_MultiEdit)("multiedit", "Bezeichnung",
             Sub(Dialog)
                 Dim Formel = Dialog.Controls.Find("Allg_Formel", True)(0)
                 Dialog.B_AllplanBauteilID.Checked = True
+                Dialog.B_AllplanParent.Checked = True
                 Formel.Text = "=""Raum "" & #VOB_Fläche#"
                 FillEditorStart.Bei(Of _myInputbox)(Sub(Box)
                                                        Box.Controls.OfType(Of TextBox).Single().Text = "Raumtext"
@@ -225,12 +240,17 @@ Public Class MultiEditTests
                                                    End Sub)
                 FillEditorStart.Druecken(Dialog, "B_Save_MouseDown")
                 Formel.Text = ""
+                Dialog.B_AllplanParent.Checked = False
                 Dim Liste = DirectCast(Dialog.Controls.Find("FilterList", True)(0), TreeView)
                 Liste.SelectedNode = Liste.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Raumtext")
                 FillEditorStart.Bei(Of Form_MultiUse)(Sub(Use) FillEditorStart.Druecken(Use, "FilterOk_MouseDown"))
                 FillEditorStart.Druecken(Dialog, "FilterList_DoubleClick")
+                Ziel = Dialog.B_AllplanParent.Checked
                 FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
             End Sub)
+
+        ' The preset's target flag comes back with its formula.
+        Assert.True(Ziel)
 
         Assert.Equal("""Raum "" & #VOB_Fläche#", Modul_Allgemein.Ini_Multiedit.WertLesen("Bezeichnung", "1.Formula", "", 1024))
         Assert.Equal("Raum 30", E.Zeile("0012RAU0000016802")(E.Spalte("Bezeichnung").DataPropertyName))
