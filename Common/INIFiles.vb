@@ -224,14 +224,15 @@ Public Class INIRegistry
     End Function
 End Class
 
-' Whole text files: UTF-16 with a BOM when Unicode is set (txt_WriteAll's default), else Windows-1252.
+' Whole text files: UTF-16 with a BOM when Unicode is set (txt_WriteAll's default), else the system's
+' code page (Encoding.Default), with which the programs read their other files.
 Public Module _WriteRead
     Public Function txt_ReadAll(Pfad As String, Unicode As Boolean) As String
-        Return File.ReadAllText(Pfad, If(Unicode, Encoding.Unicode, Encoding.GetEncoding(1252)))
+        Return File.ReadAllText(Pfad, If(Unicode, Encoding.Unicode, Encoding.Default))
     End Function
 
     Public Sub txt_WriteAll(Pfad As String, Text As String, Anhängen As Boolean, Optional Unicode As Boolean = True)
-        Dim Kodierung = If(Unicode, Encoding.Unicode, Encoding.GetEncoding(1252))
+        Dim Kodierung = If(Unicode, Encoding.Unicode, Encoding.Default)
         If Anhängen Then File.AppendAllText(Pfad, Text, Kodierung) Else File.WriteAllText(Pfad, Text, Kodierung)
     End Sub
 End Module

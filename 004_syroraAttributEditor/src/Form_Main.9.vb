@@ -360,10 +360,11 @@ Partial Public Class Form_Main
             Debug.Print("")
         Finally
             ' Finally also runs on every Exit Function inside the Try. So after each early exit
-            ' the grids and buttons are shown again, the form is released and the temporary copy
-            ' is deleted.
+            ' the grids and buttons are shown again, edits are taken again (einlesen), the form is
+            ' released and the temporary copy is deleted.
             dt.EndLoadData()
             dt.EndInit()
+            einlesen = False
 
             DatagridViewSUB.Visible = True
             DataGridViewFuss.Visible = True

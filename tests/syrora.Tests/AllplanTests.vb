@@ -333,6 +333,26 @@ Public Class AllplanExportFileTests
     End Sub
 
     <Fact>
+    Public Sub AfterAnAddEditsAreMarkedAgain()
+        Dim Datei = Path.Combine(Export, "Teil.4711.obj")
+        File.WriteAllLines(Datei, Datei11(), Text.Encoding.Default)
+        Fenster.AllplanExportDateiAdd(Fenster.Info, Datei, "Teil")
+        Tabelle.Item(Spalte("Bezeichnung").Index, GridZeile("0012RAU0000016803")).Value = "Kochen"
+        Assert.Contains("," & Spalte("Bezeichnung").Name & ",", Zeile("0012RAU0000016803")("a0").ToString)
+    End Sub
+
+    ' Saving appends the a7 (Special) lines in txt_WriteAll's 8-bit form; they are read back as the
+    ' export file is read.
+    <Fact>
+    Public Sub SpecialLinesAppendedAsSavingDoesKeepTheirUmlauts()
+        Dim Datei = Path.Combine(Export, "Teil.4711.obj")
+        File.WriteAllLines(Datei, Datei11(), Text.Encoding.Default)
+        txt_WriteAll(Datei, Chr(0) & "0011DEC0000016831" & vbTab & "Sonder Süd" & vbCrLf, True, False)
+        Fenster.AllplanExportDateiAdd(Fenster.Info, Datei, "Teil")
+        Assert.Equal("Sonder Süd", Zeile("0011DEC0000016831")("a7"))
+    End Sub
+
+    <Fact>
     Public Sub AFileWithoutAKeyColumnIsNotAdded()
         Dim Datei = Path.Combine(Export, "Teil.4711.obj")
         File.WriteAllLines(Datei, Datei11().Select(Function(z) String.Join(vbTab, z.Split(vbTab(0)).Where(Function(f, i) i <> 2))), Text.Encoding.Default)

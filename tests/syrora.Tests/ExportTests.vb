@@ -177,7 +177,7 @@ Public Class ExportTests
             Optionen.L112.Checked = True
         End Using
 
-        Dim Zeilen = File.ReadAllLines(Exportieren("CSV", "rohbau.csv"), Text.Encoding.GetEncoding(1252))
+        Dim Zeilen = File.ReadAllLines(Exportieren("CSV", "rohbau.csv"), Text.Encoding.Default)
 
         Assert.Equal(4, Zeilen.Length)
         Assert.Equal(5, Zeilen(0).Split(";"c).Length)
