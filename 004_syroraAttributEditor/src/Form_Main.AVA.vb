@@ -79,9 +79,9 @@ Partial Public Class Form_Main
     Private Function AVAimportLesen(nFile As String) As String
         If nFile = "" OrElse Not File.Exists(nFile) Then Return SprachInfo(296, "", AVAbereich)
         AVAheader = "<table>" &
-            "<tr><td>%171%&nbsp;&nbsp;</td><td width=""100%"">" & StringSonderZeichen(Path.GetFileName(nFile)) & "</td></tr>" &
+            "<tr><td>%171%&nbsp;&nbsp;</td><td width=""100%"">" & XmlText(Path.GetFileName(nFile)) & "</td></tr>" &
             "<tr><td>%103%&nbsp;&nbsp;</td><td>" & File.GetLastWriteTime(nFile).ToString & "</td></tr>" &
-            "<tr><td>%442%&nbsp;&nbsp;</td><td>" & StringSonderZeichen(Path.GetDirectoryName(nFile)) & "</td></tr></table>"
+            "<tr><td>%442%&nbsp;&nbsp;</td><td>" & XmlText(Path.GetDirectoryName(nFile)) & "</td></tr></table>"
         If AVAbereich.ToUpper = "EXCEL" Then
             ' EXCEL_Attribute hands the earlier table to Windows' recycle bin; where there is none
             ' (Mono), the table is moved aside instead and comes back when the import fails.
@@ -474,7 +474,7 @@ Partial Public Class Form_Main
     ''' line breaks.
     ''' </summary>
     Private Function DataRange2Html(nText As String) As String
-        Return StringSonderZeichen(If(nText, "")).Replace(vbCrLf, "<br/>").Replace(vbLf, "<br/>").Replace(vbCr, "<br/>")
+        Return XmlText(If(nText, "")).Replace(vbCrLf, "<br/>").Replace(vbLf, "<br/>").Replace(vbCr, "<br/>")
     End Function
 
     ''' <summary>
@@ -610,10 +610,10 @@ Partial Public Class Form_Main
         If nGrid.CurRow IsNot Nothing Then
             Dim r As Integer = nGrid.CurRow.Index
             Dim Zeile As DataRow() = If(AVAdb Is Nothing OrElse Not AVAdb.Columns.Contains("ID"), {}, AVAdb.Select("ID = " & CInt(Val(nGrid.Cells(r, "ID").Text))))
-            Dim Lang As String = If(Zeile.Length > 0, Zeile(0)("TextLongXML").ToString, StringSonderZeichen(nGrid.Cells(r, "TextInfo").Text))
+            Dim Lang As String = If(Zeile.Length > 0, Zeile(0)("TextLongXML").ToString, XmlText(nGrid.Cells(r, "TextInfo").Text))
             ' The root's file details name their labels as %key% of the language file.
-            Lang = System.Text.RegularExpressions.Regex.Replace(Lang, "%(\d+)%", Function(m) StringSonderZeichen(SprachInfo(CInt(m.Groups(1).Value))))
-            Html = "<b>" & StringSonderZeichen(nGrid.Cells(r, "OutlineText").Text) & "</b><br/>" & Lang
+            Lang = System.Text.RegularExpressions.Regex.Replace(Lang, "%(\d+)%", Function(m) XmlText(SprachInfo(CInt(m.Groups(1).Value))))
+            Html = "<b>" & XmlText(nGrid.Cells(r, "OutlineText").Text) & "</b><br/>" & Lang
             If htmlReplace IsNot Nothing AndAlso htmlReplace.Trim <> "" Then
                 Html = System.Text.RegularExpressions.Regex.Replace(Html, "(?<=>[^<]*)(" & System.Text.RegularExpressions.Regex.Escape(htmlReplace.Trim) & ")", "<span style=""background:yellow"">$1</span>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If

@@ -427,24 +427,20 @@ Partial Module Modul_Allgemein
     End Function
 
     ''' <summary>
-    ''' Makes text safe for XML content: the markup characters become entities, control
-    ''' characters other than tab and line ends are dropped.
+    ''' Drops the control characters other than tab and line ends, which XML can't hold; the text
+    ''' stays as it is otherwise (a field name of a list template stays that name).
     ''' </summary>
     Public Function StringSonderZeichen(nText As String) As String
         If nText Is Nothing Then Return ""
-        Dim sb As New System.Text.StringBuilder
-        For Each c As Char In nText
-            Select Case c
-                Case "&"c : sb.Append("&amp;")
-                Case "<"c : sb.Append("&lt;")
-                Case ">"c : sb.Append("&gt;")
-                Case """"c : sb.Append("&quot;")
-                Case Else
-                    If Char.IsControl(c) AndAlso c <> vbTab AndAlso c <> vbCr AndAlso c <> vbLf Then Continue For
-                    sb.Append(c)
-            End Select
-        Next
-        Return sb.ToString
+        Return New String(nText.Where(Function(c) Not Char.IsControl(c) OrElse c = vbTab OrElse c = vbCr OrElse c = vbLf).ToArray)
+    End Function
+
+    ''' <summary>
+    ''' Makes text safe for XML content: StringSonderZeichen's text with the markup characters
+    ''' as entities.
+    ''' </summary>
+    Public Function XmlText(nText As String) As String
+        Return StringSonderZeichen(nText).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;")
     End Function
 
     <Runtime.InteropServices.DllImport("user32.dll")>

@@ -176,21 +176,21 @@ Public Module Modul_AllplanCom
             For i As Integer = 1 To 8
                 w.WriteLine("  <attribute" & Format(i, "000") & ">")
                 w.WriteLine("   <name>" & Namen(i) & "</name>")
-                w.WriteLine("   <value>" & StringSonderZeichen(Kopf(i)) & "</value>")
+                w.WriteLine("   <value>" & XmlText(Kopf(i)) & "</value>")
                 w.WriteLine("  </attribute" & Format(i, "000") & ">")
             Next
             If Kopf(9) <> "" AndAlso File.Exists(Kopf(9)) Then
                 w.WriteLine("  <image>")
                 w.WriteLine("   <name>HeaderBild</name>")
-                w.WriteLine("   <value>" & StringSonderZeichen(Kopf(9)) & "</value>")
+                w.WriteLine("   <value>" & XmlText(Kopf(9)) & "</value>")
                 w.WriteLine("  </image>")
             End If
             w.WriteLine(" </header>")
             w.WriteLine(" <replace>")
             For i As Integer = 0 To Liste.Count - 1
                 w.WriteLine("  <attribute" & Format(i + 1, "000") & ">")
-                w.WriteLine("  <name>" & StringSonderZeichen(Liste(i)(0)) & "</name>")
-                w.WriteLine("  <value>" & StringSonderZeichen(Liste(i)(1)) & "</value>")
+                w.WriteLine("  <name>" & XmlText(Liste(i)(0)) & "</name>")
+                w.WriteLine("  <value>" & XmlText(Liste(i)(1)) & "</value>")
                 w.WriteLine("  </attribute" & Format(i + 1, "000") & ">")
             Next
             w.WriteLine(" </replace>")

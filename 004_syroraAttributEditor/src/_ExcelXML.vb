@@ -49,7 +49,7 @@ Public Module _ExcelXML
             Schreiber.WriteLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
             Schreiber.WriteLine("<?mso-application progid=""Excel.Sheet""?>")
             Schreiber.WriteLine("<Workbook xmlns=""urn:schemas-microsoft-com:office:spreadsheet"" xmlns:o=""urn:schemas-microsoft-com:office:office"" xmlns:x=""urn:schemas-microsoft-com:office:excel"" xmlns:ss=""urn:schemas-microsoft-com:office:spreadsheet"">")
-            Schreiber.WriteLine(" <DocumentProperties xmlns=""urn:schemas-microsoft-com:office:office""><Author>" & StringSonderZeichen(nAuthor) & "</Author><Created>" & Date.Now.ToString("yyyy-MM-ddTHH:mm:ssZ") & "</Created></DocumentProperties>")
+            Schreiber.WriteLine(" <DocumentProperties xmlns=""urn:schemas-microsoft-com:office:office""><Author>" & XmlText(nAuthor) & "</Author><Created>" & Date.Now.ToString("yyyy-MM-ddTHH:mm:ssZ") & "</Created></DocumentProperties>")
             Schreiber.WriteLine(" <Styles>")
             Schreiber.WriteLine("  <Style ss:ID=""Default"" ss:Name=""Normal""><Alignment ss:Vertical=""Bottom""/></Style>")
             Schreiber.WriteLine("  <Style ss:ID=""sHeader""><Font ss:Bold=""1""/><Interior ss:Color=""#D9D9D9"" ss:Pattern=""Solid""/></Style>")
@@ -57,7 +57,7 @@ Public Module _ExcelXML
             Schreiber.WriteLine("  <Style ss:ID=""sDeci""><NumberFormat ss:Format=""0." & New String("0"c, Math.Max(1, DecimalDigits)) & """/></Style>")
             Schreiber.WriteLine("  <Style ss:ID=""sDate""><NumberFormat ss:Format=""Short Date""/></Style>")
             Schreiber.WriteLine(" </Styles>")
-            Schreiber.WriteLine(" <Worksheet ss:Name=""" & StringSonderZeichen(If(nSheetName = "", "Sheet" & (nSheetNr + 1), nSheetName)) & """>")
+            Schreiber.WriteLine(" <Worksheet ss:Name=""" & XmlText(If(nSheetName = "", "Sheet" & (nSheetNr + 1), nSheetName)) & """>")
             Schreiber.WriteLine("  <Table>")
             Return True
         Catch ex As Exception
@@ -93,7 +93,7 @@ Public Module _ExcelXML
         Dim Text As String = If(nWert Is Nothing OrElse IsDBNull(nWert), "", nWert.ToString)
         ' vbEmpty (VariantType.Empty) stands for an empty cell.
         If TypeOf nWert Is VariantType AndAlso CType(nWert, VariantType) = VariantType.Empty Then Text = ""
-        Dim Formel As String = If(nFormula = "", "", " ss:Formula=""" & StringSonderZeichen(nFormula) & """")
+        Dim Formel As String = If(nFormula = "", "", " ss:Formula=""" & XmlText(nFormula) & """")
         Dim Stil As String = ""
         Dim Typ As String = "String"
         Dim Inhalt As String = Text
@@ -128,7 +128,7 @@ Public Module _ExcelXML
         ElseIf Inhalt = "" Then
             Schreiber.WriteLine("    <Cell" & Stil & Formel & "/>")
         Else
-            Schreiber.WriteLine("    <Cell" & Stil & Formel & "><Data ss:Type=""" & Typ & """>" & StringSonderZeichen(Inhalt) & "</Data></Cell>")
+            Schreiber.WriteLine("    <Cell" & Stil & Formel & "><Data ss:Type=""" & Typ & """>" & XmlText(Inhalt) & "</Data></Cell>")
         End If
     End Sub
 
