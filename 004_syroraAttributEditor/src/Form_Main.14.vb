@@ -162,6 +162,8 @@ Partial Public Class Form_Main
                                 eNodeName.ImageIndex = 24 '"12 eye"
                                 eNodeName.SelectedImageIndex = 24
                             End If
+                            ' The attribute is now a column, so it leaves the list of all attributes.
+                            eNodeName.Remove()
                         Else
                             DatagridViewAuswertung.ResumeLayout()
                             einlesen = False

@@ -60,6 +60,8 @@ Partial Public Class Form_Main
             ' that are not yet present.
             If Not nUpdate Then
                 .Nodes.Clear()
+                ' Mono keeps a removed node as SelectedNode, which X_Add would then add below.
+                .SelectedNode = Nothing
             End If
             .ShowLines = True
             .ShowPlusMinus = True

@@ -469,7 +469,7 @@ Partial Public Class Form_Main
             H21Text.Top = 1
             H21Text.Left = H21Lupe.Left + H21Lupe.Width
             H21Text.Width = H21.Width - H21Text.Left - 1
-            H21Text.Tag = "-1"
+            H21Text.Tag = "0"
         Else
             H21.Visible = False
         End If

@@ -88,7 +88,7 @@ Partial Public Class Form_Main
             ' independently of the main grid.
             dvGRID = New DataView(dt)
             ' The table's sort (SortString, as MultiEdit's dialogs show it) starts as the new view's: none.
-            SortString = dvGRID.Sort
+            SortString = SortSpalten(dvGRID.Sort)
 
             ' This must be false before DataSource is set, so that only the columns built below
             ' appear, not one per table column.

@@ -201,8 +201,12 @@ Partial Public Class Form_Main
     Private Sub DatagridViewAuswertung_Scroll(sender As Object, e As ScrollEventArgs) Handles DatagridViewAuswertung.Scroll, DataGridViewFilter.Scroll
         If e.ScrollOrientation <> ScrollOrientation.HorizontalScroll Then Exit Sub
         Dim Versatz As Integer = CType(sender, DataGridView).HorizontalScrollingOffset
+        ' Mono's grid draws and hit-tests from a first column of its own (first_col_index), which
+        ' neither HorizontalScrollingOffset nor FirstDisplayedScrollingColumnIndex moves.
+        Dim ErsteSpalte As Reflection.FieldInfo = GetType(DataGridView).GetField("first_col_index", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each Raster As DataGridView In {DatagridViewAuswertung, DataGridViewFilter, DataGridViewFuss, DatagridViewSUB}
             If Raster IsNot sender AndAlso Raster.HorizontalScrollingOffset <> Versatz Then Raster.HorizontalScrollingOffset = Versatz
+            If Raster IsNot sender AndAlso ErsteSpalte IsNot Nothing Then ErsteSpalte.SetValue(Raster, ErsteSpalte.GetValue(sender)) : Raster.Invalidate()
         Next
     End Sub
 
@@ -233,11 +237,22 @@ Partial Public Class Form_Main
         End If
         If e.Button <> MouseButtons.Left OrElse dvGRID Is Nothing Then Exit Sub
         If DatagridViewAuswertung.HitTest(e.X, e.Y).Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
-        If dvGRID.Sort = If(SortString, "") Then Exit Sub
-        SortString = dvGRID.Sort
+        If SortSpalten(dvGRID.Sort) = If(SortString, "") Then Exit Sub
+        SortString = SortSpalten(dvGRID.Sort)
         aktRowID = SortID
         GridRowChange(-1)
     End Sub
+
+    ' The view's sort in the form SortString's readers (#SortCounterAll#, MultiEdit's sort row,
+    ' Sort_Auswahl) take: column names with their direction, no brackets; "[b21]" gives "b21 ASC".
+    Private Shared Function SortSpalten(ByVal nSort As String) As String
+        Dim Teile() As String = Split(Replace(Replace(nSort, "[", ""), "]", ""), ",")
+        For i As Integer = 0 To UBound(Teile)
+            Teile(i) = Teile(i).Trim
+            If Teile(i) <> "" AndAlso Not Teile(i).ToUpper.EndsWith(" DESC") AndAlso Not Teile(i).ToUpper.EndsWith(" ASC") Then Teile(i) &= " ASC"
+        Next
+        Return Join(Teile, ",")
+    End Function
 
     ' Ctrl+F goes to the table's search box, F3 finds its text again.
     Private Sub DatagridViewAuswertung_KeyDown(sender As Object, e As KeyEventArgs) Handles DatagridViewAuswertung.KeyDown
@@ -368,9 +383,7 @@ Partial Public Class Form_Main
     ' as a new active column, and the attribute leaves the list.
     Private Sub SpaltenAll_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles SpaltenAll.NodeMouseClick, SpaltenAll.NodeMouseDoubleClick
         SpaltenAll.SelectedNode = e.Node
-        Dim Spalte As String = ""
-        If e.Button = If(e.Clicks = 2, MouseButtons.Left, MouseButtons.Right) Then SpaltenPasAkt(e.Node, "-1", Spalte)
-        If Spalte <> "" Then e.Node.Remove()
+        If e.Button = If(e.Clicks = 2, MouseButtons.Left, MouseButtons.Right) Then SpaltenPasAkt(e.Node, "-1")
     End Sub
 
     Private Sub SpaltenAll_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles SpaltenAll.AfterSelect

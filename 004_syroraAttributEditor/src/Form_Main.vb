@@ -845,8 +845,9 @@ Partial Public Class Form_Main
             MengeRevit.Height = PanelRechtsUnten.Height - A_Pan.Height
             MengeRevit.Anchor = AnchorStyles.Top + AnchorStyles.Bottom + AnchorStyles.Left + AnchorStyles.Right
 
-            ' Runs before freezing, since the columns looked up below are read right after this.
-            SpaltenAktualisieren(True)
+            ' Runs before freezing, since the columns looked up below are read right after this. It
+            ' writes nothing: on a reload the rebuilt grid is not yet in the configuration's order.
+            SpaltenAktualisieren(True, False)
             FussRechnen(-1)
 
             ' a1 is looked up by name in four grids. If any grid lacks it, the call fails and the

@@ -278,6 +278,28 @@ Public Class MultiEditTests
         Assert.Equal(nErwartet, CDec(E.Zeile("0012HWA0000016806")(E.Spalte("Glasanteil").DataPropertyName)))
     End Sub
 
+    ' After a click on Gewerk's header, #SortCounterAll# counts anew with each Gewerk, and
+    ' MultiEdit's sort row names the header.
+    <Fact>
+    Public Sub SortCounterFollowsTheHeadersSort()
+        Dim Grid = E.Fenster.DatagridViewAuswertung
+        Dim Kopf = Grid.GetCellDisplayRectangle(E.Spalte("Gewerk").Index, -1, False)
+        For Each Ereignis In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(Ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Left, 1, Kopf.X + 5, Kopf.Y + 5, 0)})
+        Next
+        Rechnen("Bezeichnung", "#SortCounterAll#", "0012RAU0000016802", "0012RAU0000016803", "0012HWA0000016806", "0012HWA0000016807")
+        Assert.Equal({"1", "2", "1", "2"}, {"0012RAU0000016802", "0012RAU0000016803", "0012HWA0000016806", "0012HWA0000016807"}.Select(Function(id) E.Zeile(id)(E.Spalte("Bezeichnung").DataPropertyName).ToString))
+
+        Dim Sortierung As String = ""
+        E.Waehlen("0012HWA0000016806")
+        E.Menue(Of Form_MultiEdit)("multiedit", "Bezeichnung",
+            Sub(Dialog)
+                Sortierung = Dialog.xSort
+                FillEditorStart.Druecken(Dialog, "FilterCancel_MouseDown")
+            End Sub)
+        Assert.Equal("[Gewerk] ASC", Sortierung)
+    End Sub
+
     <Fact>
     Public Sub CountWritesTheNumberOfMatchingRowsWithTheRowsOwnValue()
         ' #Material# takes each row's own value: four brick walls, three plasterboard walls.

@@ -126,6 +126,32 @@ Public Class TableJobTests
         Pruefen()
     End Sub
 
+    ' An attribute that becomes a column, here as a favourite adds it, leaves the list of all
+    ' attributes, so that a double click can't add it a second time.
+    <Fact>
+    Public Sub AnAttributeAddedAsAColumnLeavesTheListOfAllAttributes()
+        ' A user attribute that the export file doesn't hold is offered in the list.
+        Dim Ordner = Path.Combine(Modul_Allgemein.Allpl_PathNet, "std", "XML")
+        Directory.CreateDirectory(Ordner)
+        File.WriteAllText(Path.Combine(Ordner, "AttributeDefinitionCollectionUser.xml"), "<AttributeDefinitionCollection><AttributeDefinition><Ifnr>1010</Ifnr><Text>Kommentar</Text><Type>C</Type></AttributeDefinition></AttributeDefinitionCollection>")
+        Modul_Allgemein.AllplanAttributeLaden()
+        Aufruf("objAllpl")
+        Dim Knoten = Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Kommentar")
+        Dim Kopf As String = Knoten.Text
+        Fenster.SpaltenPasAkt(Knoten, "-1", "", False)
+        Assert.Single(Tabelle.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.HeaderText = Kopf))
+        Assert.DoesNotContain(Kopf, Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+    End Sub
+
+    ' Job 18: a reload from Allplan keeps the order of the columns shown before it.
+    <Fact>
+    Public Sub AReloadKeepsTheColumnOrder()
+        Dim Reihe = Function() Tabelle.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText).ToList
+        Dim Vorher = Reihe()
+        Fenster.ButAllplanReload()
+        Assert.Equal(Vorher, Reihe())
+    End Sub
+
     ' Job 13: filter by a cell's value from the cell's menu, then clear the filter with the filter
     ' symbol.
     <Fact>
