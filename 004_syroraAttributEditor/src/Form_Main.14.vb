@@ -154,14 +154,6 @@ Partial Public Class Form_Main
                             ' dt must already hold a column with this "b" name.
                             dt.Columns(Col).Caption = eNodeName.Text
                             ColMax += 1
-                            ' Image 12 switches to 14; any other image switches to 24.
-                            If eNodeName.ImageIndex = 12 Then
-                                eNodeName.ImageIndex = 14 '"12 eye"
-                                eNodeName.SelectedImageIndex = 14
-                            Else
-                                eNodeName.ImageIndex = 24 '"12 eye"
-                                eNodeName.SelectedImageIndex = 24
-                            End If
                             ' The attribute is now a column, so it leaves the list of all attributes.
                             eNodeName.Remove()
                         Else

@@ -201,14 +201,16 @@ Partial Public Class Form_Main
     Private Sub DatagridViewAuswertung_Scroll(sender As Object, e As ScrollEventArgs) Handles DatagridViewAuswertung.Scroll, DataGridViewFilter.Scroll
         If e.ScrollOrientation <> ScrollOrientation.HorizontalScroll Then Exit Sub
         Dim Versatz As Integer = CType(sender, DataGridView).HorizontalScrollingOffset
-        ' Mono's grid draws and hit-tests from a first column of its own (first_col_index), which
-        ' neither HorizontalScrollingOffset nor FirstDisplayedScrollingColumnIndex moves.
-        Dim ErsteSpalte As Reflection.FieldInfo = GetType(DataGridView).GetField("first_col_index", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each Raster As DataGridView In {DatagridViewAuswertung, DataGridViewFilter, DataGridViewFuss, DatagridViewSUB}
-            If Raster IsNot sender AndAlso Raster.HorizontalScrollingOffset <> Versatz Then Raster.HorizontalScrollingOffset = Versatz
-            If Raster IsNot sender AndAlso ErsteSpalte IsNot Nothing Then ErsteSpalte.SetValue(Raster, ErsteSpalte.GetValue(sender)) : Raster.Invalidate()
+            If Raster Is sender Then Continue For
+            If Raster.HorizontalScrollingOffset <> Versatz Then Raster.HorizontalScrollingOffset = Versatz
+            If ErsteSpalteMono IsNot Nothing Then ErsteSpalteMono.SetValue(Raster, ErsteSpalteMono.GetValue(sender)) : Raster.Invalidate()
         Next
     End Sub
+
+    ' Mono's grid draws and hit-tests from a first column of its own (first_col_index), which
+    ' neither HorizontalScrollingOffset nor FirstDisplayedScrollingColumnIndex moves; .NET has none.
+    Private Shared ReadOnly ErsteSpalteMono As Reflection.FieldInfo = GetType(DataGridView).GetField("first_col_index", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
     ' The row entered becomes the current one: the SUB grid shows its sub elements.
     Private Sub DatagridViewAuswertung_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DatagridViewAuswertung.RowEnter
@@ -237,8 +239,9 @@ Partial Public Class Form_Main
         End If
         If e.Button <> MouseButtons.Left OrElse dvGRID Is Nothing Then Exit Sub
         If DatagridViewAuswertung.HitTest(e.X, e.Y).Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
-        If SortSpalten(dvGRID.Sort) = If(SortString, "") Then Exit Sub
-        SortString = SortSpalten(dvGRID.Sort)
+        Dim Sortierung As String = SortSpalten(dvGRID.Sort)
+        If Sortierung = If(SortString, "") Then Exit Sub
+        SortString = Sortierung
         aktRowID = SortID
         GridRowChange(-1)
     End Sub
