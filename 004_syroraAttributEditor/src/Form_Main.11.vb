@@ -68,10 +68,9 @@ Partial Public Class Form_Main
             If Visible = 2 Then
                 'Alle Spalten (Visible) gemäß ColAkt.ini
                 Dim Spalten() As String = Ini_COLUMN.SektionGetLines("Visible", 65536)
-                For l = 1 To UBound(Spalten)
+                For l = 0 To UBound(Spalten)
                     ' With Type 2, every key of the [Visible] section is appended to the copy, so
-                    ' those columns are checked against SpaltenAll as well. Element 0 of the
-                    ' section lines is never read.
+                    ' those columns are checked against SpaltenAll as well.
                     If Not Spalten(l).Trim = "" AndAlso InStr(Spalten(l), "=", CompareMethod.Text) > 0 Then MatList &= Strings.Left(Spalten(l), InStr(Spalten(l), "=", CompareMethod.Text) - 1).Trim & "|"
                 Next
             End If

@@ -11,6 +11,8 @@ Partial Public Class Form_Main
         Dim lastMainSort As String = ""
         Dim lastMainSortValue As String = ""
         Dim lastMainSortCount As Integer = 0
+        Dim lastAllSortValue As String = ""
+        Dim lastAllSortCount As Integer = 0
         ' The grid's sort column is read once before the loop. When the grid is unsorted it stays
         ' empty, and every sort counter becomes 1.
         If DatagridViewAuswertung.SortedColumn Is Nothing = False Then lastMainSort = DatagridViewAuswertung.SortedColumn.DataPropertyName
@@ -227,13 +229,13 @@ Partial Public Class Form_Main
                                     End If
                                 End If
                             Next
-                            If lastMainSortValue <> CounterValue Or lastMainSortCount = 0 Then
-                                lastMainSortValue = CounterValue
-                                lastMainSortCount = 1
+                            If lastAllSortValue <> CounterValue Or lastAllSortCount = 0 Then
+                                lastAllSortValue = CounterValue
+                                lastAllSortCount = 1
                             Else
-                                lastMainSortCount = lastMainSortCount + 1
+                                lastAllSortCount = lastAllSortCount + 1
                             End If
-                            DefaultAttrValue = Replace(DefaultAttrValue, "#SortCounterAll#", CStr(lastMainSortCount), 1, -1, CompareMethod.Text)
+                            DefaultAttrValue = Replace(DefaultAttrValue, "#SortCounterAll#", CStr(lastAllSortCount), 1, -1, CompareMethod.Text)
                         End If
                     End If
                     If InStr(DefaultAttrValue, "#DoNotEditCell#", CompareMethod.Text) > 0 Then

@@ -423,9 +423,17 @@ Fehler:
         End If
     End Sub
 
+    ' Mono selects the top node when the tree takes the focus with none selected; the selection
+    ' stays as it was.
+    Private Sub FilterListFokus()
+        Dim Auswahl As TreeNode = FilterList.SelectedNode
+        FilterList.Focus()
+        If FilterList.SelectedNode IsNot Auswahl Then FilterList.SelectedNode = Auswahl
+    End Sub
+
     Private Sub X_Add_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles X_Add.MouseDown
         On Error Resume Next
-        FilterList.Focus()
+        FilterListFokus()
         ' A node with a Tag is a saved filter and never becomes a parent. Adding from a filter
         ' uses its parent, or the root if it has none. A node without a Tag is a folder and
         ' receives the new entry itself.
@@ -442,7 +450,7 @@ Fehler:
 
     Private Sub X_Addx_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles X_AddX.MouseDown
         On Error Resume Next
-        FilterList.Focus()
+        FilterListFokus()
 
         cmAdd = New ContextMenuStrip
         Dim c As ToolStripItem

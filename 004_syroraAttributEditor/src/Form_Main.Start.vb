@@ -398,6 +398,7 @@ Partial Public Class Form_Main
         DatagridViewAuswertung.Rows(nRow).Selected = True
         aktRowID = Zelle.Value.ToString
         If dvSUB IsNot Nothing Then dvSUB.RowFilter = "a2 = '" & aktRowID.Replace("'", "''") & "'"
+        SeitlichAusrichten(DatagridViewAuswertung, DatagridViewSUB)
     End Sub
 
 #End Region

@@ -200,12 +200,15 @@ Partial Public Class Form_Main
     ' The filter row, the footer and the SUB grid scroll sideways with the table.
     Private Sub DatagridViewAuswertung_Scroll(sender As Object, e As ScrollEventArgs) Handles DatagridViewAuswertung.Scroll, DataGridViewFilter.Scroll
         If e.ScrollOrientation <> ScrollOrientation.HorizontalScroll Then Exit Sub
-        Dim Versatz As Integer = CType(sender, DataGridView).HorizontalScrollingOffset
         For Each Raster As DataGridView In {DatagridViewAuswertung, DataGridViewFilter, DataGridViewFuss, DatagridViewSUB}
-            If Raster Is sender Then Continue For
-            If Raster.HorizontalScrollingOffset <> Versatz Then Raster.HorizontalScrollingOffset = Versatz
-            If ErsteSpalteMono IsNot Nothing Then ErsteSpalteMono.SetValue(Raster, ErsteSpalteMono.GetValue(sender)) : Raster.Invalidate()
+            If Raster IsNot sender Then SeitlichAusrichten(CType(sender, DataGridView), Raster)
         Next
+    End Sub
+
+    ' Raster takes Quelle's sideways position.
+    Private Sub SeitlichAusrichten(Quelle As DataGridView, Raster As DataGridView)
+        If Raster.HorizontalScrollingOffset <> Quelle.HorizontalScrollingOffset Then Raster.HorizontalScrollingOffset = Quelle.HorizontalScrollingOffset
+        If ErsteSpalteMono IsNot Nothing Then ErsteSpalteMono.SetValue(Raster, ErsteSpalteMono.GetValue(Quelle)) : Raster.Invalidate()
     End Sub
 
     ' Mono's grid draws and hit-tests from a first column of its own (first_col_index), which
@@ -217,6 +220,8 @@ Partial Public Class Form_Main
         If einlesen OrElse e.RowIndex < 0 OrElse e.RowIndex >= DatagridViewAuswertung.Rows.Count Then Exit Sub
         aktRowID = If(DatagridViewAuswertung.Rows(e.RowIndex).Cells("a1").Value, "").ToString
         If dvSUB IsNot Nothing Then dvSUB.RowFilter = "a2 = '" & aktRowID.Replace("'", "''") & "'"
+        ' A new RowFilter puts Mono's SUB grid back to its first column.
+        SeitlichAusrichten(DatagridViewAuswertung, DatagridViewSUB)
         If MengeRevit.Visible Then A_TAB_ToDo("A_TAB2")
     End Sub
 

@@ -968,6 +968,9 @@ Public Class Form_MultiEdit
                 xForm.Sort_Auswahl(nAttribut(2).ToString)
                 xForm.List_Auswahl(nAttribut(1).ToString)
                 xForm.DatagridViewAuswertung.SelectAll()
+                ' Mono's SelectAll selects the cells only (RowHeaderSelect), and MultiEdit writes
+                ' the selected rows.
+                For Each Zeile As DataGridViewRow In xForm.DatagridViewAuswertung.Rows : Zeile.Selected = True : Next
                 xSort = Trim(nAttribut(2).ToString)
 
             End If

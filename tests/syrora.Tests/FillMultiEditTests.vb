@@ -278,17 +278,24 @@ Public Class MultiEditTests
         Assert.Equal(nErwartet, CDec(E.Zeile("0012HWA0000016806")(E.Spalte("Glasanteil").DataPropertyName)))
     End Sub
 
+    ''' <summary>A left click on nHeader's column header, which sorts the table by it.</summary>
+    Private Sub KopfKlick(nHeader As String)
+        Dim Grid = E.Fenster.DatagridViewAuswertung
+        Dim Kopf = Grid.GetCellDisplayRectangle(E.Spalte(nHeader).Index, -1, False)
+        For Each Ereignis In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(Ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Left, 1, Kopf.X + 5, Kopf.Y + 5, 0)})
+        Next
+    End Sub
+
+    Private ReadOnly ZweiRaeumeZweiWaende As String() = {"0012RAU0000016802", "0012RAU0000016803", "0012HWA0000016806", "0012HWA0000016807"}
+
     ' After a click on Gewerk's header, #SortCounterAll# counts anew with each Gewerk, and
     ' MultiEdit's sort row names the header.
     <Fact>
     Public Sub SortCounterFollowsTheHeadersSort()
-        Dim Grid = E.Fenster.DatagridViewAuswertung
-        Dim Kopf = Grid.GetCellDisplayRectangle(E.Spalte("Gewerk").Index, -1, False)
-        For Each Ereignis In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
-            GetType(DataGridView).GetMethod(Ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {New MouseEventArgs(MouseButtons.Left, 1, Kopf.X + 5, Kopf.Y + 5, 0)})
-        Next
-        Rechnen("Bezeichnung", "#SortCounterAll#", "0012RAU0000016802", "0012RAU0000016803", "0012HWA0000016806", "0012HWA0000016807")
-        Assert.Equal({"1", "2", "1", "2"}, {"0012RAU0000016802", "0012RAU0000016803", "0012HWA0000016806", "0012HWA0000016807"}.Select(Function(id) E.Zeile(id)(E.Spalte("Bezeichnung").DataPropertyName).ToString))
+        KopfKlick("Gewerk")
+        Rechnen("Bezeichnung", "#SortCounterAll#", ZweiRaeumeZweiWaende)
+        Assert.Equal({"1", "2", "1", "2"}, ZweiRaeumeZweiWaende.Select(Function(id) E.Zeile(id)(E.Spalte("Bezeichnung").DataPropertyName).ToString))
 
         Dim Sortierung As String = ""
         E.Waehlen("0012HWA0000016806")
@@ -298,6 +305,37 @@ Public Class MultiEditTests
                 FillEditorStart.Druecken(Dialog, "FilterCancel_MouseDown")
             End Sub)
         Assert.Equal("[Gewerk] ASC", Sortierung)
+    End Sub
+
+    ' #SortCounter# and #SortCounterAll# in one formula count each row once, each of its own.
+    <Fact>
+    Public Sub BothSortCountersInOneFormulaCountEachRowOnce()
+        KopfKlick("Gewerk")
+        Rechnen("Bezeichnung", "#SortCounterAll# & ""|"" & #SortCounter#", ZweiRaeumeZweiWaende)
+        Assert.Equal({"1|1", "2|2", "1|1", "2|2"}, ZweiRaeumeZweiWaende.Select(Function(id) E.Zeile(id)(E.Spalte("Bezeichnung").DataPropertyName).ToString))
+    End Sub
+
+    ' A preset taken from the list with its filter ticked filters the table and writes every row
+    ' it shows.
+    <Fact>
+    Public Sub APresetTakenWithItsFilterWritesTheRowsItShows()
+        Modul_Allgemein.Ini_Multiedit.WertSchreiben("Bezeichnung", "1.Name", "Räume")
+        Modul_Allgemein.Ini_Multiedit.WertSchreiben("Bezeichnung", "1.Formula", "UPPER(""#Objekttyp#"")")
+        Modul_Allgemein.Ini_Multiedit.WertSchreiben("Bezeichnung", "1.Filter", "[Objekttyp] Raum")
+        ' Filter and sort are ticked when every row is selected.
+        E.Waehlen(Modul_Allgemein.dt.Rows.Cast(Of DataRow).Select(Function(r) r("a1").ToString).ToArray)
+        E.Menue(Of Form_MultiEdit)("multiedit", "Bezeichnung",
+            Sub(Dialog)
+                Dim Liste = DirectCast(Dialog.Controls.Find("FilterList", True)(0), TreeView)
+                Liste.SelectedNode = Liste.Nodes(0)
+                FillEditorStart.Bei(Of Form_MultiUse)(Sub(Use) FillEditorStart.Druecken(Use, "FilterOk_MouseDown"))
+                FillEditorStart.Druecken(Dialog, "FilterList_DoubleClick")
+                Dialog.B_AllplanBauteilID.Checked = True
+                FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
+            End Sub)
+
+        Dim Bezeichnung = E.Spalte("Bezeichnung").DataPropertyName
+        Assert.Equal({"RAUM", "RAUM", "Außenwand"}, {"0012RAU0000016802", "0012RAU0000016805", "0012HWA0000016806"}.Select(Function(id) E.Zeile(id)(Bezeichnung).ToString))
     End Sub
 
     <Fact>

@@ -57,6 +57,16 @@ Public MustInherit Class TableStart
         Aufruf("DatagridViewAuswertung_MouseDown", Tabelle, New MouseEventArgs(MouseButtons.Right, 1, Feld.X + 3, Feld.Y + 3, 0))
     End Sub
 
+    ' Attributes of the user's own (std\XML) that the export file doesn't hold: the list of all
+    ' attributes offers them.
+    Protected Sub Benutzerattribute(ParamArray nNamen() As String)
+        Dim Ordner = Path.Combine(Modul_Allgemein.Allpl_PathNet, "std", "XML")
+        Directory.CreateDirectory(Ordner)
+        File.WriteAllText(Path.Combine(Ordner, "AttributeDefinitionCollectionUser.xml"), "<AttributeDefinitionCollection>" & String.Concat(nNamen.Select(Function(n, i) "<AttributeDefinition><Ifnr>" & (1010 + i) & "</Ifnr><Text>" & n & "</Text><Type>C</Type></AttributeDefinition>")) & "</AttributeDefinitionCollection>")
+        Modul_Allgemein.AllplanAttributeLaden()
+        Aufruf("objAllpl")
+    End Sub
+
     Protected Function Fuss(nKopf As String) As String
         Return Fenster.DataGridViewFuss.Rows(0).Cells(Spalte(nKopf).Name).Value.ToString
     End Function
@@ -130,17 +140,25 @@ Public Class TableJobTests
     ' attributes, so that a double click can't add it a second time.
     <Fact>
     Public Sub AnAttributeAddedAsAColumnLeavesTheListOfAllAttributes()
-        ' A user attribute that the export file doesn't hold is offered in the list.
-        Dim Ordner = Path.Combine(Modul_Allgemein.Allpl_PathNet, "std", "XML")
-        Directory.CreateDirectory(Ordner)
-        File.WriteAllText(Path.Combine(Ordner, "AttributeDefinitionCollectionUser.xml"), "<AttributeDefinitionCollection><AttributeDefinition><Ifnr>1010</Ifnr><Text>Kommentar</Text><Type>C</Type></AttributeDefinition></AttributeDefinitionCollection>")
-        Modul_Allgemein.AllplanAttributeLaden()
-        Aufruf("objAllpl")
+        Benutzerattribute("Kommentar")
         Dim Knoten = Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Kommentar")
         Dim Kopf As String = Knoten.Text
         Fenster.SpaltenPasAkt(Knoten, "-1", "", False)
         Assert.Single(Tabelle.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.HeaderText = Kopf))
         Assert.DoesNotContain(Kopf, Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+    End Sub
+
+    ' A configuration of Type 2 makes each attribute of its [Visible] section a column, the first
+    ' one as well.
+    <Fact>
+    Public Sub AConfigurationOfType2AddsEveryAttributeItShows()
+        Benutzerattribute("Kommentar", "Hersteller")
+        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Settings", "Type", "2")
+        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Visible", "Kommentar", "1")
+        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Visible", "Hersteller", "1")
+        Fenster.OBJselectorToDo(Fenster.OBJselector.SelectedNode)
+        Assert.Equal({"Hersteller", "Kommentar"}, Fenster.SpaltenAkt.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
+        Assert.Empty(Fenster.SpaltenAll.Nodes)
     End Sub
 
     ' Job 18: a reload from Allplan keeps the order of the columns shown before it.
