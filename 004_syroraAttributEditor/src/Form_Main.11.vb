@@ -108,11 +108,14 @@ Partial Public Class Form_Main
                     Dim z As Integer
                     ' The search runs from the last node down, so with duplicate texts the
                     ' highest-indexed node is used. MatNewCols1 is not reset per entry, so an
-                    ' entry without a matching node reuses the previous value, which the check
-                    ' below then finds already listed.
+                    ' entry without a matching node, or whose column could not be made, reuses
+                    ' the previous value, which the check below then finds already listed.
+                    ' SpaltenPasAkt names the column it made (and removes the node).
                     For z = SpaltenAll.Nodes.Count - 1 To 0 Step -1
                         If SpaltenAll.Nodes(z).Text = MatSpalten(countMat) Then
-                            MatNewCols1 = SpaltenPasAkt(SpaltenAll.Nodes(z), "-2", "", True)
+                            Dim NeueSpalte As String = ""
+                            SpaltenPasAkt(SpaltenAll.Nodes(z), "-2", NeueSpalte, True)
+                            If Not NeueSpalte = "" Then MatNewCols1 = MatSpalten(countMat)
                             Exit For
                         End If
                     Next
@@ -121,9 +124,8 @@ Partial Public Class Form_Main
                         If MatNewCols = "" Then
                             MatNewCols = MatNewCols1
                         Else
-                            ' This is a case-insensitive substring test, so a value contained in
-                            ' one already listed is treated as present.
-                            If InStr(",,," & MatNewCols & ",,,", MatNewCols1,
+                            ' A case-insensitive test for the whole name among those listed.
+                            If InStr(", " & MatNewCols & ", ", ", " & MatNewCols1 & ", ",
                                      CompareMethod.Text) = 0 Then
                                 MatNewCols &= ", " & MatNewCols1
                             End If

@@ -851,7 +851,7 @@ Partial Class Form_Main
         DatagridViewSUB.RowHeadersDefaultCellStyle = DataGridViewCellStyle32
         DatagridViewSUB.RowHeadersWidth = 36
         DatagridViewSUB.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
-        DatagridViewSUB.RowTemplate.Height = 18
+        DatagridViewSUB.RowTemplate.Height = 19
         DatagridViewSUB.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         DatagridViewSUB.ShowCellErrors = False
         DatagridViewSUB.ShowCellToolTips = False

@@ -235,7 +235,9 @@ Partial Public Class Form_Main
     ' A click on a column header sorts the table (the grid sorts its view); the sort is kept as
     ' the table's sort and the element current at the mouse press (SortID; the sort has moved
     ' the current row onto another one) is shown again. After a right click the column held by
-    ' the header's menu (MouseDown) sorts again.
+    ' the header's menu (MouseDown) sorts again. A row picked by its row header shows its sub
+    ' elements as a cell click does: Mono's grid selects the row without making it current (no
+    ' RowEnter). Shift and Ctrl only extend the selection.
     Private Sub DatagridViewAuswertung_MouseUp(sender As Object, e As MouseEventArgs) Handles DatagridViewAuswertung.MouseUp
         If e.Button = MouseButtons.Right Then
             For Each Spalte As DataGridViewColumn In DatagridViewAuswertung.Columns
@@ -243,7 +245,9 @@ Partial Public Class Form_Main
             Next
         End If
         If e.Button <> MouseButtons.Left OrElse dvGRID Is Nothing Then Exit Sub
-        If DatagridViewAuswertung.HitTest(e.X, e.Y).Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
+        Dim Treffer As DataGridView.HitTestInfo = DatagridViewAuswertung.HitTest(e.X, e.Y)
+        If Treffer.Type = DataGridViewHitTestType.RowHeader AndAlso Control.ModifierKeys = Keys.None Then DatagridViewAuswertung_RowEnter(sender, New DataGridViewCellEventArgs(-1, Treffer.RowIndex))
+        If Treffer.Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
         Dim Sortierung As String = SortSpalten(dvGRID.Sort)
         If Sortierung = If(SortString, "") Then Exit Sub
         SortString = Sortierung

@@ -15,4 +15,14 @@ Public Module Beispiel
         Environment.SetEnvironmentVariable("Allplan_Path_ProgramData", nRoot)
         Modul_Allgemein.StartArgumente = {Path.Combine(nRoot, "Export", "Beispiel.obj")}
     End Sub
+
+    ' Attributes of the user's own (std\XML) that the export file doesn't hold: the list of all
+    ' attributes offers them.
+    Public Sub Benutzerattribute(nFenster As Form_Main, ParamArray nNamen() As String)
+        Dim Ordner = Path.Combine(Modul_Allgemein.Allpl_PathNet, "std", "XML")
+        Directory.CreateDirectory(Ordner)
+        File.WriteAllText(Path.Combine(Ordner, "AttributeDefinitionCollectionUser.xml"), "<AttributeDefinitionCollection>" & String.Concat(nNamen.Select(Function(n, i) "<AttributeDefinition><Ifnr>" & (1010 + i) & "</Ifnr><Text>" & n & "</Text><Type>C</Type></AttributeDefinition>")) & "</AttributeDefinitionCollection>")
+        Modul_Allgemein.AllplanAttributeLaden()
+        GetType(Form_Main).GetMethod("objAllpl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(nFenster, Nothing)
+    End Sub
 End Module

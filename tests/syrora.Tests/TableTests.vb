@@ -57,16 +57,6 @@ Public MustInherit Class TableStart
         Aufruf("DatagridViewAuswertung_MouseDown", Tabelle, New MouseEventArgs(MouseButtons.Right, 1, Feld.X + 3, Feld.Y + 3, 0))
     End Sub
 
-    ' Attributes of the user's own (std\XML) that the export file doesn't hold: the list of all
-    ' attributes offers them.
-    Protected Sub Benutzerattribute(ParamArray nNamen() As String)
-        Dim Ordner = Path.Combine(Modul_Allgemein.Allpl_PathNet, "std", "XML")
-        Directory.CreateDirectory(Ordner)
-        File.WriteAllText(Path.Combine(Ordner, "AttributeDefinitionCollectionUser.xml"), "<AttributeDefinitionCollection>" & String.Concat(nNamen.Select(Function(n, i) "<AttributeDefinition><Ifnr>" & (1010 + i) & "</Ifnr><Text>" & n & "</Text><Type>C</Type></AttributeDefinition>")) & "</AttributeDefinitionCollection>")
-        Modul_Allgemein.AllplanAttributeLaden()
-        Aufruf("objAllpl")
-    End Sub
-
     Protected Function Fuss(nKopf As String) As String
         Return Fenster.DataGridViewFuss.Rows(0).Cells(Spalte(nKopf).Name).Value.ToString
     End Function
@@ -140,25 +130,12 @@ Public Class TableJobTests
     ' attributes, so that a double click can't add it a second time.
     <Fact>
     Public Sub AnAttributeAddedAsAColumnLeavesTheListOfAllAttributes()
-        Benutzerattribute("Kommentar")
+        Benutzerattribute(Fenster, "Kommentar")
         Dim Knoten = Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Kommentar")
         Dim Kopf As String = Knoten.Text
         Fenster.SpaltenPasAkt(Knoten, "-1", "", False)
         Assert.Single(Tabelle.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.HeaderText = Kopf))
         Assert.DoesNotContain(Kopf, Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
-    End Sub
-
-    ' A configuration of Type 2 makes each attribute of its [Visible] section a column, the first
-    ' one as well.
-    <Fact>
-    Public Sub AConfigurationOfType2AddsEveryAttributeItShows()
-        Benutzerattribute("Kommentar", "Hersteller")
-        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Settings", "Type", "2")
-        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Visible", "Kommentar", "1")
-        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Visible", "Hersteller", "1")
-        Fenster.OBJselectorToDo(Fenster.OBJselector.SelectedNode)
-        Assert.Equal({"Hersteller", "Kommentar"}, Fenster.SpaltenAkt.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
-        Assert.Empty(Fenster.SpaltenAll.Nodes)
     End Sub
 
     ' Job 18: a reload from Allplan keeps the order of the columns shown before it.
@@ -244,6 +221,17 @@ Public Class TableJobTests
         Assert.Equal(4, Fenster.DatagridViewSUB.Rows.Count)
     End Sub
 
+    ' A row picked by its row header shows its sub elements, as a cell does; one without any
+    ' empties the SUB grid.
+    <Fact>
+    Public Sub ARowPickedByItsHeaderShowsItsSubElements()
+        For Each Fall In {("0012RAU0000016802", 0), ("0012HWA0000016806", 4)}
+            Dim Kopf As Rectangle = Tabelle.GetRowDisplayRectangle(Zeile("Allright_Bauteil_ID", Fall.Item1), False)
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Tabelle, {New MouseEventArgs(MouseButtons.Left, 1, Kopf.X + 3, Kopf.Y + 3, 0)})
+            Assert.Equal(Fall.Item2, Fenster.DatagridViewSUB.Rows.Count)
+        Next
+    End Sub
+
     ' The header's "> 0" filters the table at once.
     <Fact>
     Public Sub TheHeadersGreaterThanZeroFiltersAtOnce()
@@ -251,6 +239,29 @@ Public Class TableJobTests
         MenueKlick("DialogFilter|>0|")
         Assert.Equal(7, Tabelle.Rows.Count)
         Assert.Equal("true", Fenster.FilterSym.Tag)
+    End Sub
+
+End Class
+
+' A configuration chosen, here of Type 2, makes each attribute of its [Visible] section a column,
+' the first one as well, and names those that became columns in its notice, each once; one that
+' doesn't exist is not named. The notice is answered as in the Allplan tests.
+<Collection("Editor")>
+Public Class TableConfigurationTests
+    Inherits AllplanUmgebung
+
+    <Fact>
+    Public Sub AConfigurationOfType2AddsEveryAttributeItShows()
+        Benutzerattribute(Fenster, "Hersteller OK", "Kommentar", "Hersteller")
+        Modul_Allgemein.Ini_COLUMN.WertSchreiben("Settings", "Type", "2")
+        For Each Name In {"Hersteller OK", "Kommentar", "Unbekannt", "Hersteller"}
+            Modul_Allgemein.Ini_COLUMN.WertSchreiben("Visible", Name, "1")
+        Next
+        Fenster.OBJselectorToDo(Fenster.OBJselector.SelectedNode)
+        Assert.Equal({"Hersteller", "Hersteller OK", "Kommentar"}, Fenster.SpaltenAkt.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
+        Assert.Empty(Fenster.SpaltenAll.Nodes)
+        Assert.Contains(Modul_Allgemein.SprachInfo(88, "", "Hersteller OK, Kommentar, Hersteller"), Meldungen.Single())
+        Assert.DoesNotContain("Unbekannt", Meldungen.Single())
     End Sub
 
 End Class
