@@ -221,13 +221,18 @@ Public Class TableJobTests
         Assert.Equal(4, Fenster.DatagridViewSUB.Rows.Count)
     End Sub
 
-    ' A row picked by its row header shows its sub elements, as a cell does; one without any
-    ' empties the SUB grid.
+    ' A row picked by its row header becomes the current row and shows its sub elements, as a cell
+    ' does; one without any empties the SUB grid. Right after the start a click into the current
+    ' cell (the room group's) shows its sub elements too.
     <Fact>
     Public Sub ARowPickedByItsHeaderShowsItsSubElements()
-        For Each Fall In {("0012RAU0000016802", 0), ("0012HWA0000016806", 4)}
-            Dim Kopf As Rectangle = Tabelle.GetRowDisplayRectangle(Zeile("Allright_Bauteil_ID", Fall.Item1), False)
-            GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Tabelle, {New MouseEventArgs(MouseButtons.Left, 1, Kopf.X + 3, Kopf.Y + 3, 0)})
+        For Each Fall In {("0012RGR0000016801", 4, Tabelle.CurrentCellAddress.X), ("0012RAU0000016802", 0, -1), ("0012HWA0000016806", 4, -1)}
+            Dim Reihe As Integer = Zeile("Allright_Bauteil_ID", Fall.Item1)
+            Dim Feld As Rectangle = Tabelle.GetCellDisplayRectangle(Fall.Item3, Reihe, False)
+            For Each Schritt In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Schritt, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Tabelle, {New MouseEventArgs(MouseButtons.Left, 1, Feld.X + 3, Feld.Y + 3, 0)})
+            Next
+            Assert.Equal(Reihe, Tabelle.CurrentCellAddress.Y)
             Assert.Equal(Fall.Item2, Fenster.DatagridViewSUB.Rows.Count)
         Next
     End Sub
