@@ -18,11 +18,20 @@ Partial Public Class Form_Main
 
     ' A right click on a cell of the table offers to filter by its value (alone, or added to the
     ' filters set) and to clear the column's filter; on a column header it offers the filter
-    ' dialog, the saved filters and the special columns.
+    ' dialog, the saved filters and the special columns. A left press on a row header makes its
+    ' row the current one, as on .NET (Mono's grid only selects it; a drag goes on from it).
     Private Sub DatagridViewAuswertung_MouseDown(sender As Object, e As MouseEventArgs) Handles DatagridViewAuswertung.MouseDown
         If e.Button = MouseButtons.Left Then SortID = aktRowID
-        If e.Button <> MouseButtons.Right Then Exit Sub
         Dim Treffer As DataGridView.HitTestInfo = DatagridViewAuswertung.HitTest(e.X, e.Y)
+        If e.Button = MouseButtons.Left AndAlso Treffer.Type = DataGridViewHitTestType.RowHeader AndAlso Control.ModifierKeys = Keys.None AndAlso Treffer.RowIndex <> DatagridViewAuswertung.CurrentCellAddress.Y Then
+            ' The current column stays when it is wholly in view, else the first column shown
+            ' takes its place: Mono's grid scrolls sideways to the current cell.
+            Dim Spalte As Integer = DatagridViewAuswertung.CurrentCellAddress.X
+            Dim Feld As Rectangle = DatagridViewAuswertung.GetCellDisplayRectangle(Spalte, Treffer.RowIndex, False)
+            If Spalte < 0 OrElse Feld.Width = 0 OrElse Feld.Right > DatagridViewAuswertung.ClientSize.Width Then Spalte = DatagridViewAuswertung.HitTest(DatagridViewAuswertung.RowHeadersWidth + 1, e.Y).ColumnIndex
+            If Spalte >= 0 Then DatagridViewAuswertung.CurrentCell = DatagridViewAuswertung(Spalte, Treffer.RowIndex)
+        End If
+        If e.Button <> MouseButtons.Right Then Exit Sub
         If Treffer.ColumnIndex < 0 Then Exit Sub
         If Treffer.Type = DataGridViewHitTestType.Cell Then
             ' A click into the selected cells keeps them selected for the cell entries below.
@@ -235,10 +244,9 @@ Partial Public Class Form_Main
     ' A click on a column header sorts the table (the grid sorts its view); the sort is kept as
     ' the table's sort and the element current at the mouse press (SortID; the sort has moved
     ' the current row onto another one) is shown again. After a right click the column held by
-    ' the header's menu (MouseDown) sorts again. A row picked by its row header becomes the current
-    ' row and shows its sub elements, as on .NET: Mono's grid selects the row without making it
-    ' current (no RowEnter). Shift and Ctrl only extend the selection. A click into the current row
-    ' shows its sub elements when another row's (or none, after the start) are shown.
+    ' the header's menu (MouseDown) sorts again. A click into the current row or on its header shows
+    ' its sub elements when another row's, or none (after the start or a reload), are shown: Mono's
+    ' grid makes no RowEnter for the row that is current already.
     Private Sub DatagridViewAuswertung_MouseUp(sender As Object, e As MouseEventArgs) Handles DatagridViewAuswertung.MouseUp
         If e.Button = MouseButtons.Right Then
             For Each Spalte As DataGridViewColumn In DatagridViewAuswertung.Columns
@@ -247,22 +255,8 @@ Partial Public Class Form_Main
         End If
         If e.Button <> MouseButtons.Left OrElse dvGRID Is Nothing Then Exit Sub
         Dim Treffer As DataGridView.HitTestInfo = DatagridViewAuswertung.HitTest(e.X, e.Y)
-        If Treffer.Type = DataGridViewHitTestType.RowHeader AndAlso Control.ModifierKeys = Keys.None Then
-            Dim Gewaehlt As DataGridViewRow = DatagridViewAuswertung.Rows(Treffer.RowIndex)
-            If DatagridViewAuswertung.CurrentCellAddress.Y = Gewaehlt.Index Then
-                DatagridViewAuswertung_RowEnter(sender, New DataGridViewCellEventArgs(-1, Gewaehlt.Index))
-            Else
-                ' The current column stays when it is wholly in view, else the first column shown
-                ' takes its place: Mono's grid scrolls sideways to the current cell.
-                Dim Spalte As Integer = DatagridViewAuswertung.CurrentCellAddress.X
-                Dim Feld As Rectangle = DatagridViewAuswertung.GetCellDisplayRectangle(Spalte, Gewaehlt.Index, False)
-                If Spalte < 0 OrElse Feld.Width = 0 OrElse Feld.Right > DatagridViewAuswertung.ClientSize.Width Then Spalte = DatagridViewAuswertung.HitTest(DatagridViewAuswertung.RowHeadersWidth + 1, e.Y).ColumnIndex
-                If Spalte >= 0 Then DatagridViewAuswertung.CurrentCell = Gewaehlt.Cells(Spalte)
-            End If
-            Gewaehlt.Selected = True
-        End If
         Dim Aktuell As DataGridViewRow = DatagridViewAuswertung.CurrentRow
-        If Treffer.Type = DataGridViewHitTestType.Cell AndAlso Aktuell IsNot Nothing AndAlso If(Aktuell.Cells("a1").Value, "").ToString <> aktRowID Then DatagridViewAuswertung_RowEnter(sender, New DataGridViewCellEventArgs(-1, Aktuell.Index))
+        If (Treffer.Type = DataGridViewHitTestType.Cell OrElse Treffer.Type = DataGridViewHitTestType.RowHeader) AndAlso Aktuell IsNot Nothing AndAlso If(Aktuell.Cells("a1").Value, "").ToString <> aktRowID Then DatagridViewAuswertung_RowEnter(sender, New DataGridViewCellEventArgs(-1, Aktuell.Index))
         If Treffer.Type <> DataGridViewHitTestType.ColumnHeader Then Exit Sub
         Dim Sortierung As String = SortSpalten(dvGRID.Sort)
         If Sortierung = If(SortString, "") Then Exit Sub
