@@ -24,11 +24,13 @@ Partial Public Class Form_Main
         If e.Button = MouseButtons.Left Then SortID = aktRowID
         Dim Treffer As DataGridView.HitTestInfo = DatagridViewAuswertung.HitTest(e.X, e.Y)
         If e.Button = MouseButtons.Left AndAlso Treffer.Type = DataGridViewHitTestType.RowHeader AndAlso Control.ModifierKeys = Keys.None AndAlso Treffer.RowIndex <> DatagridViewAuswertung.CurrentCellAddress.Y Then
-            ' The current column stays when it is wholly in view, else the first column shown
-            ' takes its place: Mono's grid scrolls sideways to the current cell.
+            ' The current column stays unless Mono's grid would scroll sideways to it: it lies before
+            ' the first column shown, or more columns on (by position) than are wholly shown. Then
+            ' the first column shown takes its place, so the table keeps its sideways position.
+            Dim Erste As Integer = DatagridViewAuswertung.HitTest(DatagridViewAuswertung.RowHeadersWidth + 1, e.Y).ColumnIndex
             Dim Spalte As Integer = DatagridViewAuswertung.CurrentCellAddress.X
-            Dim Feld As Rectangle = DatagridViewAuswertung.GetCellDisplayRectangle(Spalte, Treffer.RowIndex, False)
-            If Spalte < 0 OrElse Feld.Width = 0 OrElse Feld.Right > DatagridViewAuswertung.ClientSize.Width Then Spalte = DatagridViewAuswertung.HitTest(DatagridViewAuswertung.RowHeadersWidth + 1, e.Y).ColumnIndex
+            Dim Abstand As Integer = If(Spalte < 0 OrElse Erste < 0, -1, DatagridViewAuswertung.Columns(Spalte).DisplayIndex - DatagridViewAuswertung.Columns(Erste).DisplayIndex)
+            If Abstand < 0 OrElse Abstand >= DatagridViewAuswertung.DisplayedColumnCount(False) Then Spalte = Erste
             If Spalte >= 0 Then DatagridViewAuswertung.CurrentCell = DatagridViewAuswertung(Spalte, Treffer.RowIndex)
         End If
         If e.Button <> MouseButtons.Right Then Exit Sub
