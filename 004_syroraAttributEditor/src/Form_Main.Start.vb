@@ -394,7 +394,17 @@ Partial Public Class Form_Main
             Exit Sub
         End If
         Dim Zelle As DataGridViewCell = DatagridViewAuswertung.Rows(nRow).Cells("a1")
-        If Zelle.Visible Then DatagridViewAuswertung.CurrentCell = Zelle
+        If Zelle.Visible Then
+            DatagridViewAuswertung.CurrentCell = Zelle
+        Else
+            ' With a1 hidden a shown cell of the row becomes current, chosen as by a row header's press
+            ' (Form_Main.Tabelle.vb), so the table keeps its sideways position.
+            Dim Erste As Integer = DatagridViewAuswertung.HitTest(DatagridViewAuswertung.RowHeadersWidth + 1, 1).ColumnIndex
+            Dim Spalte As Integer = DatagridViewAuswertung.CurrentCellAddress.X
+            Dim Abstand As Integer = If(Spalte < 0 OrElse Erste < 0, -1, DatagridViewAuswertung.Columns(Spalte).DisplayIndex - DatagridViewAuswertung.Columns(Erste).DisplayIndex)
+            If Abstand < 0 OrElse Abstand >= DatagridViewAuswertung.DisplayedColumnCount(False) Then Spalte = Erste
+            If Spalte >= 0 Then DatagridViewAuswertung.CurrentCell = DatagridViewAuswertung(Spalte, nRow)
+        End If
         DatagridViewAuswertung.Rows(nRow).Selected = True
         aktRowID = Zelle.Value.ToString
         If dvSUB IsNot Nothing Then dvSUB.RowFilter = "a2 = '" & aktRowID.Replace("'", "''") & "'"

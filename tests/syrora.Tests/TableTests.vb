@@ -205,9 +205,15 @@ Public Class TableJobTests
     End Sub
 
     ' A click on a header sorts the table; the element current before stays current, with its
-    ' sub elements in the SUB grid.
-    <Fact>
-    Public Sub ASortKeepsTheCurrentElement()
+    ' sub elements in the SUB grid, also with the ID column hidden from the header's menu.
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub ASortKeepsTheCurrentElement(nIdSichtbar As Boolean)
+        If Not nIdSichtbar Then
+            RechtsKlick(-1, Spalte("Gewerk").Index)
+            MenueKlick("Sonderspalte|I")
+        End If
         Dim Wand As Integer = Zeile("Allright_Bauteil_ID", "0012HWA0000016806")
         Tabelle.CurrentCell = Tabelle(Spalte("Bezeichnung").Index, Wand)
         Assert.Equal(4, Fenster.DatagridViewSUB.Rows.Count)
