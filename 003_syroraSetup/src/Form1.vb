@@ -4,7 +4,11 @@ Imports System.Security.Principal
 
 Public Class Form1
 
+    Private Gestartet As Boolean = False
+
     Private Sub Form1_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
+        If Gestartet Then Exit Sub
+        Gestartet = True
         Me.Visible = True
         Me.BringToFront()
         TopMost = True
