@@ -12,7 +12,7 @@ Module Modul_Start
     Public MsgString As String = ""
 
     Sub main()
-        On Error Resume Next
+        On Error GoTo Fehler
         Dim SuperDebug As Boolean = False		'dim Debug
 
         Dim zz As New INIRegistry
@@ -103,6 +103,9 @@ Module Modul_Start
             End If
         End If
 
+        Exit Sub
+Fehler:
+        MsgBox("Fehler: " & Err.Description, MsgBoxStyle.Critical, "Fehler")
     End Sub
 
 End Module

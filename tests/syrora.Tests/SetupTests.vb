@@ -4,8 +4,9 @@ Imports Xunit
 
 ' 003 (the setup) started through its own entry point, Modul_Start.main, in this process (run as root,
 ' as the setup asks), with %windir% pointed at a fresh folder. Under a bare Xvfb the progress form is shown
-' but never activated, so the test closes it once it is there; the unpacking it would do when activated
-' needs Windows (WindowsIdentity.User, folder ACLs) and cannot be checked under Mono.
+' but never activated, so the test closes it once it is there, then the message that the wizard can't start;
+' the unpacking it would do when activated needs Windows (WindowsIdentity.User, folder ACLs) and cannot be
+' checked under Mono.
 Public Class SetupTests
     <Fact>
     Public Sub Start_FillsTheIniGateInWindir_ThenShowsTheProgressForm()
@@ -27,7 +28,17 @@ Public Class SetupTests
             Dim gate = New syrora.Setup.INIansi(Path.Combine(win, "syrora.ini")).WertLesen("ListenGenerator", "setup")
             Assert.Matches("^\d{4}-\d\d-\d\d - \d\d:\d\d:\d\d$", gate)
             form.BeginInvoke(New MethodInvoker(AddressOf form.Close))
-            Assert.True(start.Join(60000), "the setup did not end after its form closed")
+            ' Nothing was unpacked, so the wizard can't start: the setup says so before it ends.
+            Dim box As Form = Nothing
+            For i = 1 To 300
+                box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name.Contains("MessageBox"))
+                If box IsNot Nothing OrElse Not start.IsAlive Then Exit For
+                Thread.Sleep(100)
+            Next
+            Assert.NotNull(box)
+            Assert.Equal("Fehler", box.Text)
+            box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
+            Assert.True(start.Join(60000), "the setup did not end after its message closed")
         Finally
             Environment.SetEnvironmentVariable("windir", windir)
             Directory.Delete(win, True)
