@@ -360,6 +360,7 @@ Public Class Form_AVAprj
                     x_Prj.Items.Add(xDir.Name.ToString.Trim)
                 Next
                 einlesen = False
+                Call check(True)
             End If
         End If
 
@@ -417,6 +418,7 @@ Public Class Form_AVAprj
                     x_Lv.Items.Add(xDir.Name.ToString.Trim)
                 Next
                 einlesen = False
+                Call check(False)
             End If
         End If
     End Sub
@@ -592,11 +594,11 @@ Public Class Form_AVAprj
 
         ' FileShare.ReadWrite lets the text be read while the locking process still holds the file
         ' open. An exception here escapes into check's outer handler and ends check early.
-        Dim fileReader As New IO.FileStream(nFile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-        Dim sReader As New IO.StreamReader(fileReader)
-        xlockInfo &= vbCrLf & sReader.ReadToEnd
-        sReader.Close()
-        fileReader.Close()
+        Using fileReader As New IO.FileStream(nFile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+            Using sReader As New IO.StreamReader(fileReader)
+                xlockInfo &= vbCrLf & sReader.ReadToEnd
+            End Using
+        End Using
 
 
         Return xlockInfo

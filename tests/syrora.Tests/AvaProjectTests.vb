@@ -161,20 +161,26 @@ Public Class AvaProjectTests
     End Sub
 
     ' Deleting the open bill of quantities and then its project; cancelled, the editor lets them go.
+    ' After each delete its button is off, so a second press can't delete the project or the area.
     <Fact>
     Public Sub BillOfQuantitiesAndProjectAreDeleted()
         Zugeordnet()
         File.WriteAllText(Bereich & "\Haus\LV1\GAEB.ini", "x")
         Dim LvListe As String() = Nothing
+        Dim Knoepfe As New List(Of Boolean)
         Bei(Of Form_AVAprj)(Sub(d)
                                 Loeschen(d.x_LvD)
                                 LvListe = d.x_Lv.Items.Cast(Of String).ToArray()
+                                Knoepfe.Add(d.x_LvD.Enabled)
                                 Loeschen(d.x_PrjD)
+                                Knoepfe.Add(d.x_PrjD.Enabled)
                                 Druecken(d.ButCancel)
                             End Sub)
         Druecken(Fenster.AVAname)
 
         Assert.Equal({"LV2"}, LvListe)
+        Assert.Equal({False, False}, Knoepfe)
+        Assert.True(Directory.Exists(Bereich))
         Assert.False(Directory.Exists(Bereich & "\Haus"))
         Assert.False(File.Exists(Bereich & "\Haus\LV1.lck"))
         Assert.Equal("", Modul_Allgemein.AVAprj)
