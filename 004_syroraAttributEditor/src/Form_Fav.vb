@@ -94,7 +94,7 @@ Public Class Form_Fav
                                     nRow.Level = 0 : nRow.TreeButton = iGTreeButtonState.Visible Or iGTreeButtonState.Expanded
                                     nRow.Tag = nObj '<<<< ObjektDateiNamen 
                                     '
-                                    Dim nAttr As String() = Split(XML_getNode(nXMLChildNode, "NEM_ATTRIB_Y\VALUE").InnerText, Chr(32), -1, CompareMethod.Text)
+                                    Dim nAttr As String() = XML_getNode(nXMLChildNode, "NEM_ATTRIB_Y\VALUE").InnerText.Split(New Char() {Chr(32)}, StringSplitOptions.RemoveEmptyEntries)
                                     For j = 0 To UBound(nAttr)
                                         For x = 0 To UBound(Allpl_AttributeNr)
                                             ' Numbers not found in Allpl_AttributeNr get no row. A
