@@ -7,8 +7,8 @@ Public Class Form_Filter
 
     <DllImport("user32", EntryPoint:="GetWindowLongA", ExactSpelling:=True,
                CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Private Shared Function GetWindowLong(ByVal hwnd As Long,
-                                         ByVal nIndex As Long) As Long
+    Private Shared Function GetWindowLong(ByVal hwnd As IntPtr,
+                                         ByVal nIndex As Integer) As Integer
     End Function
     ''' <summary>
     ''' Reads the tree window's style bits to tell whether a horizontal or vertical scroll bar is
@@ -19,7 +19,7 @@ Public Class Form_Filter
         On Error Resume Next
         Dim vResult As Boolean = True
 
-        Dim vTreeStyle As Long = GetWindowLong(CLng(nTreeView.Handle), GWL_STYLE)
+        Dim vTreeStyle As Long = GetWindowLong(nTreeView.Handle, GWL_STYLE)
         If Not nVertical Then
             If (vTreeStyle And WS_HSCROLL) <> 0 Then
                 vResult = True
@@ -39,6 +39,7 @@ Public Class Form_Filter
     Dim SuchZeile As Integer = 0
     Private FormAkt As Boolean = False
     Dim TreeviewSelector As TreeNode = Nothing
+    Dim TreeviewSelectorColor As Color = Color.Empty
     Private Sub Form_Filter_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
         ' FormAkt limits this to the first activation. In "Globsave" the last node whose text
         ' equals xWhere is scrolled into view and opened for renaming.
@@ -101,7 +102,7 @@ Public Class Form_Filter
             FilterDelete.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
             FilterRename.Left = FilterDelete.Left - FilterRename.Width + 1
             FilterRename.Top = FilterCancel.Top
-            FilterDelete.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left
+            FilterRename.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
             ' Globmapping shows the copied tree without checkboxes, at a fixed size. It returns
             ' before the list and size logic below.
             If xToDo = "Globmapping" Then
@@ -224,9 +225,9 @@ Public Class Form_Filter
                             ' B0000000002 and so on without gaps.
                             i = i + 1
                             Dim myTreeNode As TreeNode = Nothing
-                            If xFormat = "Int32" Then
+                            If xFormat = "Int32" AndAlso Not IsDBNull(row(0)) Then
                                 myTreeNode = .Nodes.Add("B" & Format(i, "0000000000"), Format(CLng(row(0)), "#0"))
-                            ElseIf xFormat = "Decimal" Then
+                            ElseIf xFormat = "Decimal" AndAlso Not IsDBNull(row(0)) Then
                                 ' Decimal values are shown with three decimals, so 2.5 becomes
                                 ' "2.500" with the current culture's separator.
                                 myTreeNode = .Nodes.Add("B" & Format(i, "0000000000"), Format(CDbl(row(0)), "#0.000"))
@@ -307,6 +308,7 @@ Public Class Form_Filter
             ' form grows by the deficit and the search box is hidden.
             Dim freiplatz As Integer = FilterTree.Width
             freiplatz -= FilterCancel.Width
+            ' One more button width stays free as the least room the search box needs.
             freiplatz = freiplatz - FilterFiltern.Width + 1
             If xToDo = "all" OrElse xToDo = "filter" Then
                 FilterFiltern.Visible = True
@@ -561,21 +563,23 @@ Public Class Form_Filter
         With FilterTree
             If Not TreeviewSelector Is Nothing Then
                 TreeviewSelector.BackColor = .BackColor
-                TreeviewSelector.ForeColor = .ForeColor
+                TreeviewSelector.ForeColor = TreeviewSelectorColor
+                TreeviewSelector = Nothing
             End If
         End With
     End Sub
 
     ''' <summary>
     ''' When focus leaves the tree, the selected node is painted in highlight colours by hand and
-    ''' remembered. This keeps the selection visible, and AfterSelect resets the remembered node to
-    ''' the tree colours.
+    ''' remembered. This keeps the selection visible, and AfterSelect gives the remembered node back
+    ''' its own colours.
     ''' </summary>
     Private Sub FilterTree_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles FilterTree.Validating
         On Error Resume Next
         If IsNothing(FilterTree.SelectedNode) Then Exit Sub
 
         With FilterTree
+            If Not TreeviewSelector Is .SelectedNode Then TreeviewSelectorColor = .SelectedNode.ForeColor
             .SelectedNode.BackColor = SystemColors.Highlight
             .SelectedNode.ForeColor = Color.White
             TreeviewSelector = .SelectedNode
@@ -655,7 +659,9 @@ Public Class Form_Filter
 
             ' Stored entries are written to the filter cell verbatim. A value node becomes "="
             ' plus its text, and an empty value becomes "=''".
-            If e.Node.ForeColor = Color.Blue OrElse e.Node.ForeColor = Color.Red Then
+            Dim xColor As Color = e.Node.ForeColor
+            If e.Node Is TreeviewSelector Then xColor = TreeviewSelectorColor
+            If xColor = Color.Blue OrElse xColor = Color.Red Then
                 xDatagridViewFilter.Item(k2, 0).Value = e.Node.Text
             Else
 
@@ -734,6 +740,7 @@ Public Class Form_Filter
                         Dim myTreeNode As TreeNode = FilterTree.Nodes(i)
                         myTreeNode.EnsureVisible()
                         .SelectedNode = myTreeNode
+                        If Not TreeviewSelector Is myTreeNode Then TreeviewSelectorColor = myTreeNode.ForeColor
                         .SelectedNode.BackColor = SystemColors.Highlight
                         .SelectedNode.ForeColor = Color.White
                         TreeviewSelector = .SelectedNode
