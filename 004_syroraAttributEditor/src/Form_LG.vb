@@ -35,12 +35,12 @@ Public Class Form_LG
     ''' <summary>
     ''' Opens template files and template folders with the "open" verb.
     ''' </summary>
-    Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Long _
+    Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As IntPtr _
     , ByVal lpszOp As String _
     , ByVal lpszFile As String _
     , ByVal lpszParams As String _
     , ByVal LpszDir As String _
-    , ByVal FsShowCmd As Long) As Long
+    , ByVal FsShowCmd As Integer) As IntPtr
 #End Region
 
 #Region "LG initialisieren"
@@ -457,7 +457,6 @@ Public Class Form_LG
                 Wb.Close()
                 Wb = Nothing
                 EXCEL.Quit()
-                EXCEL = Nothing
                 _ExcelXML.KillExcelInstanceById(CType(EXCEL, System.Object))
                 EXCEL = Nothing
                 Me.Enabled = True
@@ -682,7 +681,7 @@ Public Class Form_LG
     Private Sub Vorlagen_DoubleClick(sender As Object, e As System.EventArgs) Handles Vorlagen.DoubleClick
 
         On Error Resume Next
-        If VB.Left((Vorlagen.Text), 4) = "--- " AndAlso Not (CDbl(VB.Right((Vorlagen.Text), 4)) - -(-CDbl(" Then")) = 0) Then
+        If xFolder = "" AndAlso Vorlagen.Text = SprachInfo(472) Then
             Vorlagen.Focus()
             ' The workbook folder used here is remembered under ExcelUpdatePath.
             If Directory.Exists(Ini_USER.WertLesen("Settings", "ExcelUpdatePath", "", 1024)) = True Then OpenFileDialog1.InitialDirectory = Ini_USER.WertLesen("Settings", "ExcelUpdatePath", "", 1024)
