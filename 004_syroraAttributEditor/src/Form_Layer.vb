@@ -111,6 +111,7 @@ Public Class Form_Layer
             ' Suchliste
             SuchList.BeginUpdate()
             SuchList.Items.Clear()
+            SuchList.EndUpdate()
 
             ' Themen auflisten
             With Layer
@@ -241,7 +242,7 @@ Public Class Form_Layer
                 Dim xLayer As String = ""
 
                 If xRowIndex > -1 Then
-                    xLayer = xDatagridViewAuswertung.Item(ColLayerShort, xRowIndex).Value.ToString
+                    xLayer = Convert.ToString(xDatagridViewAuswertung.Item(ColLayerShort, xRowIndex).Value)
                 End If
 
                 ' The passed search string is only a fallback for an empty cell.
