@@ -57,6 +57,7 @@ Partial Public Class Form_Licence
         On Error Resume Next
         HeaderLabel.Focus()
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            On Error GoTo ExportError
             Dim xdata As String = ""
             Dim myReg As New INIRegistry
 
@@ -132,6 +133,8 @@ Partial Public Class Form_Licence
                 xdata = Folder_Temp & "\xml_prj.zip"
                 If File.Exists(xdata) Then zip.CreateEntryFromFile(xdata, Path.GetFileName(xdata), CompressionLevel.Fastest)
             End Using
+            ' export.zip is written: clearing up and showing it stay best-effort, as before.
+            On Error Resume Next
 
             If File.Exists(Folder_Temp & "\export.zip") Then
                 If File.Exists(Folder_Temp & "\xml_etc.zip") Then File.Delete(Folder_Temp & "\xml_etc.zip")
@@ -146,6 +149,9 @@ Partial Public Class Form_Licence
             Process.Start(Folder_Application)
         End If
 
+        Exit Sub
+ExportError:
+        MsgBox(SprachInfo(345) & vbCrLf & Err.Description, MsgBoxStyle.Critical + 4096, App_Title)
     End Sub
 
     Private Sub But_PfadDATA_MouseDown(sender As Object, e As MouseEventArgs) Handles But_PfadDATA.MouseDown
