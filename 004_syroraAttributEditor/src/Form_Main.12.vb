@@ -11,9 +11,8 @@ Partial Public Class Form_Main
 
     Sub FillEdit_LetsGo()
 
-        ' Any failing statement is skipped and execution carries on with the next one, so one bad
+        ' A failing row or value is skipped and execution carries on with the next one, so one bad
         ' value or conversion does not stop the remaining columns or rows.
-        On Error Resume Next
 
         ' The form is locked while the values are applied and released by FormFrei at the end.
         FormSperren(SprachInfo(223, "", "", "", "", "", "", "") & ": " & AutoFillName & " ...", But_AllplanSenden, True, False)
@@ -29,6 +28,7 @@ Partial Public Class Form_Main
         DatagridViewAuswertung.Visible = False
         FooterCalc = False
 
+        Try
         For SorterNummer = 0 To sorter.Items.Count - 1
 
             ' Floating division, so the bar grows per row; e.g. row 3 of 10 on a 200 px panel
@@ -36,6 +36,7 @@ Partial Public Class Form_Main
             InfoProgress.Width = InfoProgressHG.Width * ((SorterNummer + 1) / sorter.Items.Count)
             InfoProgress.Refresh()
 
+            Try
             ' Apostrophes are doubled so a key containing one still matches literally in the
             ' Select filter; only the first matching row is edited.
             Dim Zeile() = dt.Select("a1='" & sorter.Items(SorterNummer).ToString.Replace("'", "''") & "'")
@@ -46,6 +47,7 @@ Partial Public Class Form_Main
             ' TempString holds entries separated by "|" NUL "|", each being a column name, NUL,
             ' then the value; e.g. "A" NUL "x" "|" NUL "|" "B" NUL "y" gives two entries.
             For i = 0 To UBound(tempArray)
+                Try
                 Dim ElementArray() = Split(tempArray(i), vbNullChar, -1, CompareMethod.Text)
                 ' These flags are set whenever such a column appears, even if its value ends up
                 ' unchanged.
@@ -106,7 +108,7 @@ Partial Public Class Form_Main
                         If IsNumeric(ElementArray(1)) Then
 
                             ' CInt rounds half to even, so "2.5" compares as 2 and "7.6" as 8.
-                            If CInt(AktZeile(colNameSource)) <> CInt(ElementArray(1)) Then
+                            If IsDBNull(AktZeile(colNameSource)) OrElse CInt(AktZeile(colNameSource)) <> CInt(ElementArray(1)) Then
 
 
                                 If Pulldown(0) = "DropDownList" Then
@@ -136,7 +138,7 @@ Partial Public Class Form_Main
                             ' stored value after rounding is not marked; e.g. with DecimalRounding
                             ' 2, "1.005" becomes 1.01.
                             Dim DblTemp = CDec(Math.Round(CDec(ElementArray(1)), DecimalRounding, MidpointRounding.AwayFromZero))
-                            If CDec(AktZeile(colNameSource)) <> DblTemp Then
+                            If IsDBNull(AktZeile(colNameSource)) OrElse CDec(AktZeile(colNameSource)) <> DblTemp Then
 
                                 If Pulldown(0) = "DropDownList" Then
 
@@ -194,12 +196,17 @@ Partial Public Class Form_Main
                             End If
                         End If
                 End Select
+                Catch ex As Exception
+                    System.Diagnostics.Debug.WriteLine(ex.Message)
+                End Try
             Next
 
-
+            Catch ex As Exception
+                System.Diagnostics.Debug.WriteLine(ex.Message)
+            End Try
         Next
 
-
+        Finally
         einlesen = False
         FooterCalc = True
         DatagridViewAuswertung.Visible = True
@@ -212,6 +219,7 @@ Partial Public Class Form_Main
         End If
 
         FormFrei()
+        End Try
     End Sub
 
 End Class

@@ -94,19 +94,27 @@ Public Class FillEditTests
         E.Dispose()
     End Sub
 
+    ' A number past the Decimal range is not taken, and the other values are.
     <Fact>
     Public Sub AutoFillWritesTheCheckedValuesIntoTheSelectedRows()
         E.Waehlen("0012HWA0000016806", "0012HWA0000016807")
         Dim Bezeichnung = E.Spalte("Bezeichnung")
+        Dim Glasanteil = E.Spalte("Glasanteil")
+        E.Zeile("0012HWA0000016806")(Glasanteil.DataPropertyName) = 12.5D
         E.Menue(Of Form_FillEdit)("autofill", "Bezeichnung",
             Sub(Dialog)
                 Dim Attribute = DirectCast(Dialog.Controls.Find("Attribute", True)(0), DataGridView)
                 Dim Reihe = Attribute.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("aColName").Value.ToString = Bezeichnung.Name)
                 Reihe.Cells("aCHECK").Value = True
                 Reihe.Cells("aValue").Value = "Kelleraußenwand"
+                Reihe = Attribute.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("aColName").Value.ToString = Glasanteil.Name)
+                Reihe.Cells("aCHECK").Value = True
+                Reihe.Cells("aValue").Value = "99999999999999999999999999999"
                 FillEditorStart.Druecken(Dialog, "FilterOk_MouseDown")
             End Sub)
 
+        Assert.Equal(12.5D, E.Zeile("0012HWA0000016806")(Glasanteil.DataPropertyName))
+        Assert.DoesNotContain(Glasanteil.Name, E.Zeile("0012HWA0000016806")("a0").ToString)
         Assert.Equal("Kelleraußenwand", E.Zeile("0012HWA0000016806")(Bezeichnung.DataPropertyName))
         Assert.Equal("Kelleraußenwand", E.Zeile("0012HWA0000016807")(Bezeichnung.DataPropertyName))
         Assert.Contains(Bezeichnung.Name, E.Zeile("0012HWA0000016807")("a0").ToString)
