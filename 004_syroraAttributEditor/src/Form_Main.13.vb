@@ -89,13 +89,17 @@ Partial Public Class Form_Main
                             ' empty. Because of the Else, when both forms exist for one column
                             ' only #Header# is replaced.
                             If InStr(Criteria, "#" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "#", CompareMethod.Text) > 0 Then
-                                Criteria = Replace(Criteria, "#" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "#", dr.Item(DataGridViewFilter.Columns(l).DataPropertyName).ToString, 1, -1, CompareMethod.Text)
+                                Criteria = Replace(Criteria, "#" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "#", dr.Item(DataGridViewFilter.Columns(l).DataPropertyName).ToString.Replace("'", "''"), 1, -1, CompareMethod.Text)
                             Else
                                 If InStr(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", CompareMethod.Text) > 0 Then
                                     Dim nColStr2 As String = DataGridViewFilter.Columns(l).DataPropertyName
                                     If dr.Item("a2").ToString <> "" Then
                                         findsdr = Modul_Allgemein.dt.Select("a1='" & dr.Item("a2").ToString.Replace("'", "''") & "'")
-                                        Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", findsdr(0).Item(nColStr2).ToString, 1, -1, CompareMethod.Text)
+                                        If findsdr.Length > 0 Then
+                                            Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", findsdr(0).Item(nColStr2).ToString.Replace("'", "''"), 1, -1, CompareMethod.Text)
+                                        Else
+                                            Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
+                                        End If
                                     Else
                                         Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
                                     End If
@@ -353,7 +357,8 @@ Partial Public Class Form_Main
                         Case "Int32", "Int64", "Integer", "Long"
                             If IsNumeric(vString) Then
                                 ' CInt rounds halves to even, so 2.5 becomes 2 and 3.5 becomes 4.
-                                ' A non-numeric result leaves the cell unchanged.
+                                ' A non-numeric result, or one past the Integer range, leaves the cell unchanged.
+                                If Math.Abs(CDbl(vString)) > Integer.MaxValue Then Exit Select
                                 If CInt(dr.Item(nColStr)) <> CInt(vString) Then
 
                                     If Inhalt(0) = "DropDownList" Then
@@ -377,7 +382,10 @@ Partial Public Class Form_Main
                             If IsNumeric(vString) Then
                                 ' Rounding to DecimalRounding comes before the comparison, so
                                 ' differences below that precision count as unchanged.
-                                Dim vDec As Decimal = Decimal.Round(vString, DecimalRounding, MidpointRounding.AwayFromZero)
+                                ' A value past the Decimal range leaves the cell unchanged.
+                                Dim vDec As Decimal
+                                If Not Decimal.TryParse(CStr(vString), Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.CurrentCulture, vDec) Then Exit Select
+                                vDec = Decimal.Round(vDec, DecimalRounding, MidpointRounding.AwayFromZero)
                                 If CDec(dr.Item(nColStr)) <> vDec Then
                                     If Inhalt(0) = "DropDownList" Then
                                         For h = 1 To Inhalt.Count - 1

@@ -348,7 +348,11 @@ Public Class MultiEditTests
 
     <Fact>
     Public Sub CountWritesTheNumberOfMatchingRowsWithTheRowsOwnValue()
-        ' #Material# takes each row's own value: four brick walls, three plasterboard walls.
+        ' #Material# takes each row's own value: four brick walls, three plasterboard walls; an
+        ' apostrophe in the value is matched as such.
+        For Each Reihe In Modul_Allgemein.dt.Select(E.Spalte("Material").DataPropertyName & " = 'Ziegel'")
+            Reihe(E.Spalte("Material").DataPropertyName) = "Ziegel 'NF'"
+        Next
         Rechnen("Bauteilnummer", "COUNT||a1||<Material> = '#Material#' AND <Objekttyp> = 'Wand'", "0012HWA0000016806", "0012WAN0000016810")
         Assert.Equal(4, CInt(E.Zeile("0012HWA0000016806")(E.Spalte("Bauteilnummer").DataPropertyName)))
         Assert.Equal(3, CInt(E.Zeile("0012WAN0000016810")(E.Spalte("Bauteilnummer").DataPropertyName)))
