@@ -55,7 +55,7 @@ Partial Public Class Form_Main
 
                     ' The node name minus its first character must parse as the attribute number,
                     ' e.g. "A123" gives 123. Otherwise CInt throws, the Catch takes it, and the
-                    ' function returns empty text with no column built.
+                    ' function returns the error text with no column built.
                     Dim AtrrNr As Integer = Array.IndexOf(Allpl_AttributeNr, CInt(Strings.Right(eNodeName.Name, eNodeName.Name.Length - 1)))
                     If AtrrNr > -1 Then
                         DatagridViewAuswertung.SuspendLayout()
@@ -256,7 +256,12 @@ Partial Public Class Form_Main
             End Select
 
         Catch ex As Exception
-            Debug.Print("")
+            Debug.Print(ex.Message)
+            If nValue = "-1" OrElse nValue = "-2" Then
+                DatagridViewAuswertung.ResumeLayout()
+                einlesen = False
+            End If
+            errTxt = ex.Message
         End Try
         Return errTxt
     End Function
