@@ -47,7 +47,7 @@ Partial Public Class Form_Main
     Allg_Filter.Text = ""
 
     Dim z As Integer = 1
-    For i = 1 To MaxMappingZeilen Step 2
+    For i = 1 To MaxMappingZeilen
       pan_Tab3.Controls.Find("Allg_Formel" & z, True).FirstOrDefault.Text = ""
       pan_Tab3.Controls.Find("Allg_OZ" & z, True).FirstOrDefault.Text = ""
       z += 1
