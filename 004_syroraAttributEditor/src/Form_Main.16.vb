@@ -36,6 +36,7 @@ Partial Public Class Form_Main
         ReDim AVAcalcID(0) : ReDim AVAlongText(0) : ReDim AVAme(0) ' Array zurücksetzen
         ' This version is used when the file has no ID column with a numeric suffix.
         Dim intVersionZwi As Integer = AVAversion
+        Dim blnGridUpdate As Boolean = False
 
         ' Tag keeps the base text so the progress percentage can be appended to it on each
         ' row.
@@ -92,6 +93,8 @@ Partial Public Class Form_Main
 
 Fehler:
 
+                If blnGridUpdate Then AVAgrid.EndUpdate()
+                If Not AVAdb.IsInitialized Then AVAdb.EndLoadData() : AVAdb.EndInit()
                 MsgBox(SprachInfo(357, "") & vbNewLine & AVAaktordner & "\" & AVAbereich & ".xml", vbInformation Or vbMsgBoxSetForeground, App_Title)
                 AVAname.Text = AVAiniLV.WertLesen("FileInfo", "Name")
                 Exit Sub
@@ -114,6 +117,8 @@ Lesen:
                             ' version.
                             .Columns(Column).ColumnName = "ID"
                         Else
+                            .EndLoadData()
+                            .EndInit()
                             FormFrei()
 
                             ToolTipInfo.SetToolTip(AVAname, "")
@@ -170,6 +175,7 @@ Lesen:
 
         With AVAgrid
             .BeginUpdate()
+            blnGridUpdate = True
             .Rows.Clear()
             .TreeLines.Visible = True
             .ReadOnly = True
