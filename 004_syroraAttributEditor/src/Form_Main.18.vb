@@ -270,7 +270,7 @@ Partial Public Class Form_Main
 
                                         dr1.EndEdit()
 
-                                        If this_record > 0 Then
+                                        If this_record >= 0 Then
                                             AVAcalcCOUNT(this_record) += 1
                                             AVAcalcSUM(this_record) += CDbl(dr("b13"))
                                         End If
@@ -356,7 +356,7 @@ Partial Public Class Form_Main
 
                 ElseIf UCase(Strings.Left(critArr(wi).ToString.Trim, 5)) = UCase("sql*(") AndAlso Strings.Right(critArr(wi).ToString.Trim, 1) = ")" OrElse UCase(Strings.Left(critArr(wi).ToString.Trim, 6)) = UCase("sql* (") AndAlso Strings.Right(critArr(wi).ToString.Trim, 1) = ")" Then
 
-                    SplitWorkStr = critArr(wi).ToString
+                    SplitWorkStr = critArr(wi).ToString.Trim
                     ' For example, "sql*(A%|B%)" becomes "([col] like 'A%' OR [col] like 'B%') AND
                     ' ".
                     SplitWorkStr = Strings.Right(SplitWorkStr, SplitWorkStr.Length - 4).Trim
