@@ -568,11 +568,16 @@ Partial Public Class Form_Main
 
         ' Only top-level files are copied, so the Backup folder itself and any other subfolders
         ' are left out; existing copies are overwritten.
+        Err.Clear()
         Ordner = Directory.GetFiles(AVAaktordner, "*.*", SearchOption.TopDirectoryOnly)
         For Each ZIPfiles As String In Ordner
             Dim fileName As String = New FileInfo(ZIPfiles).Name
             File.Copy(ZIPfiles, AVAaktordner & "\Backup\" & fileName, True)
         Next
+        If Err.Number <> 0 Then
+            MsgBox(SprachInfo(181) & vbNewLine & Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+            Exit Sub
+        End If
 
         'Befehl zum Laden ausgeben
         ' Unsaved mappings are written first: after the import, failed or not, they are read anew.
