@@ -232,6 +232,14 @@ Partial Public Class Form_Main
             ' Index 0 of ACols and DViewCol is always the key column. A count of 1 means no
             ' attribute column matched a visible grid header.
             If ACols.Count = 1 Then
+                If cUpdate > -1 Then
+                    MyXL.DisplayAlerts = True
+                    myBook.Saved = True
+                    myBook.Close(SaveChanges:=False)
+                    MyXL.Quit()
+                    _ExcelXML.KillExcelInstanceById(MyXL)
+                    MyXL = Nothing
+                End If
                 FormFrei()
                 MsgBox(SprachInfo(96, "", IO.Path.GetFileName(BrowseExcel.FileName), SheetName, "", "", "", ""), MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
                 Exit Sub
@@ -372,7 +380,7 @@ Partial Public Class Form_Main
                                     Else
                                         If pda(0) = "DropDownList" Then
                                             pda(0) = ""
-                                            Dim Ipda As Integer = pda.IndexOf(TmcXL)
+                                            Dim Ipda As Integer = pda.IndexOf(CStr(TmcXL))
                                             If Ipda < 0 OrElse pda(Ipda) <> TmcXL Then TmcXL = Nothing
                                         End If
                                     End If
