@@ -518,7 +518,9 @@ Partial Public Class Form_Main
                 IO.File.Delete(Modul_Allgemein.Folder_Temp & "\Attributes.xml")
             End If
             If IO.File.Exists(Modul_Allgemein.Folder_CSPini & "\csp.ini") = True Then
-                IO.File.Delete(Modul_Allgemein.Folder_Temp & "\csp.ini")
+                Dim CspIni As New INIansi(Modul_Allgemein.Folder_CSPini & "\csp.ini")
+                CspIni.SchlüsselLöschen("ListenGenerator", "autoimport")
+                CspIni.SchlüsselLöschen("ListenGenerator", "autoPruef")
             End If
 
             ' These keys point the generator to the report (autorun), the template (autovorlage)
