@@ -169,7 +169,7 @@ Partial Public Class Form_Main
                             Dim eltern() As DataRow = Modul_Allgemein.dt.Select("([a1] = '" & elternIDs(i) & "')")
                             If eltern.Length > 0 Then
                                 For Each elter As DataRow In eltern
-                                    tmp_result = elter(nColumnName)
+                                    tmp_result = elter(nColumnName).ToString
                                     If Not IsNothing(tmp_result) AndAlso tmp_result.Trim <> "" Then
                                         If findValueOfDT = "" Then
                                             findValueOfDT = tmp_result.Replace(Chr(9), " ").Trim
