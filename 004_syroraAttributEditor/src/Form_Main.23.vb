@@ -487,8 +487,6 @@ Partial Public Class Form_Main
                         End If
                     End If
 
-                    AVArow("ItemGroupNo") = XML_getValueString(xSubNode, "ALNGroupNo", XML_Attribut.InnerText, "")
-
                     AVArow("LblTime") = XML_getValueDouble(GetDecimalChar(True), xSubNode, "TimeQu", 0.0)
                     AVArow("LblUPComp1") = XML_getValueDouble(GetDecimalChar(True), xSubNode, "UPComp1", 0.0)
                     AVArow("LblUPComp2") = XML_getValueDouble(GetDecimalChar(True), xSubNode, "UPComp2", 0.0)
