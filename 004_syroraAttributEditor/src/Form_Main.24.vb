@@ -90,6 +90,7 @@ Partial Public Class Form_Main
             artNr = Replace(artNr, AVAtrennerNormal, "")
             artNr = Replace(artNr, AVAtrennerIndex, "")
             artNr = Replace(artNr, " ", "")
+            artNr = Microsoft.VisualBasic.Left(artNr, 14)
 
             Bezeichnung = Microsoft.VisualBasic.Left(AVAprj, 60)
             ' This header line is written only for "d11s". Fields are padded to 8, 30, 14 and 60
