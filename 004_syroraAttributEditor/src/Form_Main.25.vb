@@ -72,10 +72,11 @@ Partial Public Class Form_Main
 		'Kennung
 		Dim xKennung As String = AVAattribute(29)
 		' Separators and spaces are removed because the identifier goes into a 14-wide field.
-		' Longer than 14 makes Space get a negative count and throw.
+		' Anything past 14 characters is cut off.
 		xKennung = Replace(xKennung, AVAtrennerNormal, "", 1, -1, CompareMethod.Text)
 		xKennung = Replace(xKennung, AVAtrennerIndex, "", 1, -1, CompareMethod.Text)
 		xKennung = Replace(xKennung, " ", "", 1, -1, CompareMethod.Text)
+		xKennung = Strings.Left(xKennung, 14)
 
 		'Projektbezeichnung 18.
 		Dim AVAprojekt As String = Strings.Left(AVAprj, 63)
