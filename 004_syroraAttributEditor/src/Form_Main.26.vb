@@ -530,6 +530,7 @@ tmpErr:
 
 
 tmpErrWeiter:
+                On Error Resume Next
                 FormFrei()
                 ' 0 only saves, 1 opens the file with its associated program, 2 opens its folder
                 ' and 3 shows it in the browser; other values do nothing further.
@@ -543,8 +544,8 @@ tmpErrWeiter:
                     System.Diagnostics.Process.Start(System.IO.Path.GetDirectoryName(nFileName))
 
                 ElseIf nSaveType = 3 Then
-                    ' Switches back from tmpErr so a failure while opening the browser is not
-                    ' reported as a failed copy.
+                    ' Keeps a failure while opening the browser from being reported as a failed
+                    ' copy.
                     On Error Resume Next
                     ' The browser gets a copy in the temp folder, named after the target with an
                     ' .xml extension; if an older copy cannot be deleted, nothing is opened.
