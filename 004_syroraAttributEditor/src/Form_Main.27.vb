@@ -314,8 +314,15 @@ Partial Public Class Form_Main
                 End If
             Next
         End With
+        Err.Clear()
         nNevarisXLSX.Save() 'und speichern
+        Dim nSaveFailed As Boolean = (Err.Number <> 0)
         FormFrei() 'Gridändern aktivieren
+        If nSaveFailed Then
+            MsgBox(SprachInfo(310) & vbCrLf & nFileName, MsgBoxStyle.Information, App_Title) 'Datei konnte nicht erstellt werden
+            If File.Exists(nFileName) Then File.Delete(nFileName)
+            Exit Sub
+        End If
         '--------------------------------------------------------------------------------------------------------------
         '--------------------------------------------------------------------------------------------------------------
         'Nevaris-Datei ggfls. öffnen
