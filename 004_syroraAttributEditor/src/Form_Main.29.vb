@@ -134,6 +134,17 @@ Partial Public Class Form_Main
 
                 Catch ex As Exception
                     EXCEL_Attribute = -2
+                    If Not IsNothing(App_EXCEL) Then
+                        Try
+                            App_EXCEL.Quit()
+                        Catch
+                        End Try
+                        Try
+                            _ExcelXML.KillExcelInstanceById(App_EXCEL)
+                        Catch
+                        End Try
+                        App_EXCEL = Nothing
+                    End If
                 End Try
 
                 If (EXCEL_Attribute <> 0) Then Exit Function
@@ -761,9 +772,9 @@ Partial Public Class Form_Main
                 AVAiniLV.WertSchreiben("FileInfo", "ExportDate", Format(IO.File.GetLastWriteTime(AVAimport_File), "yyyy-MM-dd"))
                 AVAiniLV.WertSchreiben("FileInfo", "ExportTime", Format(IO.File.GetLastWriteTime(AVAimport_File), "HH:mm:ss"))
 
-            End If
+                EXCEL_Attribute = 1 ' Wenn alles Fehlerfrei
 
-            EXCEL_Attribute = 1 ' Wenn alles Fehlerfrei
+            End If
 
 
 
