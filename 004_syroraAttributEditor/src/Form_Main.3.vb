@@ -627,9 +627,9 @@ Partial Public Class Form_Main
                         ' The limit of 3 keeps any later "||" inside the filter part. For example,
                         ' "SUM||a7||[a2]='x'" splits into "SUM", "a7" and "[a2]='x'".
                         Dim sArray() As String = Split(ATM(max2_z), "||", 3, vbTextCompare)
-                        If sArray.Length = 3 Then
+                        If sArray.Length >= 2 Then
                             s_SQL_Column = sArray(1)
-                            s_SQL_Filter = sArray(2)
+                            If sArray.Length = 3 Then s_SQL_Filter = sArray(2)
                             ' The @ and # ID aliases are rewritten to the ID key. The per-column
                             ' pass below can then resolve them like any other header text.
                             s_SQL_Filter = Replace(s_SQL_Filter, "@Allplan_BauteilID@", "@" & AllplKey_Allright_Bauteil_ID & "@", , , vbTextCompare)
@@ -656,7 +656,7 @@ Partial Public Class Form_Main
                                 s_SQL_Column = Replace(s_SQL_Column, "<" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & ">", DatagridViewAuswertung.Columns(zz).Name, , , vbTextCompare)
                                 s_SQL_Filter = Replace(s_SQL_Filter, "<" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & ">", "[" & DatagridViewAuswertung.Columns(zz).Name & "]", , , vbTextCompare)
                                 If InStr(s_SQL_Filter, "#" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & "#", vbTextCompare) > 0 Then
-                                    s_SQL_Filter = Replace(s_SQL_Filter, "#" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & "#", DatagridViewAuswertung.Rows(max1_r).Cells(zz).Value.ToString, , , vbTextCompare)
+                                    s_SQL_Filter = Replace(s_SQL_Filter, "#" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & "#", DatagridViewAuswertung.Rows(max1_r).Cells(zz).Value.ToString.Replace("'", "''"), , , vbTextCompare)
                                 ElseIf InStr(s_SQL_Filter, "@" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & "@", vbTextCompare) > 0 Then
                                     s_SQL_Filter = ParentAttribute("@", s_SQL_Filter, zz, max1_r, Nothing, AttributNachkommastellen)
                                 ElseIf InStr(s_SQL_Filter, "_" & DatagridViewAuswertung.Columns(zz).HeaderText.Trim & "@", vbTextCompare) > 0 Then
@@ -794,7 +794,11 @@ Partial Public Class Form_Main
             If System.IO.File.Exists(Folder_Temp & "\replace.txt") = True Then System.IO.File.Delete(Folder_Temp & "\replace.txt")
             If System.IO.File.Exists(Folder_Temp & "\report.ini") = True Then System.IO.File.Delete(Folder_Temp & "\report.ini")
             If System.IO.File.Exists(Folder_Temp & "\Attributes.xml") = True Then System.IO.File.Delete(Folder_Temp & "\Attributes.xml")
-            If System.IO.File.Exists(Folder_CSPini & "\csp.ini") = True Then System.IO.File.Delete(Folder_Temp & "\csp.ini")
+            If System.IO.File.Exists(Folder_CSPini & "\csp.ini") = True Then
+                Dim CspIni As New INIansi(Folder_CSPini & "\csp.ini")
+                CspIni.SchlüsselLöschen("ListenGenerator", "autoimport")
+                CspIni.SchlüsselLöschen("ListenGenerator", "autoPruef")
+            End If
 
             ' These entries tell the list generator what to load at start. They must be written
             ' before it is launched. Runtime is cleared.
