@@ -113,7 +113,7 @@ Partial Public Class Form_Main
                     ' only repeats. The comparison ignores case. A value goes into the
                     ' newline-separated UniqueWBS report once, however often it repeats.
                     If list_UniqueWBS.FindIndex(Function(x) x.ToLower = dy("FullWBS").ToString.ToLower) > -1 Then
-                        If InStr(UniqueWBS, dy("FullWBS").ToString, CompareMethod.Text) = 0 Then
+                        If InStr(vbNewLine & UniqueWBS & vbNewLine, vbNewLine & dy("FullWBS").ToString & vbNewLine, CompareMethod.Text) = 0 Then
                             If UniqueWBS = "" Then UniqueWBS = dy("FullWBS").ToString Else UniqueWBS = UniqueWBS & vbNewLine & dy("FullWBS").ToString
                         End If
                     End If
@@ -223,7 +223,7 @@ Partial Public Class Form_Main
 
 
                             If list_UniqueWBS.FindIndex(Function(x) x.ToLower = dy("FullWBS").ToString.ToLower) > -1 Then
-                                If InStr(UniqueWBS, dy("FullWBS").ToString, CompareMethod.Text) = 0 Then
+                                If InStr(vbNewLine & UniqueWBS & vbNewLine, vbNewLine & dy("FullWBS").ToString & vbNewLine, CompareMethod.Text) = 0 Then
                                     If UniqueWBS = "" Then UniqueWBS = dy("FullWBS").ToString Else UniqueWBS = UniqueWBS & vbNewLine & dy("FullWBS").ToString
                                 End If
                             End If
@@ -378,7 +378,7 @@ Partial Public Class Form_Main
                             End If
 
                             If list_UniqueWBS.FindIndex(Function(x) x.ToLower = dy("FullWBS").ToString.ToLower) > -1 Then
-                                If InStr(UniqueWBS, dy("FullWBS").ToString, CompareMethod.Text) = 0 Then
+                                If InStr(vbNewLine & UniqueWBS & vbNewLine, vbNewLine & dy("FullWBS").ToString & vbNewLine, CompareMethod.Text) = 0 Then
                                     If UniqueWBS = "" Then UniqueWBS = dy("FullWBS").ToString Else UniqueWBS = UniqueWBS & vbNewLine & dy("FullWBS").ToString
                                 End If
                             End If
@@ -511,7 +511,7 @@ Partial Public Class Form_Main
                             End If
 
                             If list_UniqueWBS.FindIndex(Function(x) x.ToLower = dy("FullWBS").ToString.ToLower) > -1 Then
-                                If InStr(UniqueWBS, dy("FullWBS").ToString, CompareMethod.Text) = 0 Then
+                                If InStr(vbNewLine & UniqueWBS & vbNewLine, vbNewLine & dy("FullWBS").ToString & vbNewLine, CompareMethod.Text) = 0 Then
                                     If UniqueWBS = "" Then UniqueWBS = dy("FullWBS").ToString Else UniqueWBS = UniqueWBS & vbNewLine & dy("FullWBS").ToString
                                 End If
                             End If
