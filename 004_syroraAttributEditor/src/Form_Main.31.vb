@@ -23,9 +23,9 @@ Partial Public Class Form_Main
         Fokus.Focus()
         '---------------------------
         If MsgBox(SprachInfo(368) & vbNewLine + vbNewLine + Glob_Filter.Tag.ToString, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxSetForeground, App_Title) = vbYes Then
-            ' Restores the default from Allg_Filter.Tag. The reset button then stays on only while
+            ' Restores the default from Glob_Filter.Tag. The reset button then stays on only while
             ' Glob_Filter.Tag holds a non-empty value that differs from the restored text.
-            Glob_Filter.Text = Allg_Filter.Tag.ToString
+            Glob_Filter.Text = Glob_Filter.Tag.ToString
             If Not IsNothing(Glob_Filter.Tag) AndAlso Glob_Filter.Tag.ToString <> "" AndAlso Glob_Filter.Tag.ToString <> Glob_Filter.Text Then
                 xGlob_Filter.Enabled = True
             Else
@@ -443,7 +443,7 @@ Partial Public Class Form_Main
         OZfunctionsP.Visible = True
         OZfunctionsP.Tag = Strings.Right(sender.Name, 1)
         OZfunctionsP.BringToFront()
-        OZfunctionsP.Focus()
+        OZfunctions.Focus()
 
         '--------
     End Sub
@@ -518,6 +518,7 @@ Partial Public Class Form_Main
             Dim myPoint3 = New Point(0, sender.height)
             myGraphic.DrawLine(myPen, myPoint1, myPoint3)
         End If
+        myPen.Dispose()
     End Sub
 
     Private Sub H00a_Click(sender As Object, e As EventArgs) Handles H00a.Click
