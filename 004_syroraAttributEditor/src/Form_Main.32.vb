@@ -273,6 +273,11 @@ Fehler:
                     End If
                 Next
             End If
+            Dim parentNode As TreeNode = targetNode
+            Do While parentNode IsNot Nothing
+                If parentNode Is newNode Then IstVorhanden = True
+                parentNode = parentNode.Parent
+            Loop
             If Not IstVorhanden Then
                 ' A TreeNode can belong to only one collection, so it must be removed before it is
                 ' added again.
@@ -457,7 +462,10 @@ Fehler:
         c = cmAdd.Items.Add("Root", Nothing, AddressOf X_Add_Click)
         c.Name = "dev1"
         c.Tag = ""
-        If IsNothing(FilterList.SelectedNode) Then Exit Sub
+        If IsNothing(FilterList.SelectedNode) Then
+            cmAdd.Show(X_Add, e.Location)
+            Exit Sub
+        End If
         c = cmAdd.Items.Add("-", Nothing, AddressOf X_Add_Click)
         c.Name = "dev2"
         ' The menu offers Root plus every path prefix of the selection. For folder "A\B" the

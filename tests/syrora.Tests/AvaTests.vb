@@ -255,6 +255,13 @@ Public Class AvaMappingTests
         Rufe("X_Redo_Click", Nothing, EventArgs.Empty)
         Assert.Equal(1, Liste.Nodes.Count)
 
+        ' A folder dropped onto its own sub folder stays where it is.
+        Wand = Liste.Nodes(0).Nodes(0)
+        Liste.SelectedNode = Wand
+        Rufe("FilterList_DragDrop", Liste, New DragEventArgs(New DataObject(Liste.Nodes(0)), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+        Assert.Equal({"Wände"}, Liste.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Same(Wand, Liste.Nodes(0).Nodes(0))
+
         ' Without the AVA licence the mapping calculates no quantity.
         Assert.Equal(0, Modul_Allgemein.tabMenge.Rows.Count)
         Assert.Equal(0D, Wert(Zeile("1.1.10"), "UnitQuantityRevit"))
