@@ -39,9 +39,9 @@ Partial Public Class Form_Main
 
                 For a As Integer = 0 To DatagridViewAuswertung.Rows.Count - 1
                     If Not IsDBNull(DatagridViewAuswertung.Rows(a).Cells(nSuchSpalte).Value) Then
-                        ' CInt rounds halves to even, so a search value of 2.5 matches cells
+                        ' CLng rounds halves to even, so a search value of 2.5 matches cells
                         ' holding 2.
-                        If CType(DatagridViewAuswertung.Rows(a).Cells(nSuchSpalte).Value, Integer) = CInt(nValueDouble) Then
+                        If CType(DatagridViewAuswertung.Rows(a).Cells(nSuchSpalte).Value, Long) = CLng(nValueDouble) Then
                             If GridrowAttrib = "" Then
                                 GridrowAttrib = a.ToString
                             Else
