@@ -105,6 +105,7 @@ Partial Public Class Form_Main
                         If InStr(",,," & .Item("a0", slR).Value.ToString.Trim & ",,,", "," & .Columns(spC).Name & ",") > 0 Then
                             Dim write_value As String = .Item("a1", slR).Value.ToString
                             Dim cell_Content As String = .Item(spC, slR).Value.ToString
+                            Dim len_Before As Integer = file_Content.Length
 
 
 #Region "Type"
@@ -231,12 +232,12 @@ Partial Public Class Form_Main
                             End Select
 #End Region
 
-                            ' Set for every matched row, even when a branch above added no line.
-                            file_write = True
+                            ' Set only for matched rows where a branch above added a line.
+                            If file_Content.Length > len_Before Then file_write = True
 
                             ' Each ID is added once to the pipe list. The list starts as "|" and
                             ' grows like "|W1|W2|", and the padding lets the first entry match.
-                            If InStr("|||" & listComponentID & "|||", "|" & write_value & "|") = 0 Then
+                            If file_Content.Length > len_Before AndAlso InStr("|||" & listComponentID & "|||", "|" & write_value & "|") = 0 Then
                                 listComponentID &= write_value & "|"
                             End If
                         End If
@@ -261,6 +262,7 @@ Partial Public Class Form_Main
                             End Using
 
                             If File.Exists(AttributeValueAssignmentFile) Then
+                                Err = 0
                                 Err = SetAllplanValueString(AttributeValueAssignmentFile, Allpl_ErrInfo) 'Sende Attribute
 
                                 ' Marks are cleared only on success. After a failed send the rows
@@ -531,7 +533,7 @@ Partial Public Class Form_Main
                     ' Characters 5 to 7 of the ID are searched for inside the whole list text. A
                     ' match adds the a1 of every row whose a2 equals that ID. The loop limit is
                     ' fixed when the loop starts, so the added entries are not expanded again.
-                    If InStr("|||" & lstNichtBearbeiten & "|||", Mid(FillElements(fE), 5, 3)) > 0 Then
+                    If Mid(FillElements(fE), 5, 3) <> "" AndAlso InStr("|||" & lstNichtBearbeiten & "|||", Mid(FillElements(fE), 5, 3)) > 0 Then
                         Dim foundRows() As DataRow = dt.Select("a2 = '" & FillElements(fE) & "'")
                         For Each foundRow As DataRow In foundRows
                             FillElements.Add(foundRow("a1".ToString.Trim))
@@ -541,7 +543,7 @@ Partial Public Class Form_Main
                 ' Runs backwards so each removal does not shift entries that are not yet checked.
                 ' This also drops any added a1 value that matches the same test.
                 For fE As Integer = FillElements.Count - 1 To 0 Step -1
-                    If InStr("|||" & lstNichtBearbeiten & "|||", Mid(FillElements(fE), 5, 3)) > 0 Then
+                    If Mid(FillElements(fE), 5, 3) <> "" AndAlso InStr("|||" & lstNichtBearbeiten & "|||", Mid(FillElements(fE), 5, 3)) > 0 Then
                         FillElements.RemoveAt(fE)
                     End If
                 Next
