@@ -63,13 +63,13 @@ Partial Public Class Form_Main
             For i As Integer = VersionMin To VersionMax  ' pp 2015
                 If InStr(strLines(0), "Referenz" & i, CompareMethod.Text) > 0 Then
                     If i <> App_Version Then
-                        strLines(0) = Replace(strLines(0), "Referenz" & i, "Referenz" & App_Version, 1, 0, CompareMethod.Text)
+                        strLines(0) = Replace(strLines(0), "Referenz" & i, "Referenz" & App_Version, 1, -1, CompareMethod.Text)
                     End If
                     istNeu = True
                     Exit For
                 ElseIf InStr(strLines(0), "Reference" & i, CompareMethod.Text) > 0 Then
                     If i <> App_Version Then
-                        strLines(0) = Replace(strLines(0), "Reference" & i, "Reference" & App_Version, 1, 0, CompareMethod.Text)
+                        strLines(0) = Replace(strLines(0), "Reference" & i, "Reference" & App_Version, 1, -1, CompareMethod.Text)
                     End If
                     istNeu = True
                     Exit For
@@ -355,9 +355,10 @@ Partial Public Class Form_Main
             Allpl_InfoString = Allpl_InfoString & vbCrLf & "+ " & nFileShort & "  (" & System.IO.File.GetLastWriteTime(nFile).ToString("dd.MM.yyyy HH:mm:ss") & ")"
 
             ToolTipInfo.SetToolTip(But_AllplanReload, SprachInfo(72) & Allpl_InfoString)
+            back = True
 
         Catch ex As Exception
-            Debug.Print("")
+            Call MsgBox("Allplan " & App_Version & ": " & ex.Message, vbCritical + vbMsgBoxSetForeground, App_Title)
         Finally
             ' Finally also runs on every Exit Function inside the Try. So after each early exit
             ' the grids and buttons are shown again, edits are taken again (einlesen), the form is
@@ -377,6 +378,8 @@ Partial Public Class Form_Main
 
             Call File.Delete(fileTemp)
         End Try
+
+        Return back
 
     End Function
 
