@@ -372,6 +372,7 @@ Partial Public Class Form_Main
             SpaltenAktP.Dock = DockStyle.Fill
             SpaltenAktP.Visible = True
 
+            If SpaltenAkt IsNot Nothing Then SpaltenAkt.Dispose()
             SpaltenAkt = New MyAtribEditorControls.MultiSelectTreeview
             SpaltenAkt.AllowDrop = True
             SpaltenAkt.BackColor = Color.White
@@ -419,6 +420,7 @@ Partial Public Class Form_Main
             SpaltenPasP.Dock = DockStyle.Fill
             SpaltenPasP.Visible = False
 
+            If SpaltenPas IsNot Nothing Then SpaltenPas.Dispose()
             SpaltenPas = New MyAtribEditorControls.MultiSelectTreeview
             SpaltenPas.AllowDrop = True
             SpaltenPas.BackColor = Color.White
@@ -622,7 +624,7 @@ Partial Public Class Form_Main
                     'Update syrora Version ok, Bild für Excel Listen hinzufügen
                     But_Excel_lg.Top = 0
                     But_Excel_lg.Left = But_Excel_imp.Left + But_Excel_imp.Width - 1
-                    ToolTipInfo.SetToolTip(But_Excel_lg, "syrora ListenGenerator: " & SprachInfo(82))  'syrora ListenGenerator
+                    ToolTipInfo.SetToolTip(But_Excel_lg, "syrora ListenGenerator: " & SprachInfo(79))  'syrora ListenGenerator
                     But_Trenner2.Left = But_Excel_lg.Left + But_Excel_lg.Width + 0
                 Else
                     But_Excel_lg.Visible = False
