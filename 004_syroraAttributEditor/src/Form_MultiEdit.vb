@@ -791,7 +791,7 @@ Public Class Form_MultiEdit
             End If
         End If
 
-        Allg_Spalten.SelectedIndex = 0
+        Allg_Vorschlag.SelectedIndex = -1
     End Sub
 
     '################################################################################################
@@ -1517,7 +1517,7 @@ Public Class Form_MultiEdit
 
                     xLinqFilter = Replace(xLinqFilter, "<" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & ">", "[" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).Name & "]", 1, -1, CompareMethod.Text)
                     If InStr(xLinqFilter, "#" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "#", CompareMethod.Text) > 0 Then
-                        xLinqFilter = Replace(xLinqFilter, "#" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "#", My.Forms.Form_Main.DatagridViewAuswertung.Rows(My.Forms.Form_Main.DatagridViewAuswertung.CurrentRow.Index).Cells(c).Value.ToString, 1, -1, CompareMethod.Text)
+                        xLinqFilter = Replace(xLinqFilter, "#" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "#", My.Forms.Form_Main.DatagridViewAuswertung.Rows(My.Forms.Form_Main.DatagridViewAuswertung.CurrentRow.Index).Cells(c).Value.ToString.Replace("'", "''"), 1, -1, CompareMethod.Text)
                     ElseIf InStr(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", CompareMethod.Text) > 0 Then
                         ' @Header@ reads the first row whose a1 equals the current row's a2,
                         ' doubling single quotes so the literal stays valid. It takes the column
@@ -1526,7 +1526,11 @@ Public Class Form_MultiEdit
                         Dim nMain As String = My.Forms.Form_Main.DataGridViewFilter.Columns(c).DataPropertyName
                         If My.Forms.Form_Main.DatagridViewAuswertung.Rows(My.Forms.Form_Main.DatagridViewAuswertung.CurrentRow.Index).Cells("a2").Value.ToString <> "" Then
                             nResults = dt.Select("a1='" & My.Forms.Form_Main.DatagridViewAuswertung.Rows(My.Forms.Form_Main.DatagridViewAuswertung.CurrentRow.Index).Cells("a2").Value.ToString.Replace("'", "''") & "'")
-                            xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", nResults(0).Item(nMain).ToString, 1, -1, CompareMethod.Text)
+                            If nResults.Length > 0 Then
+                                xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", nResults(0).Item(nMain).ToString.Replace("'", "''"), 1, -1, CompareMethod.Text)
+                            Else
+                                xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
+                            End If
                         Else
                             xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
                         End If
@@ -1672,7 +1676,7 @@ Public Class Form_MultiEdit
 
         If IsNothing(CheckString) Then
 
-            Info.Text = CheckString.ToString
+            Info.Text = "Error: COUNT/SUM/AVG/MIN/MAX/SQL || select || filter"
             Info.BackColor = Color.FromArgb(255, 150, 150)
 
         Else
