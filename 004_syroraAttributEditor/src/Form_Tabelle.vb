@@ -170,7 +170,7 @@ Public Class Form_Tabelle
                             ' The mapping name is appended only if the case-insensitive search
                             ' does not already find it in the Filter text, so a name repeated
                             ' across lines is listed once.
-                            If InStr(.Cells(lZl3, "Filter").Text, ExcelTab, vbTextCompare) = 0 Then
+                            If InStr(" | " & .Cells(lZl3, "Filter").Text & " | ", " | " & ExcelTab & " | ", vbTextCompare) = 0 Then
                                 .Cells(lZl3, "Filter").Value = .Cells(lZl3, "Filter").Text & " | " & ExcelTab
                             End If
                             ' Info starts at 1 when the row is created, so it ends as the number
