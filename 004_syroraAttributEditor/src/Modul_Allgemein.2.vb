@@ -52,8 +52,8 @@ Partial Module Modul_Allgemein
 
         'wenn das Programm hier auf Fehler läuft, dann liegt es vermutlich daran, daß eine Datei aus dem Temp-Verzeichnis zwischenzeitlich gelöscht wurde --> neue Temp-Datei bauen
         Dim TempPath As String = Folder_Temp & "\Allpl_ExportFile" & Format(Now(), "yyyyMMddHHmmss")
-        ' Any exception in this block ends the sub without a message and leaves dt only partly
-        ' built; Finally still deletes the temp copy.
+        ' Any exception in this block shows its message and ends the application; the temp copy
+        ' is deleted first.
         Try
             ' The copy is read rather than the export itself. File.Copy without overwrite throws
             ' if a copy with the same second-precision timestamp already exists.
@@ -85,6 +85,7 @@ Partial Module Modul_Allgemein
             'bei einer Exportdatei ohne Daten --> Cancel
             If AllTextLines.Length < 2 Then
                 MsgBox("Allplan " & App_Version & ": " & SprachInfo(47), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                File.Delete(TempPath)
                 End
             End If
 
@@ -194,6 +195,7 @@ Partial Module Modul_Allgemein
                 MsgBox("Allplan " & App_Version & ": " & SprachInfo(44) & vbNewLine & vbNewLine &
                        ErrInfo & vbNewLine & vbNewLine & SprachInfo(45) & vbNewLine & "%" & SprachInfo(46) & "%\" & App_Title & "\" & App_Title & App_Version & ".rdlc",
                        MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                File.Delete(TempPath)
                 End
             End If
 
@@ -201,6 +203,7 @@ Partial Module Modul_Allgemein
             ' and ignoring surrounding blanks.
             If Left(AllTextLines(0), AllplKey_Allright_Bauteil_ID.Length).Trim.ToLower <> AllplKey_Allright_Bauteil_ID.Trim.ToLower Then
                 MsgBox("Allplan " & App_Version & ": " & SprachInfo(48), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                File.Delete(TempPath)
                 End
             End If
 
@@ -213,6 +216,7 @@ Partial Module Modul_Allgemein
             If tCheck < 0 Then
                 If tCheck <> -1 Then
                     MsgBox("Allplan " & App_Version & ": " & SprachInfo(51) & vbNewLine & Allpl_ErrInfo, MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                    File.Delete(TempPath)
                     End
                 End If
             End If
@@ -264,6 +268,7 @@ Partial Module Modul_Allgemein
                 ' removed later.
                 If tSearch(i).Trim.ToLower <> "syroraToDelete".Trim.ToLower AndAlso InStr("" & vbTab & vbTab & vbTab & ttNam & vbTab & vbTab & vbTab & "", vbTab & tSearch(i).Trim.ToLower & vbTab) > 0 Then
                     MsgBox(SprachInfo(52, , tSearch(i)), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+                    File.Delete(TempPath)
                     End
                 Else
                     If ttNam = "" Then
@@ -635,7 +640,11 @@ Partial Module Modul_Allgemein
             End If
             ' AND binds tighter than OR, so this matches rows with icon 0 and either a room or a
             ' wall value. Those rows get icon 1 back. This must run after the step above.
-            tROW = dt.Select("a5 <> '' and a4=0  or  a6 <> '' and a4=0")
+            ' An export without the room or the wall column leaves it out.
+            Dim tFilter As String = ""
+            If dt.Columns.Contains("a5") Then tFilter = "a5 <> '' and a4=0"
+            If dt.Columns.Contains("a6") Then tFilter &= If(tFilter = "", "", "  or  ") & "a6 <> '' and a4=0"
+            tROW = If(tFilter = "", New DataRow() {}, dt.Select(tFilter))
             If tROW.Length > 0 Then
                 For Each row As DataRow In tROW
                     row("a4") = 1
@@ -745,10 +754,12 @@ Partial Module Modul_Allgemein
             ' The info string is the file name followed by its last write time.
             Allpl_InfoString = Path.GetFileNameWithoutExtension(Allpl_ExportFile) & "  (" & File.GetLastWriteTime(Allpl_ExportFile).ToString("dd.MM.yyyy HH:mm:ss") & ")"
         Catch ex As Exception
-            Debug.Print("")
+            MsgBox("Allplan " & App_Version & ": " & SprachInfo(51) & vbNewLine & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxSetForeground, App_Title)
+            File.Delete(TempPath)
+            End
         Finally
-            ' This is reached on normal completion and after a caught exception, but never after
-            ' an End above.
+            ' This is reached on normal completion only; each End above deletes the temp copy
+            ' itself.
             File.Delete(TempPath)
         End Try
     End Sub
