@@ -82,7 +82,7 @@ Public Class Form_Fav
                                 ' name from character 19 on. For example, a 30-character line
                                 ' gives its last 12 characters as the name.
                                 If Mid(nObjFile(i), 12, 7).Trim = nTMP(4) Then
-                                    nObj = Strings.Right(nObjFile(i), nObjFile(i).Length - 18).Trim & " (" & nTMP(7) & ")"
+                                    nObj = Mid(nObjFile(i), 19).Trim & " (" & nTMP(7) & ")"
                                     Dim nRow As iGRow = Nothing
                                     nRow = .Rows.Add
                                     nRow.Cells("Check").BackColor = Color.WhiteSmoke

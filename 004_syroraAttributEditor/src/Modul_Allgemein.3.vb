@@ -371,11 +371,11 @@ Partial Module Modul_Allgemein
                 Else
                     Dim tmpTyp() As String = File.ReadAllLines(Allpl_PathNet & "\std\objekt.000", System.Text.Encoding.Default)
                     ' Entries start on the third line. Characters 13 to 17 hold the numeric type
-                    ' code and the text follows from character 19. A line shorter than 18
-                    ' characters throws and ends this step.
+                    ' code and the text follows from character 19. A line shorter than 19
+                    ' characters has no text and is skipped.
                     For h As Integer = 2 To UBound(tmpTyp)
                         Dim tmpType As String = Mid(tmpTyp(h), 13, 5).Trim
-                        Dim tmpWert As String = Right(tmpTyp(h), tmpTyp(h).Length - 18).Trim
+                        Dim tmpWert As String = Mid(tmpTyp(h), 19).Trim
                         If tmpType <> "" AndAlso tmpWert <> "" Then
                             If IsNumeric(tmpType) Then
                                 Dim rows() As DataRow = dt.Select(ColTyp & "='" & tmpType & "'")
