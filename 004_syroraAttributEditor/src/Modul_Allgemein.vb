@@ -361,6 +361,7 @@ Partial Module Modul_Allgemein
                                 AllplKey_AreaFinish = _XML.XML_getValueString(itemXML, "Text", _XML.XML_Attribut.InnerText, "").Trim
                             ElseIf _XML.XML_getValueString(itemXML, "Ifnr", _XML.XML_Attribut.InnerText, "").Trim = "507" Then
                                 AllplKey_Description = _XML.XML_getValueString(itemXML, "Text", _XML.XML_Attribut.InnerText, "").Trim
+                                AllplKey_Bezeichnung = AllplKey_Description
                             ElseIf _XML.XML_getValueString(itemXML, "Ifnr", _XML.XML_Attribut.InnerText, "").Trim = "621" Then
                                 AllplKey_GlassPart = _XML.XML_getValueString(itemXML, "Text", _XML.XML_Attribut.InnerText, "").Trim
                             ElseIf _XML.XML_getValueString(itemXML, "Ifnr", _XML.XML_Attribut.InnerText, "").Trim = "1000" Then
