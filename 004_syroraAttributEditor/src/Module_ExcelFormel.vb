@@ -200,7 +200,7 @@ Module Module_ExcelFormel
     On Error Resume Next
 
     ExlSprache = ""
-    ExlSprache = ExlApp.LanguageSettings(Microsoft.Office.Core.MsoAppLanguageID.msoLanguageIDUI).ToString
+    ExlSprache = ExlApp.LanguageSettings.LanguageID(Microsoft.Office.Core.MsoAppLanguageID.msoLanguageIDUI).ToString
     ' If no UI language can be read, 1031 is used.
     If ExlSprache = "" Then ExlSprache = "1031"
   End Function
