@@ -43,11 +43,10 @@ Friend Class ComboOwn
 
 
     Public Sub ApplyCellStyleToEditingControl(dataGridViewCellStyle As DataGridViewCellStyle) Implements IDataGridViewEditingControl.ApplyCellStyleToEditingControl
-        ' The colour comes from the grid's background, not the cell style, so the editor matches
-        ' the grid area. Only the font is taken from the cell style.
-        BackColor = _dataGridView.BackgroundColor
+        ' The colours and the font follow the cell style.
+        BackColor = dataGridViewCellStyle.BackColor
 
-        ForeColor = _dataGridView.ForeColor
+        ForeColor = dataGridViewCellStyle.ForeColor
 
         Font = dataGridViewCellStyle.Font
 
@@ -208,9 +207,9 @@ Friend Class TreeOwn
 
 
     Public Sub ApplyCellStyleToEditingControl(dataGridViewCellStyle As DataGridViewCellStyle) Implements IDataGridViewEditingControl.ApplyCellStyleToEditingControl
-        BackColor = _dataGridView.BackgroundColor
+        BackColor = dataGridViewCellStyle.BackColor
 
-        ForeColor = _dataGridView.ForeColor
+        ForeColor = dataGridViewCellStyle.ForeColor
 
         Font = dataGridViewCellStyle.Font
     End Sub

@@ -51,10 +51,10 @@ Friend Class ComboOwn
 
     Public Sub ApplyCellStyleToEditingControl(ByVal dataGridViewCellStyle As DataGridViewCellStyle) Implements IDataGridViewEditingControl.ApplyCellStyleToEditingControl
 
-        ' The colours come from the grid and only the font follows the cell style.
+        ' The colours and the font follow the cell style.
         ' EditingControlDataGridView must be set first.
-        Me.BackColor = _dataGridView.BackgroundColor
-        Me.ForeColor = _dataGridView.ForeColor
+        Me.BackColor = dataGridViewCellStyle.BackColor
+        Me.ForeColor = dataGridViewCellStyle.ForeColor
         Me.Font = dataGridViewCellStyle.Font
 
         Dim highestWidth As Integer = 0
@@ -214,8 +214,8 @@ Friend Class TreeOwn
 
     Public Sub ApplyCellStyleToEditingControl(ByVal dataGridViewCellStyle As DataGridViewCellStyle) Implements IDataGridViewEditingControl.ApplyCellStyleToEditingControl
 
-        BackColor = _dataGridView.BackgroundColor
-        ForeColor = _dataGridView.ForeColor
+        BackColor = dataGridViewCellStyle.BackColor
+        ForeColor = dataGridViewCellStyle.ForeColor
         Me.Font = dataGridViewCellStyle.Font
     End Sub
 
