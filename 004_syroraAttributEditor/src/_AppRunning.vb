@@ -63,6 +63,9 @@ Module _AppRunning
                 Debug.Print("OK IsAppRunning: access denied ")
             End Try
         Next
+        For Each p As Process In arrProcesses
+            p.Dispose()
+        Next
         Return bReturnValue
     End Function
 
@@ -87,18 +90,19 @@ Module _AppRunning
                 If bPath Then
                     Try
                         If nWindowHandle > -1 Then nWindowHandle = proc.MainWindowHandle
+                        ' These are read before the action; if a read fails, False is returned and
+                        ' the outputs set before it keep their values.
+                        nTitle = proc.MainWindowTitle
+                        nPath = proc.MainModule.FileName
+                        nProcessID = proc.Id
                         If nAction = eActionState.DoActivate Then
-                            AppActivate(proc.MainWindowTitle)
+                            If nTitle = String.Empty Then Continue For
+                            AppActivate(nTitle)
                         ElseIf nAction = eActionState.DoClose Then
                             proc.CloseMainWindow()
                         ElseIf nAction = eActionState.DoKill Then
                             proc.Kill()
                         End If
-                        ' These are read after the action; if a read fails, False is returned and
-                        ' the outputs set before it keep their values.
-                        nTitle = proc.MainWindowTitle
-                        nPath = proc.MainModule.FileName
-                        nProcessID = proc.Id
                         bReturnValue = True
                         Exit For
                     Catch ex As System.Exception
