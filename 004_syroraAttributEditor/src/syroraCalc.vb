@@ -1,7 +1,7 @@
 Imports System.Globalization
 
 ''' <summary>
-''' Evaluates the arithmetic of a mapping formula (Form_Main.18, NodeCalc): numbers with the given
+''' Evaluates the arithmetic of a mapping formula (Form_Main.ZuordnungFormeln, NodeCalc): numbers with the given
 ''' decimal separator, + - * / ^, unary minus, parentheses, and the functions and constants of
 ''' System.Math by name (Sqrt(16), Pow(2;3), Round(1;2), PI). The list separator is accepted only
 ''' between arguments and is not used by the operators. A formula that cannot be read throws.

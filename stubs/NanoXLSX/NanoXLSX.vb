@@ -1,5 +1,5 @@
 ' A small stand-in for the NanoXLSX library, which no registry here serves. It offers only the
-' members the program calls (GAEB_EXPnevaris in 004_syroraAttributEditor/src/Form_Main.27.vb) and
+' members the program calls (GAEB_EXPnevaris in 004_syroraAttributEditor/src/Form_Main.GaebX31Nevaris.vb) and
 ' hands on to ClosedXML, which writes the workbook: typed cell values, fill and font colour, bold,
 ' horizontal alignment, number format code, auto filter, frozen panes and column widths.
 ' Cell and column numbers are zero-based here, as the callers pass them.

@@ -4,7 +4,7 @@
 '
 ' Allplan starts the editor with the export file of its report as first argument, the Allplan
 ' version as an optional second one, and its folders in the environment or csp.ini; see
-' StartEinstellungen (Modul_Allgemein.5.vb). The tests reach the start's globals.
+' StartEinstellungen (Modul_Allgemein.Start.vb). The tests reach the start's globals.
 <Assembly: Global.System.Runtime.CompilerServices.InternalsVisibleTo("syrora.Tests")>
 
 Namespace My
