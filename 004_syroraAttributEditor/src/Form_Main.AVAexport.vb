@@ -1,4 +1,4 @@
-' Job 28, the AVA exports: the interface tabs of the module strip (GAEB, ÖNORM, Excel) choose the
+' The AVA exports: the interface tabs of the module strip (GAEB, ÖNORM, Excel) choose the
 ' area the AVA part works on and the export button that goes with it; the export buttons open their
 ' menus (InitBasic builds them), whose entries run AVAexportieren.
 Partial Public Class Form_Main

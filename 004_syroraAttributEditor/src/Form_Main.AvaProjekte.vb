@@ -1,7 +1,7 @@
 Imports System.IO
 Imports EvteRio.Windows.iGridLib
 
-' The AVA part of the main window around the bill of quantities (jobs 24 to 27): the AVA state
+' The AVA part of the main window around the bill of quantities: the AVA state
 ' the AVA files expect, the area and its projects folder, picking and opening an AVA project and
 ' bill of quantities (Form_AVAprj, lock files, the Allplan project's mapping), and the events of
 ' the tabs "BillOfQuantity" and "Assignment", the AVA tree and the quantities grids.

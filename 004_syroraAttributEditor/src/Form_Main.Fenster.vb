@@ -1,4 +1,4 @@
-' Jobs 11 and 30 of the main window: the licence dialog (But_Lic, But_Lic1), the help menu (But_Help,
+' Parts of the main window: the licence dialog (But_Lic, But_Lic1), the help menu (But_Help,
 ' But_Help1), the module tab "Allplan" (tab_TAB1) and its strip (pan_Modul), the left panel's
 ' button (But_PanelOnOff), the splitters, and the InfoBox that shows a running job (Info,
 ' InfoCancel).

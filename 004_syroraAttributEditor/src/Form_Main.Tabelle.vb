@@ -1,6 +1,6 @@
 Imports System.IO
 
-' The attribute table's own controls (jobs 12 to 14): the menus of the table, the filter row and
+' The attribute table's own controls: the menus of the table, the filter row and
 ' the footer (filter by a cell's value, the filter dialog, saved and multi filters, the special
 ' columns, the footer mode), the filter row and footer kept in step with the table, the search
 ' boxes, the header buttons of the column lists, the column lists, the object selector, the

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports syrora.AttributEditor
 
-' Job 16, the table's cell menu (a right click into the selected cells, as the program builds the menu):
+' The table's cell menu (a right click into the selected cells, as the program builds the menu):
 ' deleting the selected cells' values in Allplan, marking them to be sent again, and taking a parent's
 ' value into the rows' own column.
 <Collection("Editor")>

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 Imports syrora.AttributEditor
 
-' Issue 7 (jobs 15 to 18): editing the attribute table and talking to Allplan, run from the editor's start
+' Editing the attribute table and talking to Allplan, run from the editor's start
 ' on a copy of the sample Allplan folder (as EditorStartTests), with the Allplan stand-in's data file
 ' (ALLPLAN_STANDIN) holding the sample's elements: drawing file 12 is in the active file set but passive.
 ' The buttons' events are raised on the buttons, so the handlers run as the program joins them; message
@@ -102,7 +102,7 @@ Public MustInherit Class AllplanUmgebung
     End Function
 End Class
 
-' Job 15: editing cells.
+' Editing cells.
 <Collection("Editor")>
 Public Class AllplanEditTests
     Inherits AllplanUmgebung
@@ -150,7 +150,7 @@ Public Class AllplanEditTests
 
 End Class
 
-' Job 16: sending the edited values to Allplan (allpl.xac per edited column), deleting values.
+' Sending the edited values to Allplan (allpl.xac per edited column), deleting values.
 <Collection("Editor")>
 Public Class AllplanSendTests
     Inherits AllplanUmgebung
@@ -226,7 +226,7 @@ Public Class AllplanSendTests
 
 End Class
 
-' Job 17: selecting in Allplan, resetting the selection, room pictures.
+' Selecting in Allplan, resetting the selection, room pictures.
 <Collection("Editor")>
 Public Class AllplanSelectTests
     Inherits AllplanUmgebung
@@ -285,7 +285,7 @@ Public Class AllplanSelectTests
 
 End Class
 
-' Job 18: reloading, saving, opening, adding and deleting Allplan export files; the checks of an export file.
+' Reloading, saving, opening, adding and deleting Allplan export files; the checks of an export file.
 <Collection("Editor")>
 Public Class AllplanExportFileTests
     Inherits AllplanUmgebung

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 Imports syrora.AttributEditor
 
-' Job 24: AVA projects and bills of quantities of the area GAEB through Form_AVAprj (pick, rename,
+' AVA projects and bills of quantities of the area GAEB through Form_AVAprj (pick, rename,
 ' delete, locks) and the mapping tab's X_DBAdd / X_DBReplace, on a copy of the sample Allplan
 ' folder. Form_AVAprj reads the main window's default instance, which in the program is the main
 ' window, so the editor is started as that instance. The dialogs are answered from a timer.

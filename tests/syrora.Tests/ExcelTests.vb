@@ -6,7 +6,7 @@ Imports ClosedXML.Excel
 Imports Xunit
 Imports syrora.AttributEditor
 
-' 004's Excel jobs (issue 9): the export of the attribute table, the Excel import and the list
+' 004's Excel functions: the export of the attribute table, the Excel import and the list
 ' generator report, each run through the program's own handlers on the editor started on a copy of
 ' the sample Allplan folder (starter version). The import and the list generator are licence-gated:
 ' their tests begin behind the gate. Modal windows are answered from a timer: message boxes are

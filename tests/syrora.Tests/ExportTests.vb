@@ -5,7 +5,7 @@ Imports Xunit
 Imports EvteRio.Windows.iGridLib
 Imports syrora.AttributEditor
 
-' Job 28, the AVA exports, run through the program's own code on the editor started as Allplan starts
+' The AVA exports, run through the program's own code on the editor started as Allplan starts
 ' it (the sample Allplan folder). The bill of quantities is put into the AVA tree and the quantity
 ' details the way the import, LVload and FilterCalc leave them: a root, chapter 01 with the items
 ' 01.0010 (two walls, 12.5 and 3 m2) and 01.0020 (no quantity), and chapter 02 with item 02.0010
@@ -204,7 +204,7 @@ Public Class ExportTests
     End Sub
 End Class
 
-' Job 28 as the program joins it: the GAEB area opened on the project its Allplan project is mapped
+' The AVA exports as the program joins them: the GAEB area opened on the project its Allplan project is mapped
 ' to, the sample bill imported through G01's path, the quantities of two items as the mapping (behind
 ' its licence gate) leaves them, then the export menu's d11 entry (behind the menu's licence gate)
 ' with its options and file dialogs answered.

@@ -9,7 +9,7 @@ Imports syrora.AttributEditor
 Public Class FillEditorStart
     Implements IDisposable
 
-    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "G-editor-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "filledit-" & Guid.NewGuid().ToString("N"))
     Public Fenster As Form_Main
 
     Public Sub New()

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 Imports syrora.AttributEditor
 
-' Jobs 11 and 30 of 004: the licence dialog and the main window's help, tabs, panel and InfoBox, run
+' 004's licence dialog and the main window's help, tabs, panel and InfoBox, run
 ' from the editor's start on a copy of the sample Allplan folder (as EditorStartTests does). No key
 ' is made: the editor is the starter version, and a key entered in the dialog is a wrong one.
 Public MustInherit Class EditorFensterTest

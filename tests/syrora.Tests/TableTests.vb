@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 Imports syrora.AttributEditor
 
-' The attribute table of 004 (jobs 12 to 14), run from the program's start on a copy of the sample
+' The attribute table of 004, run from the program's start on a copy of the sample
 ' Allplan folder, as EditorStartTests does. The main window is the program's default instance
 ' (My.Forms.Form_Main), since the filter dialog filters through it. The menus are opened through
 ' the controls' handlers and their entries clicked, as a user does.
@@ -68,10 +68,10 @@ Public MustInherit Class TableStart
 End Class
 
 <Collection("Editor")>
-Public Class TableJobTests
+Public Class TableControlTests
     Inherits TableStart
 
-    ' Job 12: a column made passive leaves the table, the filter row and the footer, and comes
+    ' A column made passive leaves the table, the filter row and the footer, and comes
     ' back when made active; the list's search finds a column; the special column I is switched
     ' off from the header's menu.
     <Fact>
@@ -99,7 +99,7 @@ Public Class TableJobTests
         Assert.False(Fenster.DatagridViewSUB.Columns("a1").Visible)
     End Sub
 
-    ' Job 12: the table shows the columns in the active list's order, the filter row, the footer
+    ' The table shows the columns in the active list's order, the filter row, the footer
     ' and the SUB grid in the table's; at the start and after the last column is dragged to the
     ' top of the list and a column is made passive and active again.
     <Fact>
@@ -138,7 +138,7 @@ Public Class TableJobTests
         Assert.DoesNotContain(Kopf, Fenster.SpaltenAll.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
     End Sub
 
-    ' Job 18: a reload from Allplan keeps the order of the columns shown before it.
+    ' A reload from Allplan keeps the order of the columns shown before it.
     <Fact>
     Public Sub AReloadKeepsTheColumnOrder()
         Dim Reihe = Function() Tabelle.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText).ToList
@@ -147,7 +147,7 @@ Public Class TableJobTests
         Assert.Equal(Vorher, Reihe())
     End Sub
 
-    ' Job 13: filter by a cell's value from the cell's menu, then clear the filter with the filter
+    ' Filter by a cell's value from the cell's menu, then clear the filter with the filter
     ' symbol.
     <Fact>
     Public Sub FilterByACellsValueAndClearIt()
@@ -184,7 +184,7 @@ Public Class TableJobTests
         Assert.Equal("true", Fenster.FilterSym.Tag)
     End Sub
 
-    ' Job 14: the footer's mode is chosen from its symbol's menu and counts the rows shown; a
+    ' The footer's mode is chosen from its symbol's menu and counts the rows shown; a
     ' sort of the table keeps the footer and the rows.
     <Fact>
     Public Sub FooterModesAndSorting()

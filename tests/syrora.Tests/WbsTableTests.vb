@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports syrora.AttributEditor
 
-' Job 29, the WBS table (Form_Tabelle): the outline numbers the mappings use (MAPPING.ini), looked up
+' The WBS table (Form_Tabelle): the outline numbers the mappings use (MAPPING.ini), looked up
 ' by key in the bill of quantities in use (wbs2id, wbs2qu) and in the new one (id2wbs, id2qu); OK
 ' writes the new numbers of the changed ones back into the mappings.
 <Collection("Editor")>
