@@ -17,7 +17,6 @@ Module Allgemein
         Dim mpini As New INIansi(nPath + "\csp.ini")
 
         Dim myInput As String = ""
-        Dim vaa As Long = 0
         Dim mApp As NALLCOMSERVERLib.allplApplication
         Dim myFSet As NALLCOMSERVERLib.allplFileSet
         Dim myFile As NALLCOMSERVERLib.allplFile
@@ -89,7 +88,6 @@ Module Allgemein
         End If
         '
         If extern = LCase("select") Then
-            vaa = 0
             ' Without the select file the branch exits without a reply, so "extern" still reads
             ' "select".
             If Not System.IO.File.Exists(Path.GetTempPath() + "\select") Then
@@ -164,7 +162,6 @@ Module Allgemein
         End If
         '
         If extern = LCase("senden") Then
-            vaa = 0
             '
             Dim nFile As String = mpini.WertLesen("ListenGenerator", "sendFile", "", 1024)
             ' Falls back from the configured sendFile to allpl.xac and then report.xac in the temp
@@ -452,15 +449,15 @@ ExGeo:
             XMLStream.WriteLine("  <value>" & XMLSonderZeichen(Now.ToString("t")) & "</value>")
             XMLStream.WriteLine("  </attribute" & Format(nr, "000") & ">")
 
-            Dim ppxx = myProjekt.Attributes
+            Dim ProjektAttribute = myProjekt.Attributes
 
             ' Attributes is read as a two-row array: row 0 holds names and row 1 values, one
             ' column per attribute.
-            For i = 0 To UBound(ppxx, 2)
+            For i = 0 To UBound(ProjektAttribute, 2)
                 nr += 1
                 XMLStream.WriteLine("  <attribute" & Format(nr, "000") & ">")
-                XMLStream.WriteLine("  <name>" & XMLSonderZeichen(ppxx(0, i).ToString.Trim) & "</name>")
-                XMLStream.WriteLine("  <value>" & XMLSonderZeichen(ppxx(1, i).ToString.Trim) & "</value>")
+                XMLStream.WriteLine("  <name>" & XMLSonderZeichen(ProjektAttribute(0, i).ToString.Trim) & "</name>")
+                XMLStream.WriteLine("  <value>" & XMLSonderZeichen(ProjektAttribute(1, i).ToString.Trim) & "</value>")
                 XMLStream.WriteLine("  </attribute" & Format(nr, "000") & ">")
             Next
             XMLStream.WriteLine(" </replace>")

@@ -322,15 +322,15 @@ Public Class Form_GAEBexport
             End If
 
             'L3
-            Dim xx As String = Ini_DEFINITION.WertLesen("Settings", "GAEBFillEmptyTitle").Trim
-            If xx.ToLower = "#empty#".ToLower Then
-                xx = " "
+            Dim FuellZeichen As String = Ini_DEFINITION.WertLesen("Settings", "GAEBFillEmptyTitle").Trim
+            If FuellZeichen.ToLower = "#empty#".ToLower Then
+                FuellZeichen = " "
             Else
-                xx = Strings.Left(xx, 1).Trim
+                FuellZeichen = Strings.Left(FuellZeichen, 1).Trim
             End If
 
-            L113.Text = SprachInfo(437, , xx)
-            If Not xx = "" Then
+            L113.Text = SprachInfo(437, , FuellZeichen)
+            If Not FuellZeichen = "" Then
                 L113.Visible = True
                 If xini.WertLesen(xExportTyp, "FillEmptyTitle", "0") = "1" Then
                     L113.Checked = True

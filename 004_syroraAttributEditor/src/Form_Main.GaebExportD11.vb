@@ -108,14 +108,14 @@ Partial Public Class Form_Main
         ' "#empty#" turns into a single space, and any other setting is cut to its first
         ' character. If FillEmptyTitle is not "1" the value is empty, so AVAfillLeer is removed
         ' from item codes rather than replaced.
-        Dim xxx As String = Ini_DEFINITION.WertLesen("Settings", "GAEBFillEmptyTitle", "", 1024).Trim
-        If xxx.ToLower = "#empty#".ToLower Then
-            xxx = " "
+        Dim FuellZeichen As String = Ini_DEFINITION.WertLesen("Settings", "GAEBFillEmptyTitle", "", 1024).Trim
+        If FuellZeichen.ToLower = "#empty#".ToLower Then
+            FuellZeichen = " "
         Else
-            xxx = Microsoft.VisualBasic.Left(xxx, 1).Trim
+            FuellZeichen = Microsoft.VisualBasic.Left(FuellZeichen, 1).Trim
         End If
         If EXPOini.WertLesen(nExportTyp, "FillEmptyTitle", "", 1024) <> "1" Then
-            xxx = ""
+            FuellZeichen = ""
         End If
         With AVAgrid
             For row As Integer = 0 To .Rows.Count - 1
@@ -143,7 +143,7 @@ Partial Public Class Form_Main
                         Leistung = Replace(Leistung, ".", "")
                         Leistung = Replace(Leistung, AVAtrennerNormal, "")
                         Leistung = Replace(Leistung, AVAtrennerIndex, "")
-                        Leistung = Replace(Leistung, AVAfillLeer, xxx)
+                        Leistung = Replace(Leistung, AVAfillLeer, FuellZeichen)
 
                         ' The code field is fixed at 9 characters for "d11" and 14 for "d11s":
                         ' longer codes are cut and shorter ones space-padded. For example
@@ -225,7 +225,7 @@ Partial Public Class Form_Main
                         Leistung = Replace(Leistung, ".", "")
                         Leistung = Replace(Leistung, AVAtrennerNormal, "")
                         Leistung = Replace(Leistung, AVAtrennerIndex, "")
-                        Leistung = Replace(Leistung, AVAfillLeer, xxx)
+                        Leistung = Replace(Leistung, AVAfillLeer, FuellZeichen)
 
                         If nFileTyp = "d11" Then
                             Leistung = Microsoft.VisualBasic.Left(Leistung, 9)
