@@ -457,7 +457,7 @@ Public Class Form_LG
                 Wb.Close()
                 Wb = Nothing
                 EXCEL.Quit()
-                _ExcelXML.KillExcelInstanceById(CType(EXCEL, System.Object))
+                _ExcelXML.KillExcelInstanceById(EXCEL)
                 EXCEL = Nothing
                 Me.Enabled = True
                 Dim FileName As String = System.IO.Path.GetFileName(SpaltenAkt.Nodes(SpaltenAkt.Nodes.Count - 1).Tag.ToString)

@@ -133,7 +133,7 @@ Partial Public Class Form_Licence
                 xdata = Folder_Temp & "\xml_prj.zip"
                 If File.Exists(xdata) Then zip.CreateEntryFromFile(xdata, Path.GetFileName(xdata), CompressionLevel.Fastest)
             End Using
-            ' export.zip is written: clearing up and showing it stay best-effort, as before.
+            ' export.zip is written: clearing up and showing it stay best-effort.
             On Error Resume Next
 
             If File.Exists(Folder_Temp & "\export.zip") Then
@@ -143,7 +143,7 @@ Partial Public Class Form_Licence
                 If File.Exists(Folder_Temp & "\export.inf") Then File.Delete(Folder_Temp & "\export.inf")
 
                 Process.Start("explorer.exe", "/select,""" & Folder_Temp & "\export.zip" & """")
-                MsgBox("Please send file 'export.zip' to support@vendor.example", MsgBoxStyle.Information + 4096, App_Title)
+                MsgBox("Please send file 'export.zip' to support@vendor.example", MsgBoxStyle.Information + MsgBoxStyle.SystemModal, App_Title)
             End If
         Else
             Process.Start(Folder_Application)
@@ -151,7 +151,7 @@ Partial Public Class Form_Licence
 
         Exit Sub
 ExportError:
-        MsgBox(SprachInfo(345) & vbCrLf & Err.Description, MsgBoxStyle.Critical + 4096, App_Title)
+        MsgBox(SprachInfo(345) & vbCrLf & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, App_Title)
     End Sub
 
     Private Sub But_PfadDATA_MouseDown(sender As Object, e As MouseEventArgs) Handles But_PfadDATA.MouseDown

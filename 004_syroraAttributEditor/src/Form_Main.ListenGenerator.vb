@@ -91,7 +91,7 @@ Partial Public Class Form_Main
                 ExcelWB.Saved = True
                 ExcelWB.Close()
                 ExcelApp.Quit()
-                KillExcelInstanceById(CObj(ExcelApp))
+                KillExcelInstanceById(ExcelApp)
                 ExcelApp = Nothing
                 FormFrei()
                 MsgBox(SprachInfo(157, "", "", "", "", "", "", "") & vbNewLine & TempString, MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
@@ -117,7 +117,7 @@ Partial Public Class Form_Main
                 ExcelWB.Saved = True
                 ExcelWB.Close()
                 ExcelApp.Quit()
-                KillExcelInstanceById(CObj(ExcelApp))
+                KillExcelInstanceById(ExcelApp)
                 ExcelApp = Nothing
                 FormFrei()
                 MsgBox(SprachInfo(158, "", "DEF", "", "", "", "", ""), MsgBoxStyle.Information + MsgBoxStyle.MsgBoxSetForeground, App_Title)
@@ -309,7 +309,7 @@ Partial Public Class Form_Main
             ExcelWB.Saved = True
             ExcelWB.Close()
             ExcelApp.Quit()
-            KillExcelInstanceById(CObj(ExcelApp))
+            KillExcelInstanceById(ExcelApp)
             ExcelApp = Nothing
 
             ' Only the ID column is present, so there is nothing to report.
