@@ -139,10 +139,7 @@ Partial Public Class Form_Main
                             App_EXCEL.Quit()
                         Catch
                         End Try
-                        Try
-                            _ExcelXML.KillExcelInstanceById(App_EXCEL)
-                        Catch
-                        End Try
+                        _ExcelXML.KillExcelInstanceById(App_EXCEL)
                         App_EXCEL = Nothing
                     End If
                 End Try

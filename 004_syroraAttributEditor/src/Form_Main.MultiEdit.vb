@@ -93,16 +93,12 @@ Partial Public Class Form_Main
                             Else
                                 If InStr(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", CompareMethod.Text) > 0 Then
                                     Dim nColStr2 As String = DataGridViewFilter.Columns(l).DataPropertyName
+                                    Dim nElternWert As String = ""
                                     If dr.Item("a2").ToString <> "" Then
                                         findsdr = Modul_Allgemein.dt.Select("a1='" & dr.Item("a2").ToString.Replace("'", "''") & "'")
-                                        If findsdr.Length > 0 Then
-                                            Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", findsdr(0).Item(nColStr2).ToString.Replace("'", "''"), 1, -1, CompareMethod.Text)
-                                        Else
-                                            Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
-                                        End If
-                                    Else
-                                        Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
+                                        If findsdr.Length > 0 Then nElternWert = findsdr(0).Item(nColStr2).ToString.Replace("'", "''")
                                     End If
+                                    Criteria = Replace(Criteria, "@" & DatagridViewAuswertung.Columns(l).HeaderText.Trim & "@", nElternWert, 1, -1, CompareMethod.Text)
                                 End If
                             End If
                         Next

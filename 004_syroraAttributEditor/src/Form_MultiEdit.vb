@@ -1521,19 +1521,15 @@ Public Class Form_MultiEdit
                     ElseIf InStr(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", CompareMethod.Text) > 0 Then
                         ' @Header@ reads the first row whose a1 equals the current row's a2,
                         ' doubling single quotes so the literal stays valid. It takes the column
-                        ' named by the filter grid's DataPropertyName. An empty a2 removes the
-                        ' token instead.
+                        ' named by the filter grid's DataPropertyName. An empty a2, or no such row,
+                        ' removes the token instead.
                         Dim nMain As String = My.Forms.Form_Main.DataGridViewFilter.Columns(c).DataPropertyName
+                        Dim nElternWert As String = ""
                         If My.Forms.Form_Main.DatagridViewAuswertung.Rows(My.Forms.Form_Main.DatagridViewAuswertung.CurrentRow.Index).Cells("a2").Value.ToString <> "" Then
                             nResults = dt.Select("a1='" & My.Forms.Form_Main.DatagridViewAuswertung.Rows(My.Forms.Form_Main.DatagridViewAuswertung.CurrentRow.Index).Cells("a2").Value.ToString.Replace("'", "''") & "'")
-                            If nResults.Length > 0 Then
-                                xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", nResults(0).Item(nMain).ToString.Replace("'", "''"), 1, -1, CompareMethod.Text)
-                            Else
-                                xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
-                            End If
-                        Else
-                            xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", "", 1, -1, CompareMethod.Text)
+                            If nResults.Length > 0 Then nElternWert = nResults(0).Item(nMain).ToString.Replace("'", "''")
                         End If
+                        xLinqFilter = Replace(xLinqFilter, "@" & My.Forms.Form_Main.DatagridViewAuswertung.Columns(c).HeaderText.Trim & "@", nElternWert, 1, -1, CompareMethod.Text)
                     End If
                 Next
 
