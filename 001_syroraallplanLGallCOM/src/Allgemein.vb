@@ -259,7 +259,9 @@ Module Allgemein
             Next
 11:
             ' If the element is not a room either, the error jumps to label 12, which exits
-            ' without writing a status.
+            ' without writing a status. The smart symbol's error is cleared first, so that label 12
+            ' handles it.
+            On Error GoTo -1
             On Error GoTo 12
             For Each support In ObjectsResult
                 support2 = support

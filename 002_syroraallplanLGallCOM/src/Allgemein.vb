@@ -292,6 +292,8 @@ Module Allgemein
 ExRoom:
             Debug.Print("=> Kein Makro")
             '=========================================
+            ' The smart symbol's error is cleared, so that ExGeo handles the room attempt's error.
+            On Error GoTo -1
             On Error GoTo ExGeo
             For Each nElement In nElements
                 nRoom = nElement

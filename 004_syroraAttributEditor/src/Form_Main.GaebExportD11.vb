@@ -23,14 +23,13 @@ Partial Public Class Form_Main
     ''' <summary>
     ''' Writes the qualifying grid rows to nFileName as "d11" or "d11s" lines, replacing any
     ''' existing file. nGaebCheck flags read here are 2, 3 to 9, 10, 11 and 16; nGaebInfos entries
-    ''' read are 1 to 9. The file is appended line by line, so a failure part way leaves a partial
-    ''' file.
+    ''' read are 1 to 9. The file is appended line by line; a failed write or conversion ends the
+    ''' export with message 310, and the partial file is deleted.
     ''' </summary>
     Private Sub GAEB_EXPda11(ByVal nFileName As String, ByVal nFileTyp As String, ByVal nExportTyp As String,
                              ByVal nGaebCheck() As Boolean, ByVal nGaebInfos() As String, ByVal nToExport As String,
                              ByVal nSaveType As Integer)
-        ' Any runtime error is skipped and the next statement runs, so failures such as a locked
-        ' file or a bad cast do not stop the export.
+        ' Until the lines are written, a runtime error is skipped and the next statement runs.
         On Error Resume Next
 
         'nSaveType: 0-Nothing, 1-Start, 2-Folder, 3-Editor
@@ -68,6 +67,8 @@ Partial Public Class Form_Main
             Exit Sub
         End If
 
+        ' A failed write or conversion while the lines are written ends the export at ExportFehler.
+        On Error GoTo ExportFehler
         ' Tag keeps the base status text so the progress text can be rebuilt for each row.
         Info.Tag = SprachInfo(364, "", AVAbereich, "", "", "", "", "")
         FormSperren(Info.Tag.ToString, Nothing, False, False)
@@ -446,6 +447,7 @@ Partial Public Class Form_Main
             ' The closing line exists only for "d11s"; "d11" has no header or trailer.
             txt_WriteAll(nFileName, "S9" & New String(" "c, 30) & vbNewLine, True, False)
         End If
+        On Error Resume Next
 
         ' ExportMengenRows counts quantity lines only, not note lines. With none, the file is
         ' deleted even though a header or notes were written.
@@ -483,6 +485,15 @@ Partial Public Class Form_Main
             Dim notepadProcess As Process = Process.Start(si)
 
         End If
+        Exit Sub
+
+ExportFehler:
+        ' The error is cleared, so that the clean-up runs under Resume Next.
+        On Error GoTo -1
+        On Error Resume Next
+        FormFrei()
+        MsgBox(SprachInfo(310, "", "", "", "", "", "", "") & vbNewLine & nFileName, MsgBoxStyle.Information, App_Title)
+        If IO.File.Exists(nFileName) Then IO.File.Delete(nFileName)
 
 
     End Sub

@@ -13,7 +13,7 @@ Public Class BridgeTests
     Private ReadOnly DataFile As String = Path.Combine(Root, "allplan.xml")
 
     ' File set 3 is active: 12 in the foreground, 20 background-active. File set 0 holds 12 and a passive 20.
-    ' 31 is in no file set. 16841 is a smart symbol, 5 a room, 7 a plain element.
+    ' 31 is in no file set. 16841 is a smart symbol, 5 a room, 7 and 9 plain elements.
     Private ReadOnly Data As XElement =
         <allplan><project name="Haus" number="2024-01" path=<%= Prj %>>
             <attribute name="Bauherr" value="Meier &amp; Sohn"/><attribute name="Ort" value="Linz"/>
@@ -22,6 +22,7 @@ Public Class BridgeTests
             <element id="0012 - 16841" file="12" nr="16841" box="100 200 300 400"/>
             <element id="0020 - 5" file="20" nr="5" floor="1000,2000 3000,2000 3000,2500 1000,2500"/>
             <element id="0031 - 7" file="31" nr="7"/>
+            <element id="0012 - 9" file="12" nr="9"/>
         </project></allplan>
 
     Public Sub New()
@@ -53,6 +54,7 @@ Public Class BridgeTests
         Next
         Using p = Process.Start(psi)
             Assert.True(p.WaitForExit(60000), "002 did not end")
+            Assert.Equal(0, p.ExitCode)
         End Using
         Return File.ReadAllText(Path.Combine(Root, "csp.ini"))
     End Function
@@ -136,12 +138,15 @@ Public Class BridgeTests
         Assert.Equal({"ChangeActiveViewClipping(500, 1500, 0, 3500, 3000, 10000)"}, Journal())
     End Sub
 
-    ' An unknown ID, or one whose drawing file is not loaded, zooms nothing (zoomen does not fall back to the polygon).
+    ' An unknown ID, one whose drawing file is not loaded, or a plain element zooms nothing (zoomen does not fall
+    ' back to the polygon).
     <Fact>
     Public Sub UnknownId_ZoomsNothing()
         Assert.DoesNotContain("zoomen=ok", Run(Data, "extern=zoomen", "zoomid=0012 - 99999", "polygon=<polygon points='10 -20 30 -40' />"))
         Assert.Empty(Journal())
         Assert.Contains("zoomid=0031 - 7", Run(Data, "extern=zoomid", "zoomid=0031 - 7"))
+        Assert.Empty(Journal())
+        Assert.Contains("zoomid=0012 - 9", Run(Data, "extern=zoomid", "zoomid=0012 - 9"))
         Assert.Empty(Journal())
     End Sub
 

@@ -113,6 +113,27 @@ Public Class ExportTests
             "11020010   " & " *" & "Bau".PadRight(56) & "001214" & "     ",
             "11020010   " & "  " & Blank9 & " " & New String(" "c, 6) & "91" & "1.000=".PadRight(38) & "001215" & "     "}, Zeilen)
         Assert.All(Zeilen, Sub(z) Assert.Equal(80, z.Length))
+
+        ' Another program locks the file while the lines are written: the export says so.
+        Dim Datei = Path.Combine(Lv, "rohbau.d11")
+        Dim Sperre As FileStream = Nothing
+        Dim Meldung As String = Nothing
+        Dim Uhr As New Timer With {.Interval = 1}
+        AddHandler Uhr.Tick, Sub()
+                                 If Sperre Is Nothing Then Sperre = New FileStream(Datei, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None)
+                                 For Each Box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name.Contains("MessageBox")).ToList
+                                     Meldung = CStr(Box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box))
+                                     Box.Close()
+                                 Next
+                             End Sub
+        Uhr.Start()
+        Try
+            Exportieren("DA11", "rohbau.d11")
+        Finally
+            Uhr.Dispose()
+            Sperre?.Dispose()
+        End Try
+        Assert.Equal(Modul_Allgemein.SprachInfo(310) & vbNewLine & Datei, Meldung)
     End Sub
 
     <Fact>
